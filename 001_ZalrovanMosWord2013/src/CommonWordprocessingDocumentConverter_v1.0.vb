@@ -1,0 +1,3 @@
+Imports DocumentFormat.OpenXml
+Imports DocumentFormat.OpenXml.Wordprocessing
+Imports Zalrovan.Mos.Core

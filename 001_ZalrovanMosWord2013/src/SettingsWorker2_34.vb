@@ -1,0 +1,27 @@
+Imports Zalrovan.Mos.Core
+
+Public Class SettingsWorker2_34
+		Inherits AbstractSettingsWorker
+
+		''' <summary>
+		''' Shared across all instances; the last backup wins.
+		''' </summary>
+		Private Shared _value As Integer
+
+		Protected Overrides Sub BackupSettingsInner()
+			_value = WordRegistry(Of Integer).AllowSelectionFloaties.GetValueByRegistry
+		End Sub
+
+		Protected Overrides Sub RemoveBackupSettingsInner()
+			' Integer cannot be Nothing, so this sets 0; a restore after this writes 0.
+			_value = Nothing
+		End Sub
+
+		Protected Overrides Sub RemoveSettingsInner()
+			WordRegistry(Of Integer).AllowSelectionFloaties.SetValueToRegistry(1)
+		End Sub
+
+		Protected Overrides Sub RestoreSettingsInner()
+			WordRegistry(Of Integer).AllowSelectionFloaties.SetValueToRegistry(_value)
+		End Sub
+	End Class
