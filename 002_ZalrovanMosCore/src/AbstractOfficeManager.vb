@@ -326,6 +326,10 @@ Public MustInherit Class AbstractOfficeManager
             ' An unregistered ProgID gives Nothing, and any exception is also taken as not
             ' installed.
             type = Type.GetTypeFromProgID(ApplicationProgID)
+        Catch ex As NotImplementedException
+            ' Mono has no COM registry: there the application counts as installed when
+            ' CreateObject finds a class for its version-independent ProgID.
+            Return CreateObject(ApplicationProgID.Remove(ApplicationProgID.LastIndexOf("."c))) IsNot Nothing
         Catch ex As Exception
         End Try
         Return Not type Is Nothing

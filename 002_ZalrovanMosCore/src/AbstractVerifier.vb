@@ -15,12 +15,12 @@ Public MustInherit Class AbstractVerifier
     Private _mode As TestMode
     Protected _workFile As FileInfo
     Protected _workDocument As OpenXmlDocument
-    Protected _workOfficeDocument As Jp.Co.Daltetec.OpenXmlLibrary.OfficeDocument
+    Protected _workOfficeDocument As Jp.Co.Sbs.OpenXmlLibrary.OfficeDocument
     Protected _answerFile As FileInfo
     Protected _answerDocument As OpenXmlDocument
     Private _answerDocumentForPractice As OpenXmlDocument
 
-    Protected _answerOfficeDocument As Jp.Co.Daltetec.OpenXmlLibrary.OfficeDocument
+    Protected _answerOfficeDocument As Jp.Co.Sbs.OpenXmlLibrary.OfficeDocument
 
 #Region "Constructor"
     ''' <summary>
@@ -29,7 +29,7 @@ Public MustInherit Class AbstractVerifier
     ''' </summary>
     Protected MustOverride Function VerifyInner() As Boolean
     Protected MustOverride Function OpenOpenXmlDocument(ByVal file As FileInfo) As OpenXmlDocument
-    Protected MustOverride Function OpenOfficeDocument(ByVal file As FileInfo) As Jp.Co.Daltetec.OpenXmlLibrary.OfficeDocument
+    Protected MustOverride Function OpenOfficeDocument(ByVal file As FileInfo) As Jp.Co.Sbs.OpenXmlLibrary.OfficeDocument
 #End Region
 
 #Region "Properties"

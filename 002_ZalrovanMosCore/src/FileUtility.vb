@@ -244,7 +244,7 @@ Public Class FileUtility
             ' When waitExit is set, the calling thread blocks until the process ends; on the
             ' UI thread the form stops responding meanwhile.
             If waitExit Then process.WaitForExit()
-        Catch ex As ComponentModel.Win32Exception
+        Catch ex As System.ComponentModel.Win32Exception
             Return False
         End Try
 

@@ -211,17 +211,17 @@ ByVal lpWindowName As String) As IntPtr
     Public Shared ReadOnly HWND_TOPMOST As IntPtr = New IntPtr(-1)
 
     ''' <summary>
-    ''' Bit flags combined with Or: NOSIZE Or NOMOVE (3) changes only the Z order.
+    ''' Bit flags combined with Or: SWP_NOSIZE Or SWP_NOMOVE (3) changes only the Z order.
     ''' </summary>
     Public Enum SetWindowPosFlags
         ' サイズを維持します (cx と cy パラメータは無視されます)
-        NOSIZE = 1
+        SWP_NOSIZE = 1
         ' 位置を維持します (X と Y パラメータは無視されます)
-        NOMOVE = 2
+        SWP_NOMOVE = 2
         ' ウィンドウをアクティブにしません
-        NOACTIVATE = 16
+        SWP_NOACTIVATE = 16
         ' ウィンドウを表示します
-        SHOWWINDOW = 64
+        SWP_SHOWWINDOW = 64
         ' オーナーウィンドウの表示順（Z順序）を変更しません
         NOOWNERZORDER = 512
     End Enum

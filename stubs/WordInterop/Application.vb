@@ -1,0 +1,358 @@
+' Stand-in for Microsoft Word (Word.Application) and its interop assembly
+' Microsoft.Office.Interop.Word, which can't be had here. CreateObject("Word.Application")
+' finds this class by its ProgId. It opens, saves, closes and quits real files and keeps the
+' window and view state the program sets and reads; it shows no window.
+Imports System.Runtime.InteropServices
+
+Namespace Microsoft.Office.Interop.Word
+
+    ''' <summary>
+    ''' The Word application: its documents, active window and options.
+    ''' </summary>
+    <ComVisible(True), ProgId("Word.Application")>
+    Public Class Application
+
+        Private ReadOnly _documents As Documents
+
+        Public Sub New()
+            _documents = New Documents(Me)
+        End Sub
+
+        Public Property Visible As Boolean
+        Public Property WindowState As WdWindowState = WdWindowState.wdWindowStateNormal
+        Public Property Top As Integer
+        Public Property Left As Integer
+        Public Property Width As Integer = 800
+        Public Property Height As Integer = 600
+        Public Property DisplayAlerts As Integer
+
+        ''' <summary>The open documents.</summary>
+        Public ReadOnly Property Documents As Documents
+            Get
+                Return _documents
+            End Get
+        End Property
+
+        ''' <summary>The document opened last; throws like Word when none is open.</summary>
+        Public ReadOnly Property ActiveDocument As Document
+            Get
+                If _documents.Count = 0 Then
+                    Throw New COMException("This command is not available because no document is open.")
+                End If
+                Return _documents(_documents.Count)
+            End Get
+        End Property
+
+        ''' <summary>The window of the active document.</summary>
+        Public ReadOnly Property ActiveWindow As Window
+            Get
+                Return ActiveDocument.ActiveWindow
+            End Get
+        End Property
+
+        Public ReadOnly Property Options As New Options()
+
+        ''' <summary>Closes every document (saving them unless told not to) and ends the application.</summary>
+        Public Sub Quit(Optional SaveChanges As Object = Nothing, Optional OriginalFormat As Object = Nothing, Optional RouteDocument As Object = Nothing)
+            For Each document As Document In _documents.ToList()
+                document.Close(SaveChanges)
+            Next
+            Visible = False
+        End Sub
+
+        Public Sub Activate()
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' The collection of open documents (1-based, as in Word).
+    ''' </summary>
+    Public Class Documents
+        Implements IEnumerable(Of Document)
+
+        Private ReadOnly _application As Application
+        Private ReadOnly _items As New List(Of Document)
+
+        Friend Sub New(application As Application)
+            _application = application
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return _items.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(index As Object) As Document
+            Get
+                If TypeOf index Is String Then
+                    Return _items.First(Function(d) String.Equals(d.Name, CStr(index), StringComparison.OrdinalIgnoreCase) OrElse String.Equals(d.FullName, CStr(index), StringComparison.OrdinalIgnoreCase))
+                End If
+                Return _items(CInt(index) - 1)
+            End Get
+        End Property
+
+        ''' <summary>Opens a file that exists; Word fails the same way for a missing one.</summary>
+        Public Function Open(FileName As Object, Optional ConfirmConversions As Object = Nothing, Optional [ReadOnly] As Object = Nothing,
+                             Optional AddToRecentFiles As Object = Nothing, Optional PasswordDocument As Object = Nothing,
+                             Optional PasswordTemplate As Object = Nothing, Optional Revert As Object = Nothing,
+                             Optional WritePasswordDocument As Object = Nothing, Optional WritePasswordTemplate As Object = Nothing,
+                             Optional Format As Object = Nothing, Optional Encoding As Object = Nothing, Optional Visible As Object = Nothing) As Document
+            Dim file As New FileInfo(CStr(FileName))
+            If Not file.Exists Then
+                Throw New COMException("Sorry, we couldn't find your file. " & file.FullName)
+            End If
+            Dim document As New Document(_application, Me, file.FullName)
+            _items.Add(document)
+            Return document
+        End Function
+
+        ''' <summary>Adds a new, unsaved document.</summary>
+        Public Function Add(Optional Template As Object = Nothing, Optional NewTemplate As Object = Nothing, Optional DocumentType As Object = Nothing, Optional Visible As Object = Nothing) As Document
+            Dim document As New Document(_application, Me, Nothing)
+            _items.Add(document)
+            Return document
+        End Function
+
+        Friend Sub Remove(document As Document)
+            _items.Remove(document)
+        End Sub
+
+        Public Function GetEnumerator() As IEnumerator(Of Document) Implements IEnumerable(Of Document).GetEnumerator
+            Return _items.GetEnumerator()
+        End Function
+
+        Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
+
+    End Class
+
+    ''' <summary>
+    ''' An open document. The file on disk is the document: saving in place keeps it, saving
+    ''' under another name copies it.
+    ''' </summary>
+    Public Class Document
+
+        Private ReadOnly _application As Application
+        Private ReadOnly _documents As Documents
+        Private _fullName As String
+
+        Friend Sub New(application As Application, documents As Documents, fullName As String)
+            _application = application
+            _documents = documents
+            _fullName = fullName
+            ActiveWindow = New Window(Me)
+            MailMerge = New MailMerge()
+        End Sub
+
+        Public ReadOnly Property Application As Application
+            Get
+                Return _application
+            End Get
+        End Property
+
+        Public ReadOnly Property FullName As String
+            Get
+                Return _fullName
+            End Get
+        End Property
+
+        Public ReadOnly Property Name As String
+            Get
+                Return If(_fullName Is Nothing, "Document1", IO.Path.GetFileName(_fullName))
+            End Get
+        End Property
+
+        Public ReadOnly Property Path As String
+            Get
+                Return If(_fullName Is Nothing, String.Empty, IO.Path.GetDirectoryName(_fullName))
+            End Get
+        End Property
+
+        Public ReadOnly Property ActiveWindow As Window
+        Public ReadOnly Property Subdocuments As New Subdocuments()
+        Public ReadOnly Property MailMerge As MailMerge
+        Public Property Final As Boolean
+        Public Property TrackRevisions As Boolean
+        Public Property Saved As Boolean = True
+
+        Public Sub Activate()
+        End Sub
+
+        ''' <summary>Saves in place. A new document has no file to save to.</summary>
+        Public Sub Save()
+            If _fullName Is Nothing Then
+                Throw New COMException("The document has no file name; use SaveAs2.")
+            End If
+            Saved = True
+        End Sub
+
+        ''' <summary>Saves the document under another name; it then stands for that file.</summary>
+        Public Sub SaveAs2(Optional FileName As Object = Nothing, Optional FileFormat As Object = Nothing, Optional LockComments As Object = Nothing,
+                           Optional Password As Object = Nothing, Optional AddToRecentFiles As Object = Nothing, Optional WritePassword As Object = Nothing,
+                           Optional ReadOnlyRecommended As Object = Nothing, Optional EmbedTrueTypeFonts As Object = Nothing,
+                           Optional SaveNativePictureFormat As Object = Nothing, Optional SaveFormsData As Object = Nothing,
+                           Optional SaveAsAOCELetter As Object = Nothing, Optional Encoding As Object = Nothing)
+            Dim target As String = IO.Path.GetFullPath(CStr(FileName))
+            If _fullName Is Nothing Then
+                Throw New COMException("A new document has no content to save here.")
+            End If
+            If Not String.Equals(target, _fullName, StringComparison.OrdinalIgnoreCase) Then
+                IO.File.Copy(_fullName, target, True)
+                _fullName = target
+            End If
+            Saved = True
+        End Sub
+
+        ''' <summary>Closes the document, saving it first when SaveChanges is wdSaveChanges.</summary>
+        Public Sub Close(Optional SaveChanges As Object = Nothing, Optional OriginalFormat As Object = Nothing, Optional RouteDocument As Object = Nothing)
+            If SaveChanges IsNot Nothing AndAlso CInt(SaveChanges) = WdSaveOptions.wdSaveChanges AndAlso _fullName IsNot Nothing Then
+                Save()
+            End If
+            _documents.Remove(Me)
+        End Sub
+
+    End Class
+
+    ''' <summary>A document window and its view.</summary>
+    Public Class Window
+
+        Friend Sub New(document As Document)
+            Me.Document = document
+        End Sub
+
+        Public ReadOnly Property Document As Document
+        Public ReadOnly Property View As New View()
+        Public Property DisplayRulers As Boolean = True
+        Public Property WindowState As WdWindowState = WdWindowState.wdWindowStateNormal
+        ''' <summary>No native window exists here.</summary>
+        Public ReadOnly Property Hwnd As Integer = 0
+
+        Public Sub Activate()
+        End Sub
+
+    End Class
+
+    ''' <summary>The view settings of a window.</summary>
+    Public Class View
+        Public Property Type As WdViewType = WdViewType.wdPrintView
+        Public ReadOnly Property Zoom As New Zoom()
+        Public ReadOnly Property RevisionsFilter As New RevisionsFilter()
+        Public Property ShowComments As Boolean = True
+        Public Property RevisionsBalloonSide As Integer = 1
+        Public Property RevisionsBalloonShowConnectingLines As Boolean = True
+    End Class
+
+    Public Class Zoom
+        Public Property Percentage As Integer = 100
+    End Class
+
+    Public Class RevisionsFilter
+        Public Property Markup As WdRevisionsMarkup = WdRevisionsMarkup.wdRevisionsMarkupSimple
+        Public Property View As WdRevisionsView = WdRevisionsView.wdRevisionsViewFinal
+    End Class
+
+    Public Class Subdocuments
+        Public Property Expanded As Boolean
+    End Class
+
+    ''' <summary>Word options the program reads.</summary>
+    Public Class Options
+        Public Property MoveToTextMark As Integer = 1
+        Public Property RevisedPropertiesMark As Integer = 4
+        Public Property RevisedPropertiesColor As Integer = -1
+    End Class
+
+    ''' <summary>Mail merge of a document; the data source is the file the program names.</summary>
+    Public Class MailMerge
+        Public Property MainDocumentType As WdMailMergeMainDocType = WdMailMergeMainDocType.wdNotAMergeDocument
+        Public Property ViewMailMergeFieldCodes As Integer
+        Public Property DataSource As MailMergeDataSource
+
+        Public Sub OpenDataSource(Name As String, Optional Format As Object = Nothing, Optional ConfirmConversions As Object = Nothing,
+                                  Optional [ReadOnly] As Object = Nothing, Optional LinkToSource As Object = Nothing,
+                                  Optional AddToRecentFiles As Object = Nothing, Optional PasswordDocument As Object = Nothing,
+                                  Optional PasswordTemplate As Object = Nothing, Optional Revert As Object = Nothing,
+                                  Optional WritePasswordDocument As Object = Nothing, Optional WritePasswordTemplate As Object = Nothing,
+                                  Optional Connection As Object = Nothing, Optional SQLStatement As Object = Nothing,
+                                  Optional SQLStatement1 As Object = Nothing, Optional OpenExclusive As Object = Nothing,
+                                  Optional SubType As Object = Nothing)
+            If Not File.Exists(Name) Then
+                Throw New COMException("The data source could not be opened: " & Name)
+            End If
+            DataSource = New MailMergeDataSource(Name)
+        End Sub
+    End Class
+
+    Public Class MailMergeDataSource
+        Private ReadOnly _fields As New Dictionary(Of WdMappedDataFields, MappedDataField)
+
+        Friend Sub New(name As String)
+            Me.Name = name
+        End Sub
+
+        Public ReadOnly Property Name As String
+        Public Property ActiveRecord As WdMailMergeActiveRecord = WdMailMergeActiveRecord.wdFirstRecord
+        Public Property QueryString As String
+
+        Default Public ReadOnly Property MappedDataFields(index As WdMappedDataFields) As MappedDataField
+            Get
+                If Not _fields.ContainsKey(index) Then
+                    _fields(index) = New MappedDataField()
+                End If
+                Return _fields(index)
+            End Get
+        End Property
+    End Class
+
+    Public Class MappedDataField
+        Public Property DataFieldIndex As Integer
+    End Class
+
+    Public Enum WdRevisionsMarkup
+        wdRevisionsMarkupNone = 0
+        wdRevisionsMarkupSimple = 1
+        wdRevisionsMarkupAll = 2
+    End Enum
+
+    Public Enum WdRevisionsView
+        wdRevisionsViewFinal = 0
+        wdRevisionsViewOriginal = 1
+    End Enum
+
+    Public Enum WdMailMergeMainDocType
+        wdNotAMergeDocument = -1
+        wdFormLetters = 0
+    End Enum
+
+    Public Enum WdMappedDataFields
+        wdFirstName = 3
+        wdSuffix = 6
+        wdAddress1 = 10
+    End Enum
+
+    Public Enum WdMailMergeActiveRecord
+        wdNextRecord = -2
+        wdFirstRecord = -4
+    End Enum
+
+    Public Enum WdWindowState
+        wdWindowStateNormal = 0
+        wdWindowStateMaximize = 1
+        wdWindowStateMinimize = 2
+    End Enum
+
+    Public Enum WdViewType
+        wdNormalView = 1
+        wdPrintView = 3
+    End Enum
+
+    Public Enum WdSaveOptions
+        wdDoNotSaveChanges = 0
+        wdPromptToSaveChanges = -2
+        wdSaveChanges = -1
+    End Enum
+
+End Namespace
