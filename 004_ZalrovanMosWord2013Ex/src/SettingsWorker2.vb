@@ -33,12 +33,12 @@ Public Class SettingsWorker2
 	Protected Overrides Sub RemoveSettingsInner()
 		MyBase.RemoveSettingsInner()
 
-		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard) Then
+		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real) Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(0)
 			Return
 		End If
 
-		' Outside standard mode, question 15 gets 0 and question 16 or later gets 1.
+		' Outside real mode, question 15 gets 0 and question 16 or later gets 1.
 		If Not (16 > Core.TestManager.Instance.CurrentTestContent.CurrentQuestion.Number) Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(1)
 		Else

@@ -33,7 +33,7 @@ Public Class SettingsWorker3
 	Protected Overrides Sub RemoveSettingsInner()
 		MyBase.RemoveSettingsInner()
 
-		If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard Then
+		If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(0)
 			Return
 		End If

@@ -17,12 +17,12 @@ Public Class SettingsWorker5
 	End Sub
 
 	Protected Overrides Sub RemoveSettingsInner()
-		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard) Then
+		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real) Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(0)
 			Return
 		End If
 
-		' Outside standard mode, question 5 gets 0 and question 6 or later gets 1.
+		' Outside real mode, question 5 gets 0 and question 6 or later gets 1.
 		If Not (6 > Core.TestManager.Instance.CurrentTestContent.CurrentQuestion.Number) Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(1)
 		Else

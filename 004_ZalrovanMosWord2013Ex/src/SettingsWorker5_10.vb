@@ -2,14 +2,14 @@ Imports System.IO
 Imports Zalrovan.Mos.Core
 
 ''' <summary>
-''' Only deletes a file, and only in standard mode. Nothing is saved or restored, so the
+''' Only deletes a file, and only in real mode. Nothing is saved or restored, so the
 ''' deletion is permanent.
 ''' </summary>
 Public Class SettingsWorker5_10
 	Inherits AbstractSettingsWorker
 
 	Protected Overrides Sub BackupSettingsInner()
-		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard) Then
+		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real) Then
 			Dim targetFile As FileInfo = FileUtility.ResourceFileInDocument(New FileInfo("食用編.docx"))
 			If targetFile.Exists Then
 				targetFile.Delete()

@@ -89,21 +89,21 @@ Public Class SettingsWorker6
 	Private _Practice15Categories As Dictionary(Of String, Object)
 
 	Protected Overrides Sub RemoveSettingsInner()
-		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard) Then
+		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real) Then
 			WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(0)
 		Else
-			' Outside standard mode, question 6 gets 0 and question 7 or later gets 1.
+			' Outside real mode, question 6 gets 0 and question 7 or later gets 1.
 			If Not (7 > Core.TestManager.Instance.CurrentTestContent.CurrentQuestion.Number) Then
 				WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(1)
 			Else
 				WordRegistry(Of Integer).DeveloperTools.SetValueToRegistry(0)
 			End If
 		End If
-		' Standard mode always writes the default category set.
-		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Standard) Then
+		' Real mode always writes the default category set.
+		If (Core.TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real) Then
 			WordRegistry(Of Dictionary(Of String, Object)).TableOfAuthoritiesCategories.SetValuesToRegistry(DefaultCategories)
 		Else
-			' Outside standard mode, question 11 gets DefaultCategories and question 12 or
+			' Outside real mode, question 11 gets DefaultCategories and question 12 or
 			' later gets Practice15Categories.
 			If Not (12 > Core.TestManager.Instance.CurrentTestContent.CurrentQuestion.Number) Then
 				WordRegistry(Of Dictionary(Of String, Object)).TableOfAuthoritiesCategories.SetValuesToRegistry(Practice15Categories)

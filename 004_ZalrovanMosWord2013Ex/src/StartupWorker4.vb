@@ -31,8 +31,8 @@ Public Class StartupWorker4
         _revisionsView = Me.RevisionsView
 
         'リビジョンマーク出現・サブドキュメント状態の設定(本処理の前提条件となる)
-        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.MaterialCreate Then
-            ' In material creation the settings are the same for every question: no markup,
+        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
+            ' In real mode the settings are the same for every question: no markup,
             ' Final view.
             Me.RevisionsMarkup = Word.WdRevisionsMarkup.wdRevisionsMarkupNone
             Me.RevisionsView = Word.WdRevisionsView.wdRevisionsViewFinal
@@ -60,7 +60,7 @@ Public Class StartupWorker4
         ' subdocument expansion set below stay as they are.
         Dim docView As Word.View = word15Mng.Application.ActiveWindow.View
 
-        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.MaterialCreate Then
+        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
             'コメントをON(手動操作禁止で設定必須)
             docView.ShowComments = True
         Else
@@ -76,7 +76,7 @@ Public Class StartupWorker4
         End If
         'アクティブドキュメント取得(サブドキュメントが存在するため別途取得が必要。)
         Dim doc As Word.Document = word15Mng.Application.ActiveDocument
-        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.MaterialCreate Then
+        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
             'サブドキュメントの展開をOFF(手動操作禁止で設定必須)
             doc.Subdocuments.Expanded = False
         Else

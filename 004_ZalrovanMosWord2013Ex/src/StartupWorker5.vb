@@ -33,8 +33,8 @@ Public Class StartupWorker5
         _revisionsView = Me.RevisionsView
 
         'リビジョンマーク出現・サブドキュメント状態の設定(本処理の前提条件となる)
-        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.MaterialCreate Then
-            ' In material creation every question gets no markup and Final view.
+        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
+            ' In real mode every question gets no markup and Final view.
             Me.RevisionsMarkup = Word.WdRevisionsMarkup.wdRevisionsMarkupNone
             Me.RevisionsView = Word.WdRevisionsView.wdRevisionsViewFinal
         Else
@@ -58,7 +58,7 @@ Public Class StartupWorker5
         Dim doc As Word.Document = word15Mng.Application.ActiveDocument
         ' Comment display is not touched here. RollbackStartup restores only the revision
         ' settings, so subdocument expansion stays as set.
-        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.MaterialCreate Then
+        If TestManager.Instance.CurrentTestContent.TestMode = TestMode.Real Then
             'サブドキュメントの展開をOFF(手動操作禁止で設定必須)
             doc.Subdocuments.Expanded = False
         Else
