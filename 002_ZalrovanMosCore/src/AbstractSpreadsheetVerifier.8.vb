@@ -7,7 +7,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
     Inherits AbstractVerifier
 
 #Region "OpenXML id の参照先を管理するためにSheet index の種類列挙"
-    Protected Enum SheetIndexType
+    Public Enum SheetIndexType
         OfficeDocument = 0
         Document = 1
     End Enum

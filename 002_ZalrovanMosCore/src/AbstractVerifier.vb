@@ -485,6 +485,58 @@ Public MustInherit Class AbstractVerifier
     End Function
 
     ''' <summary>
+    ''' OpenXmlの属性だけの要素（値の要素）の値をチェックします。属性は順序を問わず、テキストも比較します。
+    ''' </summary>
+    ''' <param name="arg0"></param>
+    ''' <param name="arg1"></param>
+    ''' <returns></returns>
+    Protected Function IsSameVal_OpenXmlLeafElement(Of T As OpenXmlElement)(ByVal arg0 As T, ByVal arg1 As T) As Boolean
+        If arg0 Is Nothing AndAlso arg1 Is Nothing Then
+            Return True
+        ElseIf arg0 Is Nothing OrElse arg1 Is Nothing Then
+            Return False
+        End If
+
+        Return Me.IsSameAttributes(arg0, arg1) AndAlso arg0.InnerText = arg1.InnerText
+    End Function
+
+    ''' <summary>
+    ''' OpenXmlの値の要素をチェックします。テキストが整数なら、arg1 ± permissibleRange の範囲を一致とします。
+    ''' </summary>
+    ''' <param name="arg0"></param>
+    ''' <param name="arg1"></param>
+    ''' <param name="permissibleRange">許容範囲</param>
+    ''' <returns></returns>
+    Protected Function IsSameVal_OpenXmlLeafElement(Of T As OpenXmlElement)(ByVal arg0 As T, ByVal arg1 As T, ByVal permissibleRange As UInt32) As Boolean
+        If arg0 Is Nothing AndAlso arg1 Is Nothing Then
+            Return True
+        ElseIf arg0 Is Nothing OrElse arg1 Is Nothing Then
+            Return False
+        End If
+
+        If Not Me.IsSameAttributes(arg0, arg1) Then
+            Return False
+        End If
+
+        ' Text that does not parse as an integer (e.g. an empty leaf) falls back to an exact match.
+        Dim arg0Long As Long
+        Dim arg1Long As Long
+        If Not Long.TryParse(arg0.InnerText, arg0Long) OrElse Not Long.TryParse(arg1.InnerText, arg1Long) Then
+            Return arg0.InnerText = arg1.InnerText
+        End If
+        Return System.Math.Abs(arg0Long - arg1Long) <= permissibleRange
+    End Function
+
+    ''' <summary>
+    ''' 2つの要素の属性が順序を問わず一致すればTrueを返します。
+    ''' </summary>
+    Private Function IsSameAttributes(ByVal arg0 As OpenXmlElement, ByVal arg1 As OpenXmlElement) As Boolean
+        Dim attributes0 = arg0.GetAttributes().Select(Function(a) a.NamespaceUri & ":" & a.LocalName & "=" & a.Value).OrderBy(Function(a) a, StringComparer.Ordinal)
+        Dim attributes1 = arg1.GetAttributes().Select(Function(a) a.NamespaceUri & ":" & a.LocalName & "=" & a.Value).OrderBy(Function(a) a, StringComparer.Ordinal)
+        Return attributes0.SequenceEqual(attributes1)
+    End Function
+
+    ''' <summary>
     ''' StringValue型の値をチェックします。
     ''' </summary>
     ''' <param name="arg0"></param>

@@ -21,15 +21,15 @@ Public Class Verifier1_03_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
         'D3のテキストが用意通りに入力されているか
-        If Not IsSameString(1, 3, "D", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not IsSameString(1, 3, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
         'E3のテキストが用意通りに入力されているか
-        If Not IsSameString(1, 3, "E", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not IsSameString(1, 3, "E", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
         'G3のテキストが用意通りに入力されているか
-        If Not IsSameString(1, 3, "G", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not IsSameString(1, 3, "G", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

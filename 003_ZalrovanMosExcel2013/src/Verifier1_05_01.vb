@@ -44,7 +44,7 @@ Public Class Verifier1_05_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
         'D3のテキストが用意通りにDから移動していないか
-        If Not IsSameString(1, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not IsSameString(1, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

@@ -137,7 +137,7 @@ Public Class Verifier1_09_01
         End If
 
         ' I4 must keep the standard style only in Simulation mode.
-        If Mode = TestMode.Simulation Then
+        If Mode = TestMode.Real Then
             If WorkDocument.IsStandardCellStyle(0, 4, "I") = False Then
                 Return False
             End If

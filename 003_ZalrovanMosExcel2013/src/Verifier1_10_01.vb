@@ -44,7 +44,7 @@ Public Class Verifier1_10_01
 
     Protected Overrides Function VerifyInnerMistake() As Boolean
         ' I18, just below the range, must hold the same text as the answer.
-        If Not IsSameString(SheetIndex, 18, "I", SheetIndexType.Normal) Then
+        If Not IsSameString(SheetIndex, 18, "I", SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

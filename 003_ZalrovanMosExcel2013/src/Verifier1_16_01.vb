@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
 Imports Zalrovan.Mos.Core
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 Imports DocumentFormat.OpenXml.Drawing
 Imports DocumentFormat.OpenXml.Drawing.Spreadsheet
 
@@ -46,13 +46,13 @@ Public Class Verifier1_16_01
         If arg0 Is Nothing OrElse arg1 Is Nothing Then
             Return False
         End If
-        Dim pic0 As Picture = arg0.Elements(Of Picture).FirstOrDefault()
-        Dim pic1 As Picture = arg1.Elements(Of Picture).FirstOrDefault()
+        Dim pic0 As Drawing.Spreadsheet.Picture = arg0.Elements(Of Drawing.Spreadsheet.Picture).FirstOrDefault()
+        Dim pic1 As Drawing.Spreadsheet.Picture = arg1.Elements(Of Drawing.Spreadsheet.Picture).FirstOrDefault()
         If pic0 Is Nothing OrElse pic1 Is Nothing Then
             Return False
         End If
-        Dim sp0 As ShapeProperties = pic0.Elements(Of ShapeProperties).FirstOrDefault()
-        Dim sp1 As ShapeProperties = pic1.Elements(Of ShapeProperties).FirstOrDefault()
+        Dim sp0 As Drawing.Spreadsheet.ShapeProperties = pic0.Elements(Of Drawing.Spreadsheet.ShapeProperties).FirstOrDefault()
+        Dim sp1 As Drawing.Spreadsheet.ShapeProperties = pic1.Elements(Of Drawing.Spreadsheet.ShapeProperties).FirstOrDefault()
         If sp0 Is Nothing OrElse sp1 Is Nothing Then
             Return False
         End If

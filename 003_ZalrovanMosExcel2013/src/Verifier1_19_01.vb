@@ -14,7 +14,7 @@ Public Class Verifier1_19_01
         Dim workSheetIndex As Integer = 1
         For row As Integer = 1 To 3
             For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("D")
-                If Not IsSameString(answerSheetIndex, workSheetIndex, row, column, SheetIndexType.Real) Then
+                If Not IsSameString(answerSheetIndex, workSheetIndex, row, column, SheetIndexType.OfficeDocument) Then
                     Return False
                 End If
             Next

@@ -1,5 +1,5 @@
 Imports Zalrovan.Mos.Core
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 
 Public Class Verifier1_20_01
     Inherits AbstractSpreadsheetVerifier

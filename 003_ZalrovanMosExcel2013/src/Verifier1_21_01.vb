@@ -1,4 +1,4 @@
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 Imports Zalrovan.Mos.Core
 
 Public Class Verifier1_21_01

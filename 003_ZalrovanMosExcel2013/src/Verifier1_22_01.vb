@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml.Spreadsheet
 Imports Zalrovan.Mos.Core
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 
 Public Class Verifier1_22_01
     Inherits AbstractSpreadsheetVerifier

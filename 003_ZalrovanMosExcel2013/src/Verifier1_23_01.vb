@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
 Imports Zalrovan.Mos.Core
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 
 Public Class Verifier1_23_01
     Inherits AbstractSpreadsheetVerifier
@@ -37,7 +37,7 @@ Public Class Verifier1_23_01
         workColumnWidth = workCol.Width
         ' Rounds away from zero: 12.49 becomes 12, and 11.5 and 12.4 both become 12, while
         ' 12.5 becomes 13.
-        workColumnWidth = Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
+        workColumnWidth = System.Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
 
         ' Mistake check: passes only when column B does not round to 12. For example, a width
         ' of 12.6 rounds to 13 and passes.
@@ -54,7 +54,7 @@ Public Class Verifier1_23_01
 
         Dim workColumnWidth As Double
         workColumnWidth = workCol.Width
-        workColumnWidth = Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
+        workColumnWidth = System.Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
 
         ' Real check: passes for any width of column A from 11.5 up to, but not including,
         ' 12.5.
@@ -79,8 +79,8 @@ Public Class Verifier1_23_01
         Dim workColumnWidth As Double : workColumnWidth = workCol.Width
         Dim answerColumnWidth As Double : answerColumnWidth = answerCol.Width
 
-        workColumnWidth = Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
-        answerColumnWidth = Math.Round(answerColumnWidth, 0, MidpointRounding.AwayFromZero)
+        workColumnWidth = System.Math.Round(workColumnWidth, 0, MidpointRounding.AwayFromZero)
+        answerColumnWidth = System.Math.Round(answerColumnWidth, 0, MidpointRounding.AwayFromZero)
 
         Return (workColumnWidth = answerColumnWidth)
     End Function

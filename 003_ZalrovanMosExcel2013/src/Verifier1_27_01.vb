@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
 Imports Zalrovan.Mos.Core
-Imports Jp.Co.Daltetec.OpenXmlLibrary.Excel
+Imports Jp.Co.Sbs.OpenXmlLibrary.Excel
 Imports DocumentFormat.OpenXml.Spreadsheet
 
 Public Class Verifier1_27_01

@@ -86,13 +86,13 @@ Public Class Verifier1_30_01
             End If
 
             ' A reference without an extension list is skipped even when its formula matches.
-            If workStringReference.ExtensionList Is Nothing Then
+            If workStringReference.StrRefExtensionList Is Nothing Then
                 Continue For
             End If
 
             ' InnerText keeps only text content, so element names and attributes inside the
             ' extensions are ignored and only their text must match.
-            If Not workStringReference.ExtensionList.InnerText.Equals(answerStringReference.ExtensionList.InnerText) Then
+            If Not workStringReference.StrRefExtensionList.InnerText.Equals(answerStringReference.StrRefExtensionList.InnerText) Then
                 Continue For
             End If
 

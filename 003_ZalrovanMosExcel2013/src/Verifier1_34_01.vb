@@ -70,12 +70,12 @@ Public Class Verifier1_34_01
         '        ===================================================
         ' ミス：「型」と「幅」がコピーされている.
         '        ===================================================
-        If Not IsSameString(1, 3, "F", SheetIndexType.Work) Then
+        If Not IsSameString(1, 3, "F", SheetIndexType.OfficeDocument) Then
 
             Return False
         End If
 
-        If Not IsSameString(1, 3, "E", SheetIndexType.Work) Then
+        If Not IsSameString(1, 3, "E", SheetIndexType.OfficeDocument) Then
 
             Return False
         End If

@@ -19,7 +19,7 @@ Public Class Verifier2_03_01
         '        ==================================
         ' 正解：編集すべきセルに文字列がある.
         '        ==================================
-        If Not IsSameString(0, 28, "C", 33, "I", SheetIndexType.Answer) Then
+        If Not IsSameString(0, 28, "C", 33, "I", SheetIndexType.Document) Then
 
             ' Only this one IsSameString check against the Answer side decides the result.
             Return False
@@ -40,7 +40,7 @@ Public Class Verifier2_03_01
         '        ==================================
         ' 正解：立替金の文字列があればよしとする.
         '        ==================================
-        If (IsSameString(0, 27, "D", 30, "G", SheetIndexType.Answer) OrElse IsSameString(0, 29, "D", 32, "G", 0, 27, "D", SheetIndexType.Answer)) Then
+        If (IsSameString(0, 27, "D", 30, "G", SheetIndexType.Document) OrElse IsSameString(0, 29, "D", 32, "G", 0, 27, "D", SheetIndexType.Document)) Then
 
             ' Real mode accepts either of two IsSameString checks against the Answer side. The
             ' second one takes extra position arguments.

@@ -18,7 +18,7 @@ Public Class Verifier2_06_01
         Dim worksheetIndex2 As Integer = AnswerDocument.GetSheetIndex("売上集計")
         ' Compares A1:D6 as one block. The real-exam variant checks only A1:A3 and D1:D6, so
         ' columns B and C are not graded there.
-        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "A", 6, "D", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "A", 6, "D", SheetIndexType.Document) = False Then Return False
 
         Return True
     End Function
@@ -32,8 +32,8 @@ Public Class Verifier2_06_01
         Dim worksheetIndex1 As Integer = WorkDocument.GetSheetIndex("売上集計")
         Dim worksheetIndex2 As Integer = AnswerDocument.GetSheetIndex("売上集計")
         ' Only columns A and D are compared. B and C may differ from the answer.
-        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "A", 3, "A", SheetIndexType.First) = False Then Return False
-        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "D", 6, "D", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "A", 3, "A", SheetIndexType.Document) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 1, "D", 6, "D", SheetIndexType.Document) = False Then Return False
         Return True
     End Function
 End Class

@@ -9,7 +9,7 @@ Public Class Verifier2_07_01
         Dim worksheetIndex2 As Integer = AnswerDocument.GetSheetIndex("売上記録")
         ' Only cell S4 is graded. The work and answer sheets are each looked up by name in their
         ' own workbook.
-        If IsSameString(worksheetIndex1, worksheetIndex2, 4, "S", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 4, "S", SheetIndexType.Document) = False Then Return False
 
         Return True
     End Function

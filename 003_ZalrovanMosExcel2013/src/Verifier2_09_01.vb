@@ -14,16 +14,16 @@ Public Class Verifier2_09_01
         Dim worksheetIndex2 As Integer = AnswerDocument.GetSheetIndex(TargetSheetName)
 
         ' Is same values on A3:J4?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "A", 4, "J", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "A", 4, "J", SheetIndexType.Document) = False Then Return False
 
         ' Is same value on C80?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "C", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "C", SheetIndexType.Document) = False Then Return False
 
         ' Is same value on G80?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "G", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "G", SheetIndexType.Document) = False Then Return False
 
         ' Is same value on H80?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "H", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 80, "H", SheetIndexType.Document) = False Then Return False
 
         Return True
     End Function
@@ -36,13 +36,13 @@ Public Class Verifier2_09_01
         Dim worksheetIndex2 As Integer = AnswerDocument.GetSheetIndex(TargetSheetName)
 
         ' Is same values on A3:B4?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "A", 4, "B", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "A", 4, "B", SheetIndexType.Document) = False Then Return False
 
         ' Is same values on D3:G4?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "D", 4, "G", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "D", 4, "G", SheetIndexType.Document) = False Then Return False
 
         ' Is same values on I3:J4?
-        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "I", 4, "J", SheetIndexType.First) = False Then Return False
+        If IsSameString(worksheetIndex1, worksheetIndex2, 3, "I", 4, "J", SheetIndexType.Document) = False Then Return False
 
         Return True
     End Function

@@ -18,7 +18,7 @@ Public Class Verifier2_10_01
         ' B2:I4 is 8 columns by 3 rows, 24 cells. The first mismatch fails.
         For colNo As Integer = fromColNo To toColNo
             For rowNo As Integer = 2 To 4
-                If IsSameString(worksheetIndex1, worksheetIndex2, rowNo, colNo, SheetIndexType.First) = False Then Return False
+                If IsSameString(worksheetIndex1, worksheetIndex2, rowNo, colNo, SheetIndexType.Document) = False Then Return False
             Next
         Next
 
@@ -34,7 +34,7 @@ Public Class Verifier2_10_01
         For colNo As Integer = fromColNo To toColNo
             ' The real exam covers rows 2 to 3 only, 16 cells.
             For rowNo As Integer = 2 To 3
-                If IsSameString(worksheetIndex1, worksheetIndex2, rowNo, colNo, SheetIndexType.First) = False Then Return False
+                If IsSameString(worksheetIndex1, worksheetIndex2, rowNo, colNo, SheetIndexType.Document) = False Then Return False
             Next
         Next
 

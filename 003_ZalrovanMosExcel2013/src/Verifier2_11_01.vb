@@ -19,7 +19,7 @@ Public Class Verifier2_11_01
         ' Check for each row values.
         For rowNo As Integer = 4 To 60
             ' Rows 4 to 60 are graded. The real exam stops at row 57 and does not check row 61.
-            If IsSameFormulaA1(worksheetIndex, rowNo, colNo, Nothing, SheetIndexType.First) = False Then Return False
+            If IsSameFormulaA1(worksheetIndex, rowNo, colNo, Nothing, SheetIndexType.Document) = False Then Return False
         Next
 
         Return True
@@ -32,7 +32,7 @@ Public Class Verifier2_11_01
         Dim colNo As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(TargetColumnLetter)
         ' Rows 4 to 57 only. Row 61 is not checked in the real exam.
         For rowNo As Integer = 4 To 57
-            If IsSameFormulaA1(worksheetIndex, rowNo, colNo, Nothing, SheetIndexType.First) = False Then Return False
+            If IsSameFormulaA1(worksheetIndex, rowNo, colNo, Nothing, SheetIndexType.Document) = False Then Return False
         Next
 
         Return True

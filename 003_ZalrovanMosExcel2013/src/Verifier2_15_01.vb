@@ -11,7 +11,7 @@ Public Class Verifier2_15_01
         Dim worksheetIndex1 As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
         ' Compares A4:A57 one cell at a time. This overload takes only the work sheet index.
         For rowNum As Integer = 4 To 57
-            If IsSameString(worksheetIndex1, rowNum, "A", SheetIndexType.First) = False Then Return False
+            If IsSameString(worksheetIndex1, rowNum, "A", SheetIndexType.Document) = False Then Return False
         Next
 
         Return True

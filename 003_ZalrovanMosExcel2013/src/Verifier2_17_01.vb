@@ -15,10 +15,10 @@ Public Class Verifier2_17_01
         Dim worksheetIndex1 As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
         ' Is same view layout values?
-        If IsSameSheetViewValues(worksheetIndex1, SheetIndexType.First) = False Then Return False
+        If IsSameSheetViewValues(worksheetIndex1, SheetIndexType.Document) = False Then Return False
 
         ' Is same PageMargins values?
-        If IsSamePageMargins(worksheetIndex1, SheetIndexType.First) = False Then Return False
+        If IsSamePageMargins(worksheetIndex1, SheetIndexType.Document) = False Then Return False
 
         ' Column breaks was removed?
         If WorkDocument.GetColumnBreaks(worksheetIndex1) IsNot Nothing Then Return False
@@ -56,7 +56,7 @@ Public Class Verifier2_17_01
         Dim worksheetIndex1 As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
         ' Is same PageMargins values?
-        If IsSamePageMargins(worksheetIndex1, SheetIndexType.First) = False Then Return False
+        If IsSamePageMargins(worksheetIndex1, SheetIndexType.Document) = False Then Return False
 
         ' Is set valid scale?
         Dim worksheetPageSetup1 As PageSetup = Me.WorkDocument.GetPageSetup(worksheetIndex1)

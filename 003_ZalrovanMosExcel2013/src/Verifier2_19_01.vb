@@ -19,8 +19,8 @@ Public Class Verifier2_19_01
         Dim toColNum As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("J")
         For colNum As Integer = fromColNum To toColNum
             ' Is same values?
-            If IsSameString(worksheetIndex1, 8, colNum, SheetIndexType.First) = False Then Return False
-            If IsSameString(worksheetIndex1, 62, colNum, SheetIndexType.First) = False Then Return False
+            If IsSameString(worksheetIndex1, 8, colNum, SheetIndexType.Document) = False Then Return False
+            If IsSameString(worksheetIndex1, 62, colNum, SheetIndexType.Document) = False Then Return False
             ' Each width may differ from the answer by up to 0.25.
             If IsSameColumnWidth(worksheetIndex1, worksheetIndex2, colNum, 0.25) = False Then Return False
         Next
@@ -37,7 +37,7 @@ Public Class Verifier2_19_01
         ' The real exam checks only row 8. Row 62 is not graded.
         For colNum As Integer = fromColNum To toColNum
             ' Is same values?
-            If IsSameString(worksheetIndex1, 8, colNum, SheetIndexType.First) = False Then Return False
+            If IsSameString(worksheetIndex1, 8, colNum, SheetIndexType.Document) = False Then Return False
         Next
 
         If Me.IsSameColumnWidth(worksheetIndex1, worksheetIndex2, SpreadsheetDocument.GetColumnNumberFromLetter("A"), 0.25) = False Then Return False

@@ -21,15 +21,15 @@ Public Class Verifier2_23_01
         Dim work_sheet_index As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
         ' "作業:"から名前をとるため、作業に対してセルの文字列をつかむ
-        If Not IsSameString(work_sheet_index, 8, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "H", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(work_sheet_index, 8, "I", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "I", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(work_sheet_index, 8, "J", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "J", SheetIndexType.Document) Then
             Return False
         End If
 
@@ -100,15 +100,15 @@ Public Class Verifier2_23_01
         ' This matches VerifyInner except that the range checks below allow a second end row.
         Dim work_sheet_index As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
-        If Not IsSameString(work_sheet_index, 8, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "H", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(work_sheet_index, 8, "I", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "I", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(work_sheet_index, 8, "J", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 8, "J", SheetIndexType.Document) Then
             Return False
         End If
 

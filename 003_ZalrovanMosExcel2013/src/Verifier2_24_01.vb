@@ -22,13 +22,13 @@ Public Class Verifier2_24_01
             ' The criterion is the text in column A of the model answer on the same row, so B2
             ' expects COUNTIF(性別,"<A2 text>").
             Dim sex As String = AnswerDocument.GetCellValue(work_sheet_index, row, column - 1)
-            If Not IsSameFormulaA1(work_sheet_index, row, column, New List(Of String) From {String.Format(ExpectedFormulaFormat, sex)}, SheetIndexType.Work) Then
+            If Not IsSameFormulaA1(work_sheet_index, row, column, New List(Of String) From {String.Format(ExpectedFormulaFormat, sex)}, SheetIndexType.Document) Then
                 Return False
             End If
         Next
 
         ' B4セルの値
-        If Not IsSameString(work_sheet_index, 4, column, SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 4, column, SheetIndexType.Document) Then
             ' B4 is compared as a string, not as a formula.
             Return False
         End If

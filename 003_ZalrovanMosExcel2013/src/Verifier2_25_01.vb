@@ -26,12 +26,12 @@ Public Class Verifier2_25_01
         End If
 
         ' E6セルの値
-        If Not IsSameString(work_sheet_index, 6, column, SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 6, column, SheetIndexType.Document) Then
             Return False
         End If
 
         ' E1セルの値
-        If Not IsSameString(work_sheet_index, 1, column, SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 1, column, SheetIndexType.Document) Then
             Return False
         End If
 
@@ -60,7 +60,7 @@ Public Class Verifier2_25_01
         End If
 
         ' E1セルの値
-        If Not IsSameString(work_sheet_index, 1, column, SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 1, column, SheetIndexType.Document) Then
             Return False
         End If
 
@@ -81,7 +81,7 @@ Public Class Verifier2_25_01
         ' Only rows 2 to 5 are checked as formulas. E6 is checked as a string by VerifyInner.
         For row As Integer = 2 To 5
             Dim era As String = AnswerDocument.GetCellValue(work_sheet_index, row, column - 1)
-            If Not IsSameFormulaA1(work_sheet_index, row, column, New List(Of String) From {String.Format(ExpectedFormulaFormat, era)}, SheetIndexType.Work) Then
+            If Not IsSameFormulaA1(work_sheet_index, row, column, New List(Of String) From {String.Format(ExpectedFormulaFormat, era)}, SheetIndexType.Document) Then
                 Return False
             End If
         Next

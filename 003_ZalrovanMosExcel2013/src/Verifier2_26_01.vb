@@ -19,7 +19,7 @@ Public Class Verifier2_26_01
 
 
         ' 数式コピーの検証
-        If Not IsSameFormulaA1(work_sheet_index, 6, column, Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 6, column, Nothing, SheetIndexType.Document) Then
             Return False
         End If
 

@@ -20,7 +20,7 @@ Public Class Verifier2_28_01
         Dim column As Integer = Core.SpreadsheetDocument.GetColumnNumberFromLetter("E")
 
         ' E2:E5の条件付き書式
-        If Not IsSameConditionalFormatting(work_sheet_index, TargetAddress, Nothing) Then
+        If Not IsSameConditionalFormatting(work_sheet_index, TargetAddress) Then
             Return False
         End If
 

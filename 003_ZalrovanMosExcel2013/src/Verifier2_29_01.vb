@@ -21,7 +21,7 @@ Public Class Verifier2_29_01
         For row As Integer = 9 To 67
             ' Row 67 is 62 plus the five result rows listed below. False is passed here, while
             ' 2.30.1 passes True for the same rows.
-            If Not IsSameOutlineLevel(work_sheet_index, row, False, SheetIndexType.Work) Then
+            If Not IsSameOutlineLevel(work_sheet_index, row, False, SheetIndexType.Document) Then
                 Return False
             End If
         Next
@@ -36,11 +36,11 @@ Public Class Verifier2_29_01
                 ' Column H of each result row is compared as a formula, and every other column
                 ' from A to J is compared as a string.
                 If col = h_col Then
-                    If Not IsSameFormulaA1(work_sheet_index, row, h_col, Nothing, SheetIndexType.Work) Then
+                    If Not IsSameFormulaA1(work_sheet_index, row, h_col, Nothing, SheetIndexType.Document) Then
                         Return False
                     End If
                 Else
-                    If Not IsSameString(work_sheet_index, row, col, SheetIndexType.Work) Then
+                    If Not IsSameString(work_sheet_index, row, col, SheetIndexType.Document) Then
                         Return False
                     End If
                 End If
@@ -49,34 +49,34 @@ Public Class Verifier2_29_01
 
 
         ' 件数部分の検証、数式のコピーの結果残っているか
-        If Not IsSameString(work_sheet_index, 23, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 23, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameFormulaA1(work_sheet_index, 23, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 23, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 48, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 48, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameFormulaA1(work_sheet_index, 48, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 48, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 51, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 51, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameFormulaA1(work_sheet_index, 51, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 51, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 66, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 66, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameFormulaA1(work_sheet_index, 66, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 66, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 67, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 67, Core.SpreadsheetDocument.GetColumnNumberFromLetter("E"), SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameFormulaA1(work_sheet_index, 67, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Work) Then
+        If Not IsSameFormulaA1(work_sheet_index, 67, Core.SpreadsheetDocument.GetColumnNumberFromLetter("H"), Nothing, SheetIndexType.Document) Then
             Return False
         End If
 
@@ -124,34 +124,34 @@ Public Class Verifier2_29_01
         Dim work_sheet_index As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
         ' 件数部分の検証、数式のコピーの結果残っているか
-        If Not IsSameString(work_sheet_index, 23, "E", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 23, "E", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 23, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 23, "H", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 48, "E", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 48, "E", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 48, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 48, "H", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 51, "E", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 51, "E", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 51, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 51, "H", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 66, "E", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 66, "E", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 66, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 66, "H", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 67, "E", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 67, "E", SheetIndexType.Document) Then
             Return False
         End If
-        If Not IsSameString(work_sheet_index, 67, "H", SheetIndexType.Work) Then
+        If Not IsSameString(work_sheet_index, 67, "H", SheetIndexType.Document) Then
             Return False
         End If
 

@@ -15,7 +15,7 @@ Public Class Verifier2_30_01
 
         For row As Integer = 9 To 67
             ' True is passed here for rows 9 to 67, while 2.29.1 passes False for the same rows.
-            If Not IsSameOutlineLevel(work_sheet_index, row, True, SheetIndexType.Work) Then
+            If Not IsSameOutlineLevel(work_sheet_index, row, True, SheetIndexType.Document) Then
                 Return False
             End If
         Next

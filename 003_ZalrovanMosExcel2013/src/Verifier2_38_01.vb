@@ -8,12 +8,12 @@ Public Class Verifier2_38_01
         Dim work_sheet_id As Integer = WorkDocument.GetSheetIndex(TargetSheetName)
 
         'セルA1が解答データの値と一致するかをチェックする
-        If Not IsSameString(work_sheet_id, 1, "A", SheetIndexType.Row) Then
+        If Not IsSameString(work_sheet_id, 1, "A", SheetIndexType.Document) Then
             Return False
         End If
 
         'セルJ55が解答データの値と一致するかをチェックする
-        If Not IsSameString(work_sheet_id, 55, "J", SheetIndexType.Row) Then
+        If Not IsSameString(work_sheet_id, 55, "J", SheetIndexType.Document) Then
             Return False
         End If
         Return True
@@ -27,12 +27,12 @@ Public Class Verifier2_38_01
         Dim real_sheet_index As Integer = 2
 
         'セルA1が解答データの値と一致するかをチェックする
-        If Not IsSameString(real_sheet_index, 1, "A", SheetIndexType.Row) Then
+        If Not IsSameString(real_sheet_index, 1, "A", SheetIndexType.Document) Then
             Return False
         End If
 
         'セルJ55が解答データの値と一致するかをチェックする
-        If Not IsSameString(real_sheet_index, 55, "J", SheetIndexType.Row) Then
+        If Not IsSameString(real_sheet_index, 55, "J", SheetIndexType.Document) Then
             Return False
         End If
 

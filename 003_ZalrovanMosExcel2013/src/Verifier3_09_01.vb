@@ -20,7 +20,7 @@ Public Class Verifier3_09_01
         For columnNumber As Integer = columnNumberA To columnNumberI
             ' Row 45, columns A to I, must hold the same text in the work file as in the
             ' answer.
-            If Not Me.IsSameString(workSheetIndex, ansSheetIndex, 45, columnNumber, SheetIndexType.WorkAndAnswer) Then Return False
+            If Not Me.IsSameString(workSheetIndex, ansSheetIndex, 45, columnNumber, SheetIndexType.Document) Then Return False
         Next
 
         Return True

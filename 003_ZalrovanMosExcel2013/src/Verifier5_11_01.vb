@@ -20,31 +20,31 @@ Public Class Verifier5_11_01
         Dim answerSheetIndex As Integer = AnswerDocument.GetSheetIndex(TargetSheetName)
 
         '* セル「A1」の文字列があっていること
-        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 1, "A", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 1, "A", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
             ' The first mismatch ends the check, and later cells are never compared.
             Return False
         End If
 
         '* セル「D3」〜「G3」の文字列があっていること
         For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("D") To SpreadsheetDocument.GetColumnNumberFromLetter("G")
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 3, column, AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 3, column, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next
 
         '* セル「A24」の文字列があっていること
-        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 24, "A", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 24, "A", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
             Return False
         End If
 
         '* セル「A25」の文字列があっていること
-        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 25, "A", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+        If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 25, "A", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
             Return False
         End If
 
         '* セル範囲「A27」〜「C27」の文字列があっていること
         For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("C")
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 27, column, AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 27, column, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next
@@ -64,7 +64,7 @@ Public Class Verifier5_11_01
 
         '* セル範囲「A2」〜「G2」の文字列があっていること
         For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("G")
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 2, column, AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 2, column, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next
@@ -74,10 +74,10 @@ Public Class Verifier5_11_01
         For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("C")
             ' Rows 26 and 28 are compared column by column in one loop, so it fails at the first
             ' differing cell in either row.
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 26, column, AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 26, column, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 28, column, AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, 28, column, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next

@@ -41,7 +41,7 @@ Public Class Verifier5_13_01
 
         ' The looser pass compares the strings in E3:E24, one row further than the formula check.
         For row As Integer = 3 To 24
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "E", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "E", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next

@@ -42,7 +42,7 @@ Public Class Verifier5_14_01
 
         ' The looser pass spans F3:F24, one row beyond the formula range at each end.
         For row As Integer = 3 To 24
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "F", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "F", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next

@@ -33,7 +33,7 @@ Public Class Verifier5_15_01
         ' The looser pass compares the strings in G3:G24, one row beyond the formula range 4 to 23
         ' at each end.
         For row As Integer = 3 To 24
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "G", AbstractSpreadsheetVerifier.SheetIndexType.Index) Then
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, row, "G", AbstractSpreadsheetVerifier.SheetIndexType.Document) Then
                 Return False
             End If
         Next

@@ -37,11 +37,11 @@ Public Class Verifier5_18_01
 
         ' Rows 3 and 24 sit just outside D4:D23. Their text and sparkline state must still equal
         ' the model, so sparklines placed one row too far fail.
-        If Not IsSameString(sheetIndex, answerSheetIndex, 3, "D", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 3, "D", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(sheetIndex, answerSheetIndex, 24, "D", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 24, "D", SheetIndexType.Document) Then
             Return False
         End If
 

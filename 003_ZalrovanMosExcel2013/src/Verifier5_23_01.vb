@@ -22,7 +22,7 @@ Public Class Verifier5_23_01
             Return False
         End If
 
-        If Not IsSameString(sheetIndex, answerSheetIndex, 27, "E", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 27, "E", SheetIndexType.Document) Then
             Return False
         End If
 

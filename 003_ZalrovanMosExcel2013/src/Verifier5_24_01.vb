@@ -22,7 +22,7 @@ Public Class Verifier5_24_01
         End If
 
         ' Text, wrap and alignment are all read from E28, the top-left cell of the merge.
-        If Not IsSameString(sheetIndex, answerSheetIndex, 28, "E", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 28, "E", SheetIndexType.Document) Then
             Return False
         End If
 

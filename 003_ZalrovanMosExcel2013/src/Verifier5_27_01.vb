@@ -20,18 +20,18 @@ Public Class Verifier5_27_01
         ' number, and IsSameString takes the row first.
         For i = SpreadsheetDocument.GetColumnNumberFromLetter("H") To SpreadsheetDocument.GetColumnNumberFromLetter("I")
             For j As Integer = 3 To 23
-                If Not IsSameString(sheetIndex, answerSheetIndex, j, i, SheetIndexType.WorkBook) Then
+                If Not IsSameString(sheetIndex, answerSheetIndex, j, i, SheetIndexType.Document) Then
                     Return False
                 End If
             Next
         Next
 
         ' E27 and E28 must also equal the model.
-        If Not IsSameString(sheetIndex, answerSheetIndex, 27, "E", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 27, "E", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(sheetIndex, answerSheetIndex, 28, "E", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 28, "E", SheetIndexType.Document) Then
             Return False
         End If
 

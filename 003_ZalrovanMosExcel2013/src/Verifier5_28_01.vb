@@ -18,7 +18,7 @@ Public Class Verifier5_28_01
 
         ' G4:G23 is compared as text with the model.
         For i As Integer = 4 To 23
-            If Not IsSameString(sheetIndex, answerSheetIndex, i, "G", SheetIndexType.WorkBook) Then
+            If Not IsSameString(sheetIndex, answerSheetIndex, i, "G", SheetIndexType.Document) Then
                 Return False
             End If
         Next
@@ -36,11 +36,11 @@ Public Class Verifier5_28_01
 
         ' Rows 3 and 24 bound the range. They must equal the model, so a replacement that reached
         ' past G4:G23 fails.
-        If Not IsSameString(sheetIndex, answerSheetIndex, 3, "G", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 3, "G", SheetIndexType.Document) Then
             Return False
         End If
 
-        If Not IsSameString(sheetIndex, answerSheetIndex, 24, "G", SheetIndexType.WorkBook) Then
+        If Not IsSameString(sheetIndex, answerSheetIndex, 24, "G", SheetIndexType.Document) Then
             Return False
         End If
 

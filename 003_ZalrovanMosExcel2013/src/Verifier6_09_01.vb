@@ -24,8 +24,8 @@ Public Class Verifier6_09_01
         Dim sheetIndex As Integer = Me.WorkDocument.GetSheetIndex(WorkSheetName)
         Dim answerSheetIndex As Integer = Me.AnswerDocument.GetSheetIndex(WorkSheetName)
 
-        Dim workPics As List(Of Picture) = Me.WorkDocument.GetPictures(sheetIndex)
-        Dim answerPics As List(Of Picture) = Me.AnswerDocument.GetPictures(answerSheetIndex)
+        Dim workPics As List(Of Spreadsheet.Picture) = Me.WorkDocument.GetPictures(sheetIndex)
+        Dim answerPics As List(Of Spreadsheet.Picture) = Me.AnswerDocument.GetPictures(answerSheetIndex)
 
         ' 「優勝集計」シートに画像が1点貼り付けられていること
         If workPics.Count <> 1 Then
@@ -57,8 +57,8 @@ Public Class Verifier6_09_01
             Return False
         End If
 
-        Dim wPic As Picture = workPics.FirstOrDefault()
-        Dim aPic As Picture = answerPics.FirstOrDefault()
+        Dim wPic As Spreadsheet.Picture = workPics.FirstOrDefault()
+        Dim aPic As Spreadsheet.Picture = answerPics.FirstOrDefault()
 
         ' 大きさの検証
         Dim wxfr As Transform2D = wPic.ShapeProperties.Transform2D
@@ -104,7 +104,7 @@ Public Class Verifier6_09_01
     ''' <summary>
     ''' 画像が格納されているStreamを返す
     ''' </summary>
-    Private Function GetImageStream(ByVal wsPart As WorksheetPart, ByVal pic As Picture) As Stream
+    Private Function GetImageStream(ByVal wsPart As WorksheetPart, ByVal pic As Spreadsheet.Picture) As Stream
         ' drawingポインタ
         Dim relationId As String = pic.BlipFill.Blip.Embed.Value
 

@@ -23,8 +23,8 @@ Public Class Verifier6_10_01
         Dim sheetIndex As Integer = Me.WorkDocument.GetSheetIndex(WorkSheetName)
         Dim answerSheetIndex As Integer = Me.AnswerDocument.GetSheetIndex(WorkSheetName)
 
-        Dim workPics As List(Of Picture) = Me.WorkDocument.GetPictures(sheetIndex)
-        Dim answerPics As List(Of Picture) = Me.AnswerDocument.GetPictures(answerSheetIndex)
+        Dim workPics As List(Of Spreadsheet.Picture) = Me.WorkDocument.GetPictures(sheetIndex)
+        Dim answerPics As List(Of Spreadsheet.Picture) = Me.AnswerDocument.GetPictures(answerSheetIndex)
 
         ' 「優勝集計」シートに画像が1点貼り付けられていること
         If workPics.Count <> 1 Then
@@ -37,8 +37,8 @@ Public Class Verifier6_10_01
         End If
 
         ' Both lists hold exactly one picture here, so FirstOrDefault returns that picture.
-        Dim wPic As Picture = workPics.FirstOrDefault()
-        Dim aPic As Picture = answerPics.FirstOrDefault()
+        Dim wPic As Spreadsheet.Picture = workPics.FirstOrDefault()
+        Dim aPic As Spreadsheet.Picture = answerPics.FirstOrDefault()
 
         '   図形のスタイル: 解答ファイルと同じ図形のスタイルが設定されている
         Dim wPreset As PresetGeometry = wPic.ShapeProperties.GetFirstChild(Of PresetGeometry)()

@@ -19,7 +19,7 @@ Public Class Verifier6_21_01
         For targetRowNumber As Integer = 15 To 16
 
             ' ・セル値
-            If IsSameFormulaA1(WorkSheetIndex, targetRowNumber, targetColumnNumber, Nothing, SheetIndexType.Same) = False Then
+            If IsSameFormulaA1(WorkSheetIndex, targetRowNumber, targetColumnNumber, Nothing, SheetIndexType.Document) = False Then
                 Return False
             End If
 

@@ -140,8 +140,8 @@ Public Class Verifier6_26_01
     End Function
 
     Private Function IsSameValues(work As PieChartSeries, answer As PieChartSeries) As Boolean
-        Dim values As Values = work.Elements(Of Values)().FirstOrDefault
-        Dim valuesAnswer As Values = answer.Elements(Of Values)().FirstOrDefault
+        Dim values As DocumentFormat.OpenXml.Drawing.Charts.Values = work.Elements(Of DocumentFormat.OpenXml.Drawing.Charts.Values)().FirstOrDefault
+        Dim valuesAnswer As DocumentFormat.OpenXml.Drawing.Charts.Values = answer.Elements(Of DocumentFormat.OpenXml.Drawing.Charts.Values)().FirstOrDefault
         Dim value As String = values.NumberReference.Formula.InnerText
         Dim valueAnswer As String = valuesAnswer.NumberReference.Formula.InnerText
         ' Formulas are compared as exact text. For example, $B$2:$B$9 does not match

@@ -44,7 +44,7 @@ Public Class Verifier6_30_01
         Dim _2014年秋大会エントリーAnswerSheetIndex As Integer = AnswerDocument.GetSheetIndex(_2014年秋大会エントリーSheetName)
 
         '項目名　"開催日"
-        If Not IsSameString(_2014年秋大会エントリーSheetIndex, _2014年秋大会エントリーAnswerSheetIndex, 1, "B", SheetIndexType.Index) Then
+        If Not IsSameString(_2014年秋大会エントリーSheetIndex, _2014年秋大会エントリーAnswerSheetIndex, 1, "B", SheetIndexType.Document) Then
             Return False
         End If
 

@@ -25,7 +25,7 @@ Public Class Verifier6_31_01
             For columnNumber As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To _
                                                 SpreadsheetDocument.GetColumnNumberFromLetter("G")
                 '行 1 ～ 16、列 A ～ G の開催一覧のセル範囲
-                If Not IsSameString(targetSheetIndex, answerTargetSheetIndex, rowIndex, columnNumber, SheetIndexType.Index) Then
+                If Not IsSameString(targetSheetIndex, answerTargetSheetIndex, rowIndex, columnNumber, SheetIndexType.Document) Then
                     Return False
                 End If
             Next

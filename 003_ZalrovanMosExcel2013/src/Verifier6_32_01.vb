@@ -20,7 +20,7 @@ Public Class Verifier6_32_01
         End If
 
         '開催日　マニラ (フィリピン)
-        If Not IsSameString(ワーク表SheetIndex, 答案表SheetIndex, 6, "B", SheetIndexType.Index) Then
+        If Not IsSameString(ワーク表SheetIndex, 答案表SheetIndex, 6, "B", SheetIndexType.Document) Then
             Return False
         End If
 

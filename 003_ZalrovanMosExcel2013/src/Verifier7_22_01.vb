@@ -37,7 +37,7 @@ Public Class Verifier7_22_01
         ' Column A is compared cell by cell for row indexes 8 through 18 inclusive, eleven rows;
         ' the first mismatch fails.
         For rowIndex As Integer = StartRow To EndRow
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, rowIndex, ColumnName, AbstractSpreadsheetVerifier.SheetIndexType.FirstSheet) Then Return False
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, rowIndex, ColumnName, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then Return False
         Next
 
         Return True

@@ -81,7 +81,7 @@ Public Class Verifier7_23_01
         If workSheetIndex < 0 Then Return False
 
         For rowIndex As Integer = StartRow To EndRow
-            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, rowIndex, ColumnName, AbstractSpreadsheetVerifier.SheetIndexType.FirstSheet) Then Return False
+            If Not Me.IsSameString(workSheetIndex, answerSheetIndex, rowIndex, ColumnName, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then Return False
         Next
 
         Return True

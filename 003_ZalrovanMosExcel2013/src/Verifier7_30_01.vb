@@ -54,7 +54,7 @@ Public Class Verifier7_30_01
 
 
         ' Cell B1 (row 1, column "B") of the source sheet must still match the answer's.
-        If MyBase.IsSameString(中央町注文数WorkIndex, 中央町注文数AnswerIndex, 1, "B", SheetIndexType.Work) = False Then
+        If MyBase.IsSameString(中央町注文数WorkIndex, 中央町注文数AnswerIndex, 1, "B", SheetIndexType.Document) = False Then
             Return False
         End If
 

@@ -47,7 +47,7 @@ Public Class Verifier7_31_01
             For nR As Integer = 1 To 25
                 '2.15修正.2014/08/17.30行目まで、35行目までとなっていた -----------------  end
                 '2.3修正 2013/11/11 begin
-                If IsSameString(workSheetIndex, answerSheetIndex, nR, nC, SheetIndexType.Work) = False Then
+                If IsSameString(workSheetIndex, answerSheetIndex, nR, nC, SheetIndexType.Document) = False Then
                     ' Rows 1 to 25 across 9 columns give 9 × 25 = 225 cells. The first
                     ' mismatch fails the check.
                     Return False
