@@ -32,9 +32,9 @@ Public Class Verifier2_14_01
         Dim r12 As Run = rs12.FirstOrDefault
         ' The first graphic in document order is used, so its drawing and anchor come from the
         ' same branch in both documents.
-        Dim gphs1 As IEnumerable(Of Drawing.Graphic) = r12.Descendants(Of Drawing.Graphic)
+        Dim gphs1 As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Graphic) = r12.Descendants(Of DocumentFormat.OpenXml.Drawing.Graphic)
         If gphs1 Is Nothing OrElse gphs1.Count = 0 Then Return False
-        Dim gph1 As Drawing.Graphic = gphs1.FirstOrDefault
+        Dim gph1 As DocumentFormat.OpenXml.Drawing.Graphic = gphs1.FirstOrDefault
         Dim dr12 As Drawing = gph1.Ancestors(Of Drawing).FirstOrDefault
         Dim drw1 As DD.Anchor = dr12.Elements(Of DD.Anchor).FirstOrDefault
         '回答
@@ -46,8 +46,8 @@ Public Class Verifier2_14_01
         Dim r22 As Run = rs22.FirstOrDefault
 
         'テキストの開始から15行相当以内
-        Dim gphs2 As IEnumerable(Of Drawing.Graphic) = r22.Descendants(Of Drawing.Graphic)
-        Dim gph2 As Drawing.Graphic = gphs2.FirstOrDefault
+        Dim gphs2 As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Graphic) = r22.Descendants(Of DocumentFormat.OpenXml.Drawing.Graphic)
+        Dim gph2 As DocumentFormat.OpenXml.Drawing.Graphic = gphs2.FirstOrDefault
         Dim dr22 As Drawing = gph2.Ancestors(Of Drawing).FirstOrDefault
         Dim drw2 As DD.Anchor = dr22.Elements(Of DD.Anchor).FirstOrDefault
 

@@ -16,7 +16,7 @@ Public Class Verifier2_24_01
 		End If
 
 		'図がアンカーで配置されていなかったら誤り
-		Dim wpAnchorList As IEnumerable(Of Anchor) = wDrawing.Elements(Of Anchor)()
+		Dim wpAnchorList As IEnumerable(Of Wordprocessing.Anchor) = wDrawing.Elements(Of Wordprocessing.Anchor)()
 		' An inline picture has no Anchor, so it fails here.
 		If wpAnchorList.Count() = 0 Then
 			Return False

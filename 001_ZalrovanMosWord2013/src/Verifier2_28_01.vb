@@ -50,11 +50,11 @@ Public Class Verifier2_28_01
                             Elements(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)()
         Dim tIndex = tParagraphs.IndexOf(tTextBoxInfoParagraph)
 
-        ' Intro mode needs two paragraphs after the diagram's paragraph, and other modes need one.
-        ' Example with 10 sibling paragraphs: intro passes up to index 7, other modes up to index
+        ' Practice mode needs two paragraphs after the diagram's paragraph, and other modes need one.
+        ' Example with 10 sibling paragraphs: practice passes up to index 7, other modes up to index
         ' 8.
         Dim tEndOffset = 0
-        If Mode = TestMode.intro Then
+        If Mode = TestMode.Practice Then
             tEndOffset = 0
         Else
             tEndOffset = -1
@@ -63,7 +63,7 @@ Public Class Verifier2_28_01
             Return False
         End If
 
-        ' In intro mode the paragraph right after the diagram must be empty; in other modes the
+        ' In practice mode the paragraph right after the diagram must be empty; in other modes the
         ' diagram's own paragraph is tested.
         If Not String.IsNullOrEmpty(tParagraphs.ElementAtOrDefault(tIndex + (1 + tEndOffset)).InnerText) Then
             Return False
@@ -74,7 +74,7 @@ Public Class Verifier2_28_01
             Return False
         End If
         
-        If Mode = TestMode.intro Then
+        If Mode = TestMode.Practice Then
 
             ' The target text must sit exactly two paragraphs below the diagram, leaving one empty
             ' paragraph between them.

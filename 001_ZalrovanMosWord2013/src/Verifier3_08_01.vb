@@ -39,11 +39,11 @@ Public Class Verifier3_08_01
             Return False
         End If
 
-        Dim workAnchor = workRectangleDrawing.Descendants(Of Anchor).FirstOrDefault()
+        Dim workAnchor = workRectangleDrawing.Descendants(Of Wordprocessing.Anchor).FirstOrDefault()
         If workAnchor Is Nothing Then
             Return False
         End If
-        Dim ansAnchor = ansRectangleDrawing.Descendants(Of Anchor).FirstOrDefault()
+        Dim ansAnchor = ansRectangleDrawing.Descendants(Of Wordprocessing.Anchor).FirstOrDefault()
 
         '2.四角形の基準位置設定：水平
         Dim workHorizontal = workAnchor.Descendants(Of HorizontalPosition).FirstOrDefault()

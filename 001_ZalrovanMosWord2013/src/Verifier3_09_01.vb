@@ -67,11 +67,11 @@ Public Class Verifier3_09_01
             End If
             ' Formatting is read from the paragraph mark's run properties, not from the runs.
             ' A paragraph without its own properties and mark properties fails.
-            Dim workParagraphProperties As ParagraphProperties = workParagraph.ParagraphProperties
+            Dim workParagraphProperties As Wordprocessing.ParagraphProperties = workParagraph.ParagraphProperties
             If workParagraphProperties Is Nothing Then
                 Return False
             End If
-            Dim ansParagraphProperties As ParagraphProperties = ansParagraph.ParagraphProperties
+            Dim ansParagraphProperties As Wordprocessing.ParagraphProperties = ansParagraph.ParagraphProperties
             '段落記号設定
             Dim workParagraphMarkRunProperties As ParagraphMarkRunProperties = workParagraphProperties.ParagraphMarkRunProperties
             If workParagraphMarkRunProperties Is Nothing Then

@@ -43,11 +43,11 @@ Public Class Verifier4_20_01
         End If
 
         ' Only anchored (floating) drawings pass; an inline drawing fails here.
-        Dim anchor As Anchor = rectangleDrawing.Descendants(Of Anchor)().FirstOrDefault()
+        Dim anchor As Wordprocessing.Anchor = rectangleDrawing.Descendants(Of Wordprocessing.Anchor)().FirstOrDefault()
         If anchor Is Nothing Then
             Return False
         End If
-        Dim answerAnchor As Anchor = answerDrawing.Descendants(Of Anchor)().FirstOrDefault()
+        Dim answerAnchor As Wordprocessing.Anchor = answerDrawing.Descendants(Of Wordprocessing.Anchor)().FirstOrDefault()
 
         Dim horizontalPosition As HorizontalPosition = anchor.Descendants(Of HorizontalPosition)().FirstOrDefault()
         If horizontalPosition Is Nothing Then

@@ -15,9 +15,9 @@ Public Class Verifier4_23_01
     ''' </summary>
     ''' <returns></returns>
     Protected Overrides Function VerifyInner() As Boolean
-        ' The single-table rule applies only in practical mode. In other modes the first table
+        ' The single-table rule applies only in real mode. In other modes the first table
         ' is used even if the document has more.
-        If Mode = TestMode.Practical Then
+        If Mode = TestMode.Real Then
             If WorkDocument.GetTables().Count <> 1 Then
                 Return False
             End If

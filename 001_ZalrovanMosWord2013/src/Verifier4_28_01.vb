@@ -31,9 +31,9 @@ Public Class Verifier4_28_01
 
         Dim captionText As String = targetGraphicParaWrapper.Text
 
-        ' In comparison mode any leading digit is accepted; otherwise the caption text must
+        ' In practice mode any leading digit is accepted; otherwise the caption text must
         ' start with 2.
-        If Mode = TestMode.ComparisonVerification Then
+        If Mode = TestMode.Practice Then
             If Not Regex.IsMatch(captionText, "^\d.*") Then
                 Return False
             End If

@@ -53,9 +53,9 @@ Public Class Verifier4_29_01
         Dim targetTableIndex As Integer = WorkDocument.Body.ChildElements.IndexOf(targetTable)
         Dim targetGraphicIndex As Integer = WorkDocument.Body.ChildElements.IndexOf(targetPara)
 
-        ' Comparison mode requires the diagram paragraph directly after the table; otherwise
+        ' Practice mode requires the diagram paragraph directly after the table; otherwise
         ' one element, such as an empty paragraph, may sit between them.
-        If Mode = TestMode.ComparisonVerification Then
+        If Mode = TestMode.Practice Then
             If targetTableIndex + 1 <> targetGraphicIndex Then
                 Return False
             End If

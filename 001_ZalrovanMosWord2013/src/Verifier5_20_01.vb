@@ -21,7 +21,7 @@ Public Class Verifier5_20_01
         End If
 
         ' Only the paragraph's last run is searched, so a picture in an earlier run is not found.
-        Dim run1 = targetPar.Elements(Of Run)().LastOrDefault()
+        Dim run1 = targetPar.Elements(Of Wordprocessing.Run)().LastOrDefault()
         If run1 Is Nothing Then
             Return False
         End If
@@ -33,25 +33,25 @@ Public Class Verifier5_20_01
         Dim drw1 = drwList1(0)
 
         Dim targetPar2 = AnswerDocument.GetParagraph(TargetText, False, True, True)
-        Dim run2 = targetPar2.Elements(Of Run)().LastOrDefault()
+        Dim run2 = targetPar2.Elements(Of Wordprocessing.Run)().LastOrDefault()
         Dim drw2 = run2.Elements(Of Drawing)().FirstOrDefault()
 
-        Dim nsPr = drw1.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr = drw1.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
         If nsPr Is Nothing Then
             Return False
         End If
-        Dim nsPr2 = drw2.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr2 = drw2.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
 
         If Not IsSameVal_OpenXmlSimpleType(nsPr.Name, nsPr2.Name) Then
             Return False
         End If
 
         ' An inline picture has no Anchor and fails here.
-        Dim anc1 = drw1.Elements(Of Anchor)().FirstOrDefault()
+        Dim anc1 = drw1.Elements(Of Wordprocessing.Anchor)().FirstOrDefault()
         If anc1 Is Nothing Then
             Return False
         End If
-        Dim anc2 = drw2.Elements(Of Anchor)().FirstOrDefault()
+        Dim anc2 = drw2.Elements(Of Wordprocessing.Anchor)().FirstOrDefault()
 
         ' Wrapping is checked against a fixed value on the candidate only; the answer's wrapping
         ' is not read.

@@ -18,7 +18,7 @@ Public Class Verifier5_21_01
             Return False
         End If
 
-        Dim run1 = targetPar.Elements(Of Run)().LastOrDefault()
+        Dim run1 = targetPar.Elements(Of Wordprocessing.Run)().LastOrDefault()
         If run1 Is Nothing Then
             Return False
         End If
@@ -29,21 +29,21 @@ Public Class Verifier5_21_01
         Dim drw1 = drwList1(0)
 
         Dim targetPar2 = AnswerDocument.GetParagraph(TargetText, False, True, True)
-        Dim run2 = targetPar2.Elements(Of Run)().LastOrDefault()
+        Dim run2 = targetPar2.Elements(Of Wordprocessing.Run)().LastOrDefault()
         Dim drw2 = run2.Elements(Of Drawing)().FirstOrDefault()
 
-        Dim nsPr = drw1.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr = drw1.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
         If nsPr Is Nothing Then
             Return False
         End If
-        Dim nsPr2 = drw2.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr2 = drw2.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
 
         If Not IsSameVal_OpenXmlSimpleType(nsPr.Name, nsPr2.Name) Then
             Return False
         End If
 
         ' The first Outline found must hold NoFill. A missing outline or any other fill fails.
-        Dim oln1 = drw1.Descendants(Of Outline)().FirstOrDefault()
+        Dim oln1 = drw1.Descendants(Of DocumentFormat.OpenXml.Drawing.Outline)().FirstOrDefault()
         If oln1 Is Nothing Then
             Return False
         End If

@@ -37,11 +37,11 @@ Public Class Verifier5_22_01
         End If
         Dim drw2 = textBoxElement2.Ancestors(Of Drawing)().FirstOrDefault()
 
-        Dim vPos1 = drw1.Descendants(Of Drawing.Wordprocessing.VerticalPosition)().FirstOrDefault()
+        Dim vPos1 = drw1.Descendants(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition)().FirstOrDefault()
         If vPos1 Is Nothing Then
             Return False
         End If
-        Dim vPos2 = drw2.Descendants(Of Drawing.Wordprocessing.VerticalPosition)().FirstOrDefault()
+        Dim vPos2 = drw2.Descendants(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition)().FirstOrDefault()
 
         ' Offsets are only compared when both measure from the same reference.
         If Not IsSameVal_OpenXmlSimpleType(vPos1.RelativeFrom, vPos2.RelativeFrom) Then

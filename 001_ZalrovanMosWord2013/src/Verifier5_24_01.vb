@@ -20,7 +20,7 @@ Public Class Verifier5_24_01
 
         ' The picture must be the only Drawing in the paragraph's last run; zero or several
         ' drawings fail.
-        Dim run1 = targetPar.Elements(Of Run)().LastOrDefault()
+        Dim run1 = targetPar.Elements(Of Wordprocessing.Run)().LastOrDefault()
         If run1 Is Nothing Then
             Return False
         End If
@@ -31,15 +31,15 @@ Public Class Verifier5_24_01
         Dim drw1 = drwList1(0)
 
         Dim targetPar2 = AnswerDocument.GetParagraph(TargetText, False, True, True)
-        Dim run2 = targetPar2.Elements(Of Run)().LastOrDefault()
+        Dim run2 = targetPar2.Elements(Of Wordprocessing.Run)().LastOrDefault()
         Dim drw2 = run2.Elements(Of Drawing)().FirstOrDefault()
 
         ' The first NonVisualDrawingProperties in document order supplies the name on both sides.
-        Dim nsPr = drw1.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr = drw1.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
         If nsPr Is Nothing Then
             Return False
         End If
-        Dim nsPr2 = drw2.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        Dim nsPr2 = drw2.Descendants(Of Pictures.NonVisualDrawingProperties)().FirstOrDefault()
 
         If Not IsSameVal_OpenXmlSimpleType(nsPr.Name, nsPr2.Name) Then
             Return False

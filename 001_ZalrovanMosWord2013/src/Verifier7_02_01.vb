@@ -88,9 +88,9 @@ Public Class Verifier7_02_01
 
         ' 表の数を確認する 
         Dim tablesWork As IEnumerable(Of OxW.Table) = WorkDocument.GetTables()
-        ' Mistake mode fails on any table, and other modes fail on more than one. The count is
+        ' Practice mode fails on any table, and other modes fail on more than one. The count is
         ' never below zero, so zero tables passes this step and the paragraph scan decides.
-        If Mode = TestMode.MistakeMode Then
+        If Mode = TestMode.Practice Then
             ' 表が存在してはいけない 
             If tablesWork IsNot Nothing AndAlso 0 < tablesWork.Count Then Return False
         Else

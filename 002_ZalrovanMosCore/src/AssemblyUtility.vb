@@ -59,6 +59,18 @@ Public Class AssemblyUtility
     End Function
 
     ''' <summary>
+    ''' 設定クラスまたは起動クラスのインスタンスを、プログラムのアセンブリからクラス名で作成します。ないときは Nothing です。
+    ''' </summary>
+    Public Shared Function GetWorker(Of T As Class)(className As String) As T
+        Dim target As Assembly = ProgramAssembly
+        Dim workerType As Type = target.GetType(GetNamespace(target) & "." & className, False)
+        If workerType Is Nothing Then
+            Return Nothing
+        End If
+        Return CType(Activator.CreateInstance(workerType), T)
+    End Function
+
+    ''' <summary>
     ''' プログラムのリソース文字列を取得します。
     ''' </summary>
     Public Shared Function GetResourceText(name As ResourceNames) As String

@@ -102,8 +102,8 @@ Public Class UpdateManager
             updateInfo.AcceptChanges()
 
         Catch ex As WebException
-            ' サポートサイトに接続できないときは、更新プログラムはないものとします。
-            LogUtility.WriteException(ex, TraceEventType.Warning, "サポートサイトから更新プログラムの情報を取得できませんでした。")
+            ' サポートサイトに接続できないときは、更新プログラムはないものとします。(このメソッドは
+            ' 別スレッドで動くため、ログは書きません。)
             updateInfo = Nothing
         End Try
 

@@ -270,7 +270,7 @@ End Class
 
 
 ''' <summary>
-''' Checks the custom style "共通" against the model answer. In Basic and Advanced mode it also
+''' Checks the custom style "共通" against the model answer. In Practice and Real mode it also
 ''' requires that neither this style nor its character variant is applied.
 ''' </summary>
 Public Class Verifier2_06_01
@@ -313,13 +313,13 @@ Public Class Verifier2_06_01
         If Not IsSameVal_OpenXmlLeafElement(wStyleParagraphProperties.Justification, aStyleParagraphProperties.Justification) Then Return False
 
         ' Both modes run the same usage checks. Any other mode skips them.
-        If Mode = TestMode.Basic Then
+        If Mode = TestMode.Practice Then
             '共通スタイルを適用した段落は存在しないか
             If IsUsedStyle(WorkDocument, WorkDocument.GetStyleByName(StyleName), Nothing) Then Return False
             '共通（文字）スタイルを適用した段落は存在しないか
             If IsUsedStyle(WorkDocument, WorkDocument.GetStyleByName("共通 (文字)"), Nothing) Then Return False
 
-        ElseIf Mode = TestMode.Advanced Then
+        ElseIf Mode = TestMode.Real Then
             '共通スタイルを適用した段落は存在しないか
             If IsUsedStyle(WorkDocument, WorkDocument.GetStyleByName(StyleName), Nothing) Then Return False
             '共通（文字）スタイルを適用した段落は存在しないか
@@ -334,7 +334,7 @@ End Class
 
 ''' <summary>
 ''' Checks the custom style "説明" and its key assignment saved in the template customizations. In
-''' Advanced mode it also checks where the style is applied.
+''' Real mode it also checks where the style is applied.
 ''' </summary>
 Public Class Verifier2_07_01
     Inherits AbstractWordprocessingDocumentVerifier
@@ -387,7 +387,7 @@ Public Class Verifier2_07_01
         If Not isFounded Then Return False
 
 
-        If Mode = TestMode.Advanced Then
+        If Mode = TestMode.Real Then
             'その他、不問
 
             '説明スタイルを適用している文字列の検索

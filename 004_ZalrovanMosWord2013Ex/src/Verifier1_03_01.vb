@@ -49,8 +49,8 @@ Public Class Verifier1_03_01
             Return False
         End If
 
-        ' Comp mode passes Nothing to IsUsedStyle instead of a paragraph list.
-        If Mode = TestMode.Comp Then
+        ' Practice mode passes Nothing to IsUsedStyle instead of a paragraph list.
+        If Mode = TestMode.Practice Then
             If MyBase.IsUsedStyle(WorkDocument, targetStyle, Nothing) Then
                 Return False
             End If

@@ -55,7 +55,7 @@ Public Class Verifier1_04_01
 
 
         '次のスタイルを確認する
-        If Mode = TestMode.Comp Then
+        If Mode = TestMode.Practice Then
             If MyBase.IsUsedStyle(WorkDocument, targetStyle, Nothing) Then
                 Return False
             End If

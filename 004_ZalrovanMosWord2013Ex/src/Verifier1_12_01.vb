@@ -26,7 +26,7 @@ Public Class Verifier1_12_01
 		End If
 
 		' Building Blockのドキュメントを開く
-		Using blockDoc As WordprocessingDocument = WordprocessingDocument.Open(GetBuildingBlocksInfo().FullName, False)
+		Using blockDoc As Packaging.WordprocessingDocument = Packaging.WordprocessingDocument.Open(GetBuildingBlocksInfo().FullName, False)
 			If blockDoc Is Nothing Then
 				Return False
 			End If

@@ -32,7 +32,7 @@ Public Class Verifier2_12_01 : Inherits AbstractWordprocessingDocumentVerifier
         End If
 
         ' Opened read-only so the check never alters the template.
-        Using docx As WordprocessingDocument = WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
+        Using docx As Packaging.WordprocessingDocument = Packaging.WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
             If docx Is Nothing Then
                 Return False
             End If

@@ -14,9 +14,9 @@ Public Class Verifier2_13_01 : Inherits AbstractWordprocessingDocumentVerifier
         Dim answerNonVisualDrawingProperties As DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties = AnswerDocument.Document.MainDocumentPart.Document.Descendants(Of DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties) _
 .Where(Function(cNvPr) cNvPr.Description.ToString.Contains(ImageFileName)).FirstOrDefault()
         ' An inline picture has no Anchor, so only a picture with text wrapping set can pass.
-        Dim anchor As Anchor = nonVisualDrawingProperties.Ancestors(Of Anchor).FirstOrDefault()
+        Dim anchor As Wordprocessing.Anchor = nonVisualDrawingProperties.Ancestors(Of Wordprocessing.Anchor).FirstOrDefault()
         If anchor Is Nothing Then Return False
-        Dim answerAnchor As Anchor = answerNonVisualDrawingProperties.Ancestors(Of Anchor).FirstOrDefault()
+        Dim answerAnchor As Wordprocessing.Anchor = answerNonVisualDrawingProperties.Ancestors(Of Wordprocessing.Anchor).FirstOrDefault()
 
         ' The wrap distances are compared with the answer's values, not fixed numbers, so
         ' changing the answer file changes what passes.

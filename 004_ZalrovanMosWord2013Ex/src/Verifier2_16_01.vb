@@ -23,7 +23,7 @@ Public Class Verifier2_16_01
             Return False
         End If
         Dim drawObj = presetGeomery.Ancestors(Of DocumentFormat.OpenXml.Wordprocessing.Drawing)().FirstOrDefault()
-        Dim drawPosition = drawObj.Elements(Of Anchor)().FirstOrDefault()
+        Dim drawPosition = drawObj.Elements(Of Wordprocessing.Anchor)().FirstOrDefault()
 
         '図形の位置
         Dim vertPosition = drawPosition.VerticalPosition

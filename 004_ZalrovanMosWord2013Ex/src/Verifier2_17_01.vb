@@ -42,8 +42,8 @@ Public Class Verifier2_17_01
 
             Dim footerElem = GetFooter(WorkDocument, footerRef.Id.Value)
 
-            ' The text "番号" is required in the footer only in Temp mode.
-            If Me.Mode = TestMode.Temp Then
+            ' The text "番号" is required in the footer only in Practice mode.
+            If Me.Mode = TestMode.Practice Then
 
                 If footerElem.Descendants(Of Text)().FirstOrDefault(Function(t) "番号".Equals(t.Text.Trim())) Is Nothing Then
 

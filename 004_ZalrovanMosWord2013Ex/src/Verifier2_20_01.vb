@@ -22,7 +22,7 @@ Public Class Verifier2_20_01
       Return False
     End If
     ' Opened read-only, so the check does not write to the template.
-    Using wordDocument = WordprocessingDocument.Open(GetBuildingBlocksInfo().FullName, False)
+    Using wordDocument = Packaging.WordprocessingDocument.Open(GetBuildingBlocksInfo().FullName, False)
       If (wordDocument Is Nothing) Then
         Return False
       End If
@@ -72,8 +72,8 @@ Public Class Verifier2_20_01
         End If
       End If
       Dim firstParagraph = part.DocPartBody.Elements(Of Paragraph)().FirstOrDefault()
-      ' In Normal mode, a field whose trimmed code equals this literal fails the check.
-      If ((Mode = TestMode.Normal) AndAlso
+      ' In Real mode, a field whose trimmed code equals this literal fails the check.
+      If ((Mode = TestMode.Real) AndAlso
           (firstParagraph.Descendants(Of FieldCode)().FirstOrDefault(Function(instr) _
                                                                     "番号".Equals(instr.Text.Trim())) IsNot Nothing)) Then
         Return False

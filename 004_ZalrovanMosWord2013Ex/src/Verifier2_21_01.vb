@@ -87,8 +87,8 @@ Public Class Verifier2_21_01
 		If shpre Is Nothing Then
 			Return False
 		End If
-		' Style colours are checked only in Correct mode. Other modes accept any shape style.
-		If Me.Mode = TestMode.Correct Then
+		' Style colours are checked only in Practice mode. Other modes accept any shape style.
+		If Me.Mode = TestMode.Practice Then
 			'「図形のスタイル」：「枠線-強調色」
 			If shpre.LineReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Accent1 OrElse
 					shpre.FillReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Accent1 OrElse

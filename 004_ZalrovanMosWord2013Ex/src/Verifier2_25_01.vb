@@ -32,7 +32,7 @@ Public Class Verifier2_25_01
         End If
 
         ' ビルディングブロックを開く
-        Using docp As WordprocessingDocument = WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
+        Using docp As Packaging.WordprocessingDocument = Packaging.WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
             ' Any missing package level fails the same way as a found entry.
             If (docp Is Nothing) Then
                 Return False

@@ -80,10 +80,10 @@ Public Class Verifier3_03_01
         End If
 
         'スタイルが対象外の段落で利用されていないことの検証
-        If Me.Mode = TestMode.Answer Then
+        If Me.Mode = TestMode.Practice Then
             ' 模範解答の場合はユーザ操作でスタイル適用を行っていない段落を除外する。この段落に対しスタイル適用すること自体が不適切だから
             If Me.IsUsedStyle(MyBase.WorkDocument, wStyle, Nothing) Then
-                ' In Answer mode any use of the style in the work document fails, because no
+                ' In Practice mode any use of the style in the work document fails, because no
                 ' paragraph there should carry it.
                 Return False
             End If

@@ -43,7 +43,7 @@ Public Class Verifier3_20_01
         End If
 
         'Office2013PPにて指定不可(OpenXmlは存在するが値なし) 文字色を変更できない
-        If Mode = TestMode.ElementCheckOnly Then
+        If Mode = TestMode.Real Then
             Dim [graphic] As DrawingOpenXml.Graphic = AlternateContent_1.Descendants(Of DrawingOpenXml.Graphic)().FirstOrDefault()
             ' The first solid fill anywhere in the graphic is taken as the text colour.
             Dim solidFill As DrawingOpenXml.SolidFill = [graphic].Descendants(Of DrawingOpenXml.SolidFill)().FirstOrDefault()

@@ -15,7 +15,7 @@ Public Class Verifier3_23_01
 	Protected Overrides Function VerifyInner() As Boolean
 		If GetBuildingBlocksInfo().Exists = False Then Return False
 		' Opened read-only. A missing file has already returned False.
-		Using wordprocdocument As WordprocessingDocument = WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
+		Using wordprocdocument As DocumentFormat.OpenXml.Packaging.WordprocessingDocument = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(GetBuildingBlocksInfo.FullName, False)
 			If wordprocdocument Is Nothing Then Return False
 			If wordprocdocument.MainDocumentPart Is Nothing Then Return False
 			If wordprocdocument.MainDocumentPart.GlossaryDocumentPart Is Nothing Then Return False

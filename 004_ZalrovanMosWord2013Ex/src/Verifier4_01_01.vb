@@ -21,9 +21,9 @@ Public Class Verifier4_01_01
 		' a tracked deletion.
 		If WorkDocument.Body.InnerText.Contains("葡萄") Then Return False
 
-		' Only in proctored mode: the other reviewer's revisions must remain, counted as
+		' Only in real mode: the other reviewer's revisions must remain, counted as
 		' ins/del elements, so one edit split across elements counts more than once.
-		If Me.Mode = TestMode.Proctored Then
+		If Me.Mode = TestMode.Real Then
 			Dim deletedRunsAuthoredByShocho As IEnumerable(Of DeletedRun) = WorkDocument.Body.Descendants(Of DeletedRun)().Where(Function(d) "所長".Equals(d.Author.Value))
 			If deletedRunsAuthoredByShocho.Count <> 3 Then Return False
 

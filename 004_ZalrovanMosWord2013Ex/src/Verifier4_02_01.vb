@@ -17,9 +17,9 @@ Public Class Verifier4_02_01
 			WorkDocument.Body.Descendants(Of InsertedRun)().Where(Function(i) InvalidAuthodName.Equals(i.Author.Value))
 		If insertedRunsWithInvalidAuthor.Count <> 0 Then Return False
 
-		' Only in proctored mode: tracking must still be on, so a TrackRevisions element must
+		' Only in real mode: tracking must still be on, so a TrackRevisions element must
 		' exist. This is the reverse of the settings check for 3_25.
-		If Me.Mode = TestMode.Proctored Then
+		If Me.Mode = TestMode.Real Then
 			Dim setting As Settings = WorkDocument.Document.MainDocumentPart.DocumentSettingsPart.Settings
 			If setting Is Nothing Then Return False
 			Dim trackingchanges = setting.GetFirstChild(Of TrackRevisions)

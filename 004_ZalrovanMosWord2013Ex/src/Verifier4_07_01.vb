@@ -60,8 +60,8 @@ Public Class Verifier4_07_01
             Return False
         End If
 
-        'Publishモードの場合
-        If Mode = TestMode.Publish Then
+        'Realモードの場合
+        If Mode = TestMode.Real Then
             'サブドキュメントが表示されていない
             If Not WorkOfficeManager.LastStatus.SubdocumentsExpanded Then
                 Return False

@@ -69,9 +69,9 @@ Public Class Verifier5_09_01
 
             Return True
         Finally
-            ' Because this runs in Finally, in Creation mode the subdocument file is deleted even
+            ' Because this runs in Finally, in Real mode the subdocument file is deleted even
             ' when a check returns early or throws.
-            If Me.Mode = TestMode.Creation Then
+            If Me.Mode = TestMode.Real Then
                 fileInfo.Delete()
             End If
         End Try

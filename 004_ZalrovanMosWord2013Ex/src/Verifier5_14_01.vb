@@ -14,9 +14,9 @@ Public Class Verifier5_14_01
 
         ' 文末脚注に書式が適用されていないことを確認
         Dim endNoteCollection As IEnumerable(Of Endnote) = _
-                    Me.WorkDocument.GetEndNotes().Where(Of Endnote)(Function(en As Endnote) 1 <= en.Id.Value)
+                    Me.WorkDocument.GetEndNotes().Where(Function(en As Endnote) 1 <= en.Id.Value)
 
-        For Each endNote1 As Endnote In endNoteCollection.Where(Of Endnote)(Function(en As Endnote) 1 <= en.Id.Value)
+        For Each endNote1 As Endnote In endNoteCollection.Where(Function(en As Endnote) 1 <= en.Id.Value)
 
             For Each RunPro As RunProperties In endNote1.Descendants(Of RunProperties)()
                 If RunPro.RunFonts.Hint.Value <> FontTypeHintValues.EastAsia Then
@@ -30,15 +30,15 @@ Public Class Verifier5_14_01
 
         Next
 
-        ' An endnote failure returns here only in Creation mode. In other modes hidden_flg stays
+        ' An endnote failure returns here only in Real mode. In other modes hidden_flg stays
         ' set through the footnote pass, so the final result is still False.
-        If Me.Mode = TestMode.Creation AndAlso hidden_flg = True Then   '文末脚注
+        If Me.Mode = TestMode.Real AndAlso hidden_flg = True Then   '文末脚注
             Return False
         End If
 
         '### 脚注 ###
         Dim FootNoteCollection As IEnumerable(Of Footnote) = Me.WorkDocument.GetFootNotes()
-        For Each foot1 As Footnote In FootNoteCollection.Where(Of Footnote)(Function(fn As Footnote) 1 <= fn.Id.Value)
+        For Each foot1 As Footnote In FootNoteCollection.Where(Function(fn As Footnote) 1 <= fn.Id.Value)
 
             For Each RunPro As RunProperties In foot1.Descendants(Of RunProperties)()
                 If RunPro.RunFonts.Hint.Value <> FontTypeHintValues.EastAsia Then

@@ -76,9 +76,9 @@ Public Class Verifier6_13_01
     End If
 
     'サブドキュメントの展開がされているか
-    If Me.Mode = TestMode.Presentation Then
+    If Me.Mode = TestMode.Real Then
       ' Expansion is read from the running instance's last status and is checked only in
-      ' Presentation mode.
+      ' Real mode.
       If Not Me.WorkOfficeManager.LastStatus.SubdocumentsExpanded Then
         Return False
       End If

@@ -17,6 +17,7 @@ Namespace My.Resources
         ''' <summary>免責事項です。</summary>
         Friend ReadOnly Property Disclaimer As String = "本製品は模擬テストです。実際の試験の内容や採点とは異なる場合があります。"
         Friend ReadOnly Property MessageAbortTest As String = "テストを中止します。よろしいですか？"
+        Friend ReadOnly Property MessageCloseOfficeDialog As String = "Office アプリケーションのダイアログを閉じてから操作してください。"
         Friend ReadOnly Property MessageFinishTest As String = "テストを終了して採点します。よろしいですか？"
         Friend ReadOnly Property MessageResetTest As String = "この問題をリセットして最初からやり直します。よろしいですか？"
         Friend ReadOnly Property MessageValid As String = "合格"
