@@ -366,12 +366,13 @@ Public Class ReportPanel
         End If
 
         ' Group rows have a null Result, so this hidden column holds DBNull only on group rows.
-        ' Question rows always hold a Boolean.
+        ' Question rows always hold a Boolean. While a grid that is already shown is rebound (Mono),
+        ' a row can be painted before its cells are filled: it is painted like a group row until then.
         Dim isSuccessValue As Object = dgv.Item(ReportPanel.Columns.IsSuccessValueColumn.ToString, e.RowIndex).Value
 
 
         ''nullでなく、DBNullの場合(20110202)
-        If isSuccessValue Is DBNull.Value Then
+        If isSuccessValue Is DBNull.Value OrElse isSuccessValue Is Nothing Then
             '問題選択不可項目設定
             e.CellStyle.BackColor = Color.FromArgb(255, 237, 238, 240)
 

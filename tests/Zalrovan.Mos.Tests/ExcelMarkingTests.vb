@@ -17,7 +17,7 @@ Public Class ExcelMarkingTests
         Dim answerFolder As String = Path.Combine(Path.GetDirectoryName(Windows.Forms.Application.ExecutablePath), "Files", "Answer", "Test" & sort)
         If Directory.Exists(answerFolder) Then Directory.Delete(answerFolder, True)
         Directory.CreateDirectory(answerFolder)
-        write(True, Path.Combine(answerFolder, String.Format("{0:00}-{1:00}.xlsx", sort, number)))
+        write(True, Path.Combine(answerFolder, String.Format("e{0:00}-{1:00}.xlsx", sort, number)))
         Dim workFile As String = Path.Combine(Path.GetTempPath(), "mos-work-" & Guid.NewGuid().ToString("N") & ".xlsx")
         write(done, workFile)
 

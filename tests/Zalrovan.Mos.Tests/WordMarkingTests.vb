@@ -54,7 +54,7 @@ Public Class WordMarkingTests
 
                 Dim answerFolder As String = Path.Combine(Path.GetDirectoryName(Windows.Forms.Application.ExecutablePath), "Files", "Answer", "Test" & sort)
                 Directory.CreateDirectory(answerFolder)
-                CreateDocument(Path.Combine(answerFolder, String.Format("{0:00}-{1:00}.docx", sort, number)), answer, answerSettings)
+                CreateDocument(Path.Combine(answerFolder, String.Format("w{0:00}-{1:00}.docx", sort, number)), answer, answerSettings)
 
                 Dim workFile As String = CreateDocument(TempFile(), work, workSettings)
                 Dim manager As Word15Manager = Word15Manager.Instance

@@ -14,11 +14,11 @@ Namespace My.Resources
         ''' <summary>コースのアプリケーションで扱うファイルの拡張子です (カンマ区切り)。</summary>
         Friend ReadOnly Property CourseApplicationExtension As String = ".xlsx,.xlsm"
         ''' <summary>問題ファイル名の書式です ({0} 分類 2 桁, {1} 問題番号 2 桁, カンマ区切りで優先順)。</summary>
-        Friend ReadOnly Property QuestionFileNameFormat As String = "{0}-{1}.xlsx,{0}-{1}.xlsm"
+        Friend ReadOnly Property QuestionFileNameFormat As String = "e{0}-{1}.xlsx,e{0}-{1}.xlsm"
         ''' <summary>資料ファイル名の書式です。</summary>
-        Friend ReadOnly Property ResourceFileNameFormat As String = "{0}-{1}.xlsx"
+        Friend ReadOnly Property ResourceFileNameFormat As String = "e{0}-{1}.xlsx"
         ''' <summary>解答ファイル名の書式です (カンマ区切りで優先順)。</summary>
-        Friend ReadOnly Property AnswerFileNameFormat As String = "{0}-{1}.xlsx,{0}-{1}.xlsm"
+        Friend ReadOnly Property AnswerFileNameFormat As String = "e{0}-{1}.xlsx,e{0}-{1}.xlsm"
         ''' <summary>動画ファイル名の書式です。動画解答のないコースでは "not supported" です。</summary>
         Friend ReadOnly Property MovieFileNameFormat As String = "{0}-{1}.mp4"
         ''' <summary>サポートサイトのアドレスです。</summary>

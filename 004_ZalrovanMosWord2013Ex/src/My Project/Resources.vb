@@ -14,11 +14,11 @@ Namespace My.Resources
         ''' <summary>コースのアプリケーションで扱うファイルの拡張子です (カンマ区切り)。</summary>
         Friend ReadOnly Property CourseApplicationExtension As String = ".docx,.docm"
         ''' <summary>問題ファイル名の書式です ({0} 分類 2 桁, {1} 問題番号 2 桁, カンマ区切りで優先順)。</summary>
-        Friend ReadOnly Property QuestionFileNameFormat As String = "{0}-{1}.docx,{0}-{1}.docm"
+        Friend ReadOnly Property QuestionFileNameFormat As String = "w{0}-{1}.docx,w{0}-{1}.docm"
         ''' <summary>資料ファイル名の書式です。</summary>
-        Friend ReadOnly Property ResourceFileNameFormat As String = "{0}-{1}.docx"
+        Friend ReadOnly Property ResourceFileNameFormat As String = "w{0}-{1}.docx"
         ''' <summary>解答ファイル名の書式です (カンマ区切りで優先順)。</summary>
-        Friend ReadOnly Property AnswerFileNameFormat As String = "{0}-{1}.docx,{0}-{1}.docm"
+        Friend ReadOnly Property AnswerFileNameFormat As String = "w{0}-{1}.docx,w{0}-{1}.docm"
         ''' <summary>動画ファイル名の書式です。動画解答のないコースでは "not supported" です。</summary>
         Friend ReadOnly Property MovieFileNameFormat As String = "{0}-{1}.mp4"
         ''' <summary>サポートサイトのアドレスです。</summary>
