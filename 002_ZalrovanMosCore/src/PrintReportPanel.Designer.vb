@@ -32,7 +32,7 @@ Partial Class PrintReportPanel
         Me.TitleLabel = New System.Windows.Forms.Label()
         Me.BackButton = New System.Windows.Forms.Button()
         Me.BorderPanel = New System.Windows.Forms.Panel()
-        Me.DocumentWebBrowser = New System.Windows.Forms.WebBrowser()
+        Me.DocumentWebBrowser = New InternetExplorer.WebBrowser()
         Me.BorderPanel.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -161,7 +161,7 @@ Partial Class PrintReportPanel
     Friend WithEvents TitleLabel As System.Windows.Forms.Label
     Friend WithEvents BackButton As System.Windows.Forms.Button
     Friend WithEvents BorderPanel As System.Windows.Forms.Panel
-    Friend WithEvents DocumentWebBrowser As System.Windows.Forms.WebBrowser
+    Friend WithEvents DocumentWebBrowser As InternetExplorer.WebBrowser
 
 #End Region
 

@@ -166,6 +166,10 @@ Public Class ReportPanel
     End Sub
 
     Private Sub InitializeControls()
+        ' The grid binds its columns to the fields of the list it first gets, so that list is an
+        ' empty detail table rather than nothing.
+        Me.TestResultDetailBindingSource.DataSource = New TestResultDetailPanelDataSet().TestResultDetail
+
         ' In the designer there is no entry assembly, so the settings and the test manager are not
         ' loaded.
         If Assembly.GetEntryAssembly() Is Nothing Then
@@ -366,13 +370,12 @@ Public Class ReportPanel
         End If
 
         ' Group rows have a null Result, so this hidden column holds DBNull only on group rows.
-        ' Question rows always hold a Boolean. While a grid that is already shown is rebound (Mono),
-        ' a row can be painted before its cells are filled: it is painted like a group row until then.
+        ' Question rows always hold a Boolean.
         Dim isSuccessValue As Object = dgv.Item(ReportPanel.Columns.IsSuccessValueColumn.ToString, e.RowIndex).Value
 
 
         ''nullでなく、DBNullの場合(20110202)
-        If isSuccessValue Is DBNull.Value OrElse isSuccessValue Is Nothing Then
+        If isSuccessValue Is DBNull.Value Then
             '問題選択不可項目設定
             e.CellStyle.BackColor = Color.FromArgb(255, 237, 238, 240)
 

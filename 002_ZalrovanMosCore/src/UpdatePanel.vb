@@ -17,6 +17,10 @@ Public Class UpdatePanel
         ' この呼び出しは、Windows フォーム デザイナで必要です。
         InitializeComponent()
 
+        ' The grid binds its columns to the fields of the list it first gets, so that list is an
+        ' empty update list rather than nothing.
+        Me.UpdateInfoBindingSource.DataSource = New MosDataSet().UpdateInfo
+
     End Sub
 #End Region
 

@@ -144,7 +144,7 @@ Namespace My.Resources
     ''' </summary>
     Friend Module Resources
         Friend ReadOnly Property CourseName As String = "Excel 2013"
-        Friend ReadOnly Property MovieFileNameFormat As String = "not supported"
+        Friend Property MovieFileNameFormat As String = "not supported"
         Friend ReadOnly Property BaseSubColor As String = "#6FAE8C"
         Friend ReadOnly Property BaseSubColorForWhiteLight As String = "#E3F1E9"
         Friend ReadOnly Property FullPoint As String = "1000"
