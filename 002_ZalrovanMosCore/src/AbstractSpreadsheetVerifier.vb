@@ -784,13 +784,13 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 
         ' 解答ファイルと模範解答FilterColumnの比較
         For Each checkColumnName As String In checkColumnNames
-            ' The table columns are looked up again by name so that each name resolves to its
-            ' own Id in each table.
+            ' The table columns are looked up again by name; a FilterColumn's ColumnId is the
+            ' column's 0-based position in the table.
             Dim workTableColumn As TableColumn = workTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             Dim answerTableColumn As TableColumn = answerTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             ' Tableオブジェクト内に該当列名が存在するか比較。両方のTableに存在すれば比較続行。
-            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Equals(workTableColumn.Id))
-            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Equals(answerTableColumn.Id))
+            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Value = workTable.TableColumns.Elements(Of TableColumn)().ToList().IndexOf(workTableColumn))
+            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Value = answerTable.TableColumns.Elements(Of TableColumn)().ToList().IndexOf(answerTableColumn))
 
             ' 比較結果がエラーなら形式誤り。
             ' 比較結果が正なら値比較。

@@ -72,7 +72,7 @@ Public MustInherit Class AbstractVerifier
     Protected ReadOnly Property AnswerDocumentForPractice() As OpenXmlDocument
         Get
             ' Opened on first access, so only checks that read it pay for opening the model
-            ' answer. It is disposed in the Finally of isSuccess and in Dispose.
+            ' answer. It is disposed and reset in the Finally of isSuccess and in Dispose.
             If Me._answerDocumentForPractice Is Nothing Then
                 Me._answerDocumentForPractice = Me.OpenOpenXmlDocument(FileUtility.GetAnswerFileInfo(_questionRow))
             End If
@@ -207,6 +207,7 @@ Public MustInherit Class AbstractVerifier
             End If
             If Me._answerDocumentForPractice IsNot Nothing Then
                 Me._answerDocumentForPractice.Dispose()
+                Me._answerDocumentForPractice = Nothing
             End If
         End Try
     End Function
@@ -246,6 +247,7 @@ Public MustInherit Class AbstractVerifier
                 End If
                 If Me._answerDocumentForPractice IsNot Nothing Then
                     Me._answerDocumentForPractice.Dispose()
+                    Me._answerDocumentForPractice = Nothing
                 End If
             End If
         End If

@@ -236,7 +236,9 @@ Public Class SpreadsheetDocument
         End If
         If cell.DataType IsNot Nothing AndAlso cell.DataType.Value = CellValues.SharedString Then
             Dim sharedStringTable As SharedStringTable = Me.WorkbookPart.SharedStringTablePart?.SharedStringTable
-            Return sharedStringTable?.Elements(Of SharedStringItem)().ElementAtOrDefault(Integer.Parse(cell.CellValue.Text))?.InnerText
+            Dim item As SharedStringItem = sharedStringTable?.Elements(Of SharedStringItem)().ElementAtOrDefault(Integer.Parse(cell.CellValue.Text))
+            ' 文字列そのもの (t と各 r の t) です。ふりがな (rPh) は含めません。
+            Return If(item Is Nothing, Nothing, String.Concat(item.Descendants(Of Text)().Where(Function(t) TypeOf t.Parent IsNot PhoneticRun).Select(Function(t) t.Text)))
         ElseIf cell.DataType IsNot Nothing AndAlso cell.DataType.Value = CellValues.InlineString Then
             Return cell.InlineString?.InnerText
         End If

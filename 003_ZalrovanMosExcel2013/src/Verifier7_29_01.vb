@@ -35,7 +35,7 @@ Public Class Verifier7_29_01
         Dim sheetIndexAtAnswerDocument = MyBase.AnswerDocument.GetSheetIndex(Verifier7_29_01.TargetSheetName)
 
         '「ページ設定が、行見出しと列見出しを印刷するようになっている」を検定する.
-        If MyBase.IsSamePrintOptions(sheetIndexAtWorkDocument, sheetIndexAtAnswerDocument, True) = False Then
+        If MyBase.IsSamePrintOptions(sheetIndexAtWorkDocument, sheetIndexAtAnswerDocument, False) = False Then
             Return False
         End If
 

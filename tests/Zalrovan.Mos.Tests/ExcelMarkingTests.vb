@@ -151,4 +151,44 @@ Public Class ExcelMarkingTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TextTaskReadsTheCellTextWithoutItsReadings()
+        ' 1-24: the branch names on the second sheet; text typed through the IME keeps its
+        ' readings (rPh) in the shared string.
+        AssertDonePassesAndUntouchedFails(1, 24,
+            Sub(done, file)
+                Using workbook As New XLWorkbook()
+                    workbook.AddWorksheet("売上記録")
+                    Dim sheet As IXLWorksheet = workbook.AddWorksheet("支店一覧")
+                    Dim branches As String() = {"東京本店", "神戸支店", "名古屋支店", "大阪支店", "札幌支店", "横浜支店", "福岡支店"}
+                    For row As Integer = 0 To branches.Length - 1
+                        Dim text As IXLRichText = sheet.Cell(row + 4, 1).RichText
+                        text.AddText(If(done, branches(row), "支店"))
+                        text.Phonetics.Add("シテン", text.Text.Length - 2, text.Text.Length)
+                    Next
+                    workbook.SaveAs(file)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SecondMarkingOfAQuestionOpensTheModelAnswerAgain()
+        ' 2-20 in real mode reads the practice model answer; VerifierFactory keeps the verifier
+        ' for the session, so もう一度 marks with the same one.
+        Dim write As Action(Of Boolean, String) =
+            Sub(done, file)
+                Using workbook As New XLWorkbook()
+                    Dim sheet As IXLWorksheet = workbook.AddWorksheet("売上集計")
+                    sheet.Cell("A1").Value = "支店"
+                    sheet.Cell("B1").Value = "売上"
+                    sheet.Cell("A2").Value = "東京"
+                    sheet.Cell("B2").Value = 100
+                    sheet.Range("A1:B2").CreateTable("売上").Theme = If(done, XLTableTheme.TableStyleMedium9, XLTableTheme.TableStyleLight1)
+                    workbook.SaveAs(file)
+                End Using
+            End Sub
+        Assert.True(Mark(2, 20, TestMode.Real, write, True), "first")
+        Assert.True(Mark(2, 20, TestMode.Real, write, True), "second")
+    End Sub
+
 End Class
