@@ -21,8 +21,8 @@ Public Class Verifier4_03_01
         Dim work = wpc1.Elements(Of Paragraph).First
 
         Dim ap = AnswerDocument.Document.MainDocumentPart.WordprocessingCommentsPart
-        Dim apc1 = wp.Comments.FirstOrDefault
-        Dim ans = wpc1.Elements(Of Paragraph).First
+        Dim apc1 = ap.Comments.FirstOrDefault
+        Dim ans = apc1.Elements(Of Paragraph).First
 
         If Not IsSameVal_OpenXmlSimpleType(work.ParagraphId, ans.ParagraphId) Then
             Return False
