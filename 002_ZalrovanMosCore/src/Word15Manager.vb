@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Interop
 
 ''' <summary>
@@ -252,8 +253,27 @@ Public Class Word15Manager
         If isMark Then
             ' 採点時のみ: 変更履歴の記録 (5_01)
             status.WordEx5_01Result = document.TrackRevisions
+            ' 採点時のみ: Normal テンプレートのマクロ (5_33)
+            status.MacroNames = GetMacroNames()
         End If
         Return status
+    End Function
+
+    ''' <summary>
+    ''' Normal テンプレートの VBA プロジェクトにあるプロシージャ (Sub、Function) の名前を返します。
+    ''' VBA プロジェクト オブジェクト モデルへのアクセスの信頼 (AccessVBOM) が必要です。
+    ''' </summary>
+    Private Function GetMacroNames() As List(Of String)
+        Dim names As New List(Of String)
+        For Each component As Object In _application.NormalTemplate.VBProject.VBComponents
+            Dim codeModule As Object = component.CodeModule
+            If codeModule.CountOfLines > 0 Then
+                For Each procedure As Match In Regex.Matches(CStr(codeModule.Lines(1, codeModule.CountOfLines)), "^[ \t]*(?:(?:Public|Private|Friend)[ \t]+)?(?:Static[ \t]+)?(?:Sub|Function)[ \t]+(\w+)", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+                    names.Add(procedure.Groups(1).Value)
+                Next
+            End If
+        Next
+        Return names
     End Function
 
     ''' <summary>

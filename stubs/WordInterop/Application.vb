@@ -1,8 +1,13 @@
 ' Stand-in for Microsoft Word (Word.Application) and its interop assembly
 ' Microsoft.Office.Interop.Word, which can't be had here. CreateObject("Word.Application")
 ' finds this class by its ProgId. It opens, saves, closes and quits real files and keeps the
-' window and view state the program sets and reads; it shows no window.
+' window and view state the program sets and reads; it shows no window. The state a .docx holds
+' (track changes, marked as final, zoom, comments shown) is taken from the file, and the Normal
+' template's VBA project from the Normal.dotm file (VBProject.vb).
 Imports System.Runtime.InteropServices
+Imports DocumentFormat.OpenXml.CustomProperties
+Imports DocumentFormat.OpenXml.Packaging
+Imports Wordprocessing = DocumentFormat.OpenXml.Wordprocessing
 
 Namespace Microsoft.Office.Interop.Word
 
@@ -52,6 +57,16 @@ Namespace Microsoft.Office.Interop.Word
 
         Public ReadOnly Property Options As New Options()
 
+        ''' <summary>
+        ''' The Normal template: Normal.dotm in the user's Templates folder (roaming
+        ''' Microsoft\Templates), where Word keeps the macros it records.
+        ''' </summary>
+        Public ReadOnly Property NormalTemplate As Template
+            Get
+                Return New Template(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "Templates", "Normal.dotm"))
+            End Get
+        End Property
+
         ''' <summary>Closes every document (saving them unless told not to) and ends the application.</summary>
         Public Sub Quit(Optional SaveChanges As Object = Nothing, Optional OriginalFormat As Object = Nothing, Optional RouteDocument As Object = Nothing)
             For Each document As Document In _documents.ToList()
@@ -62,6 +77,24 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Sub Activate()
         End Sub
+
+    End Class
+
+    ''' <summary>A template file and its VBA project.</summary>
+    Public Class Template
+
+        Private ReadOnly _fullName As String
+
+        Friend Sub New(fullName As String)
+            _fullName = fullName
+        End Sub
+
+        ''' <summary>The VBA project of the template file.</summary>
+        Public ReadOnly Property VBProject As Global.Microsoft.Vbe.Interop.VBProject
+            Get
+                Return New Global.Microsoft.Vbe.Interop.VBProject(_fullName)
+            End Get
+        End Property
 
     End Class
 
@@ -131,13 +164,19 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>
     ''' An open document. The file on disk is the document: saving in place keeps it, saving
-    ''' under another name copies it.
+    ''' under another name copies it. The state the file holds is taken from it when first asked
+    ''' for after it opens, and again, value by value, where the file changed it since (the
+    ''' tester's save).
     ''' </summary>
     Public Class Document
 
         Private ReadOnly _application As Application
         Private ReadOnly _documents As Documents
         Private _fullName As String
+        Private ReadOnly _state As New DocumentState()
+        ' The state as the file held it when last read, and the file's time then
+        Private _fileState As DocumentState
+        Private _fileTime As DateTime
 
         Friend Sub New(application As Application, documents As Documents, fullName As String)
             _application = application
@@ -174,9 +213,47 @@ Namespace Microsoft.Office.Interop.Word
         Public ReadOnly Property ActiveWindow As Window
         Public ReadOnly Property Subdocuments As New Subdocuments()
         Public ReadOnly Property MailMerge As MailMerge
+
+        ''' <summary>Marked as final (the custom document property _MarkAsFinal).</summary>
         Public Property Final As Boolean
+            Get
+                Return State.Final
+            End Get
+            Set(value As Boolean)
+                State.Final = value
+            End Set
+        End Property
+
+        ''' <summary>Track changes on (w:trackRevisions in the settings part).</summary>
         Public Property TrackRevisions As Boolean
+            Get
+                Return State.TrackRevisions
+            End Get
+            Set(value As Boolean)
+                State.TrackRevisions = value
+            End Set
+        End Property
+
         Public Property Saved As Boolean = True
+
+        ''' <summary>
+        ''' The state Word holds for the document, after taking what the file changed since it was
+        ''' last read: a value the program set stays as set unless the file changed it.
+        ''' </summary>
+        Friend ReadOnly Property State As DocumentState
+            Get
+                If _fullName IsNot Nothing AndAlso File.GetLastWriteTimeUtc(_fullName) <> _fileTime Then
+                    _fileTime = File.GetLastWriteTimeUtc(_fullName)
+                    Dim read As DocumentState = DocumentState.Read(_fullName)
+                    If _fileState Is Nothing OrElse read.TrackRevisions <> _fileState.TrackRevisions Then _state.TrackRevisions = read.TrackRevisions
+                    If _fileState Is Nothing OrElse read.Final <> _fileState.Final Then _state.Final = read.Final
+                    If _fileState Is Nothing OrElse read.ZoomPercentage <> _fileState.ZoomPercentage Then _state.ZoomPercentage = read.ZoomPercentage
+                    If _fileState Is Nothing OrElse read.ShowComments <> _fileState.ShowComments Then _state.ShowComments = read.ShowComments
+                    _fileState = read
+                End If
+                Return _state
+            End Get
+        End Property
 
         Public Sub Activate()
         End Sub
@@ -221,10 +298,11 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Sub New(document As Document)
             Me.Document = document
+            View = New View(document)
         End Sub
 
         Public ReadOnly Property Document As Document
-        Public ReadOnly Property View As New View()
+        Public ReadOnly Property View As View
         Public Property DisplayRulers As Boolean = True
         Public Property WindowState As WdWindowState = WdWindowState.wdWindowStateNormal
         ''' <summary>No native window exists here.</summary>
@@ -237,16 +315,83 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>The view settings of a window.</summary>
     Public Class View
+        Private ReadOnly _document As Document
+
+        Friend Sub New(document As Document)
+            _document = document
+            Zoom = New Zoom(document)
+        End Sub
+
         Public Property Type As WdViewType = WdViewType.wdPrintView
-        Public ReadOnly Property Zoom As New Zoom()
+        Public ReadOnly Property Zoom As Zoom
         Public ReadOnly Property RevisionsFilter As New RevisionsFilter()
-        Public Property ShowComments As Boolean = True
+
+        ''' <summary>Comments shown (w:revisionView w:comments in the settings part).</summary>
+        Public Property ShowComments As Boolean
+            Get
+                Return _document.State.ShowComments
+            End Get
+            Set(value As Boolean)
+                _document.State.ShowComments = value
+            End Set
+        End Property
         Public Property RevisionsBalloonSide As Integer = 1
         Public Property RevisionsBalloonShowConnectingLines As Boolean = True
     End Class
 
     Public Class Zoom
-        Public Property Percentage As Integer = 100
+        Private ReadOnly _document As Document
+
+        Friend Sub New(document As Document)
+            _document = document
+        End Sub
+
+        ''' <summary>The zoom percentage (w:zoom w:percent in the settings part).</summary>
+        Public Property Percentage As Integer
+            Get
+                Return _document.State.ZoomPercentage
+            End Get
+            Set(value As Integer)
+                _document.State.ZoomPercentage = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The state of a document that Word keeps in the .docx: the settings part (w:trackRevisions,
+    ''' w:zoom, w:revisionView) and the custom document property _MarkAsFinal.
+    ''' </summary>
+    Friend Class DocumentState
+        Public TrackRevisions As Boolean
+        Public Final As Boolean
+        Public ZoomPercentage As Integer = 100
+        Public ShowComments As Boolean = True
+
+        ''' <summary>Reads the state a .docx holds; what it leaves out has Word's default.</summary>
+        Public Shared Function Read(fileName As String) As DocumentState
+            Dim state As New DocumentState()
+            Try
+                Using document As WordprocessingDocument = WordprocessingDocument.Open(fileName, False)
+                    Dim settings As Wordprocessing.Settings = document.MainDocumentPart?.DocumentSettingsPart?.Settings
+                    If settings IsNot Nothing Then
+                        ' w:trackRevisions without w:val is on; w:revisionView without w:comments shows them
+                        Dim track As Wordprocessing.TrackRevisions = settings.GetFirstChild(Of Wordprocessing.TrackRevisions)()
+                        state.TrackRevisions = track IsNot Nothing AndAlso (track.Val Is Nothing OrElse track.Val.Value)
+                        Dim zoom As Wordprocessing.Zoom = settings.GetFirstChild(Of Wordprocessing.Zoom)()
+                        If zoom?.Percent IsNot Nothing Then
+                            state.ZoomPercentage = CInt(zoom.Percent.Value.TrimEnd("%"c))
+                        End If
+                        Dim revisionView As Wordprocessing.RevisionView = settings.GetFirstChild(Of Wordprocessing.RevisionView)()
+                        state.ShowComments = revisionView?.Comments Is Nothing OrElse revisionView.Comments.Value
+                    End If
+                    Dim markAsFinal As CustomDocumentProperty = document.CustomFilePropertiesPart?.Properties?.Elements(Of CustomDocumentProperty)().FirstOrDefault(Function(p) p.Name?.Value = "_MarkAsFinal")
+                    state.Final = markAsFinal?.VTBool IsNot Nothing AndAlso Xml.XmlConvert.ToBoolean(markAsFinal.VTBool.Text)
+                End Using
+            Catch ex As FileFormatException
+                ' No package (a .doc, an empty file): it holds none of this here; Word's defaults stay
+            End Try
+            Return state
+        End Function
     End Class
 
     Public Class RevisionsFilter
