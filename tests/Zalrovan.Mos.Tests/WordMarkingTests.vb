@@ -26,6 +26,56 @@ Public Class WordMarkingTests
         Return path
     End Function
 
+    ''' <summary>
+    ''' Writes a Normal.dotm whose VBA project (vbaProject.bin, a compound file) holds the module
+    ''' NewMacros with the code given, as MS-OVBA lays it out: the dir stream names the module and
+    ''' where its source starts; both are in code page 932, compressed as one chunk of literal tokens.
+    ''' </summary>
+    Private Shared Sub WriteNormalTemplate(path As String, code As String)
+        Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
+        Dim dir As New MemoryStream()
+        Dim record As Action(Of Integer, Byte()) =
+            Sub(id, data)
+                dir.Write(BitConverter.GetBytes(CUShort(id)), 0, 2)
+                dir.Write(BitConverter.GetBytes(data.Length), 0, 4)
+                dir.Write(data, 0, data.Length)
+            End Sub
+        record(&H3, BitConverter.GetBytes(CUShort(932)))
+        record(&HF, BitConverter.GetBytes(CUShort(1)))
+        record(&H19, sjis.GetBytes("NewMacros"))
+        record(&H1A, sjis.GetBytes("NewMacros"))
+        record(&H32, System.Text.Encoding.Unicode.GetBytes("NewMacros"))
+        record(&H31, BitConverter.GetBytes(0))
+        record(&H2B, New Byte() {})
+        record(&H10, New Byte() {})
+        Dim compressed As Func(Of Byte(), Byte()) =
+            Function(data)
+                Dim chunk As New List(Of Byte)
+                For i As Integer = 0 To data.Length - 1 Step 8
+                    chunk.Add(0)
+                    chunk.AddRange(data.Skip(i).Take(8))
+                Next
+                Return New Byte() {1}.Concat(BitConverter.GetBytes(CUShort(&HB000 Or (chunk.Count - 1)))).Concat(chunk).ToArray()
+            End Function
+
+        Using template As WordprocessingDocument = WordprocessingDocument.Create(path, WordprocessingDocumentType.MacroEnabledTemplate), project As New MemoryStream()
+            Dim main As MainDocumentPart = template.AddMainDocumentPart()
+            main.Document = New Document(New Body())
+            Using root As OpenMcdf.RootStorage = OpenMcdf.RootStorage.Create(project, OpenMcdf.Version.V3, OpenMcdf.StorageModeFlags.LeaveOpen)
+                Dim vba As OpenMcdf.Storage = root.CreateStorage("VBA")
+                For Each stream As KeyValuePair(Of String, Byte()) In {New KeyValuePair(Of String, Byte())("dir", dir.ToArray()),
+                                                                       New KeyValuePair(Of String, Byte())("NewMacros", sjis.GetBytes("Attribute VB_Name = ""NewMacros""" & vbCrLf & code & vbCrLf))}
+                    Using written As Stream = vba.CreateStream(stream.Key)
+                        Dim data As Byte() = compressed(stream.Value)
+                        written.Write(data, 0, data.Length)
+                    End Using
+                Next
+            End Using
+            project.Position = 0
+            main.AddNewPart(Of VbaProjectPart)().FeedData(project)
+        End Using
+    End Sub
+
     Private Shared Function TempFile() As String
         Return Path.Combine(Path.GetTempPath(), "mos-word-" & Guid.NewGuid().ToString("N") & ".docx")
     End Function
@@ -108,6 +158,46 @@ Public Class WordMarkingTests
         Dim document As Action(Of Body) = Sub(b) b.Append(NewParagraph("トマト"))
         Assert.True(Mark(Word2013Program, 2, 36, document, document, view:=Sub(manager) manager.Application.ActiveWindow.View.Zoom.Percentage = 120))
         Assert.False(Mark(Word2013Program, 2, 36, document, document))
+    End Sub
+
+    <Fact>
+    Public Sub Word2013MacroRecordedInTheNormalTemplate()
+        Dim done As Action(Of Body) = Sub(b) b.Append(NewParagraph("動体視力", New RunProperties(New Bold(), New Emphasis() With {.Val = EmphasisMarkValues.Comma})))
+        ' Word keeps the Normal template under the roaming folder, which Mono takes from
+        ' XDG_CONFIG_HOME; a folder of the test's own keeps the user's files out of it.
+        Dim previousConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "mos-roaming-" & Guid.NewGuid().ToString("N")))
+        Try
+            Dim normalDotm As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "Templates", "Normal.dotm")
+            Directory.CreateDirectory(Path.GetDirectoryName(normalDotm))
+            WriteNormalTemplate(normalDotm, "Sub 傍点強調()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
+            Assert.True(Mark(Word2013Program, 5, 33, done, done))
+            WriteNormalTemplate(normalDotm, "Sub 太字()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
+            Assert.False(Mark(Word2013Program, 5, 33, done, done))
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", previousConfigHome)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WordStateTheTesterSavedInTheDocument()
+        Dim document As Action(Of Body) = Sub(b) b.Append(NewParagraph("ワイン"))
+        ' The tester's save while the question runs: zoom 88 %, comments hidden and marked as
+        ' final, or the document saved with Word's defaults.
+        Dim saved As Func(Of Boolean, Action(Of Word15Manager)) =
+            Function(done) Sub(manager)
+                               Dim file As String = CreateDocument(manager.TargetFile.FullName, document, New Settings(New Zoom() With {.Percent = If(done, "88", "100")}, New RevisionView() With {.Comments = Not done}))
+                               Using package As WordprocessingDocument = WordprocessingDocument.Open(file, True)
+                                   package.AddCustomFilePropertiesPart().Properties = New CustomProperties.Properties(
+                                       New CustomProperties.CustomDocumentProperty(New VariantTypes.VTBool(If(done, "true", "false"))) With {.FormatId = "{D5CDD505-2E9C-101B-9397-08002B2CF9AE}", .PropertyId = 2, .Name = "_MarkAsFinal"})
+                               End Using
+                           End Sub
+        Assert.True(Mark(Word2013Program, 6, 30, document, document, view:=saved(True)))
+        Assert.False(Mark(Word2013Program, 6, 30, document, document, view:=saved(False)))
+        Assert.True(Mark(Word2013ExProgram, 5, 3, document, document, view:=saved(True)))
+        Assert.False(Mark(Word2013ExProgram, 5, 3, document, document, view:=saved(False)))
+        Assert.True(Mark(Word2013ExProgram, 2, 27, document, document, view:=saved(True)))
+        Assert.False(Mark(Word2013ExProgram, 2, 27, document, document, view:=saved(False)))
     End Sub
 
     <Fact>
