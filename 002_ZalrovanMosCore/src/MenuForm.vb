@@ -400,7 +400,7 @@ Public Class MenuForm
     ''' <summary>
     ''' 採点のタブの、設問ボタンが選択されたときのイベントハンドラー
     ''' </summary>
-    Private Sub MainTestResultDetailPanel_QuestionButtonClickd(sender As Object, e As QuestionButtonClickEventArgs) Handles MainTestResultDetailPanel.QuestionButtonClicked
+    Private Sub MainTestResultDetailPanel_QuestionButtonClickd(sender As Object, e As QuestionButtonClickEventArgs) Handles MainTestResultDetailPanel.QuestionButtonClickd
         ' The map is built once, on the first question button click.
         If _clickTypeTabs Is Nothing Then
             _clickTypeTabs = New Dictionary(Of QuestionButtonClickType, MarkResultForm.Tabs)()

@@ -235,6 +235,8 @@ Public Class ReportPanel
         ' Bindings are cleared first, because adding a second binding to the same property throws.
         Me.ResultPointLabel.DataBindings.Clear()
         Me.ResultPointLabel.DataBindings.Add("Text", Me.TestResultBindingSource, "Point", False)
+        ' The score's right end lies over the point bar's picture; under Mono the picture is drawn over it.
+        Me.ResultPointLabel.BringToFront()
 
         Me.ResultPointBar.DataBindings.Clear()
         Me.ResultPointBar.DataBindings.Add("Value", Me.TestResultBindingSource, "Point", False)

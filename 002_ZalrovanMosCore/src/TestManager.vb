@@ -144,6 +144,8 @@ Public Class TestManager
 
             _instructionsForm.Show()
             _commandForm.Show()
+            ' 表示でフォームが既定の位置に移るので、表示してから並べる
+            Tile()
             _commandForm.ShowFront()
             StartTimer()
         Catch ex As Exception

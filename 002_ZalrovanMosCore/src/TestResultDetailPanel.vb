@@ -72,7 +72,7 @@ Public Class TestResultDetailPanel
 
     ''' <summary>
     ''' The chosen tab is drawn white and bold like the page under it, and its page is brought to
-    ''' the front.
+    ''' the front; the section page is shown only when chosen.
     ''' </summary>
     Private Sub SelectTab(selectedLabel As TabLabel, page As Control)
         For Each label As TabLabel In New TabLabel() {Me.ResultReportTabLabel, Me.SectionTabLabel}
@@ -80,6 +80,8 @@ Public Class TestResultDetailPanel
             label.BackColor = If(isSelected, Color.White, Color.Gainsboro)
             label.Font = New Font(label.Font, If(isSelected, FontStyle.Bold, FontStyle.Regular))
         Next
+        ' Under Mono the section page stays drawn over the report unless it is hidden.
+        Me.ResultSectionPanel.Visible = page Is Me.ResultSectionPanel
         page.BringToFront()
     End Sub
 
@@ -100,7 +102,7 @@ Public Class TestResultDetailPanel
     ''' <summary>
     ''' 再挑戦、解答、動画解答のボタンが押されたときに発生します。
     ''' </summary>
-    Public Event QuestionButtonClicked(sender As Object, e As QuestionButtonClickEventArgs)
+    Public Event QuestionButtonClickd(sender As Object, e As QuestionButtonClickEventArgs)
     ''' <summary>
     ''' 印刷ボタンが押されたときに発生します。
     ''' </summary>
@@ -117,7 +119,7 @@ Public Class TestResultDetailPanel
     End Sub
 
     Private Sub ResultReportPanel_QuestionButtonClicked(sender As Object, e As QuestionButtonClickEventArgs) Handles ResultReportPanel.QuestionButtonClicked
-        RaiseEvent QuestionButtonClicked(Me, e)
+        RaiseEvent QuestionButtonClickd(Me, e)
     End Sub
 
     Private Sub ResultReportPanel_PrintButtonClicked(sender As Object, e As EventArgs) Handles ResultReportPanel.PrintButtonClicked

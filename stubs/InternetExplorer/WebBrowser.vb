@@ -2,7 +2,8 @@
 ' here: under Mono, WebBrowser.ShowPrintDialog is not implemented. Where the platform has the print
 ' dialog it is used as it is. Otherwise this shows the system print dialog for the page last
 ' navigated to and prints the page's text within the margins of Internet Explorer's page setup
-' (HKCU\Software\Microsoft\Internet Explorer\PageSetup, in inches), as Internet Explorer does.
+' (HKCU\Software\Microsoft\Internet Explorer\PageSetup, in inches), as Internet Explorer does. With
+' no printer installed it says so and prints nothing.
 Imports Microsoft.Win32
 
 Namespace InternetExplorer
@@ -12,6 +13,8 @@ Namespace InternetExplorer
     ''' </summary>
     Public Class WebBrowser
         Inherits System.Windows.Forms.WebBrowser
+
+        Private Const NoPrinterMessage As String = "プリンターがインストールされていません。印刷するには、プリンターをインストールしてください。"
 
         Private _pagePath As String
 
@@ -26,11 +29,16 @@ Namespace InternetExplorer
             Try
                 MyBase.ShowPrintDialog()
             Catch ex As NotImplementedException
-                Using document As New PageDocument(_pagePath), dialog As New PrintDialog() With {.Document = document, .UseEXDialog = True}
-                    If dialog.ShowDialog(Me) = DialogResult.OK Then
-                        document.Print()
-                    End If
-                End Using
+                Try
+                    Using document As New PageDocument(_pagePath), dialog As New PrintDialog() With {.Document = document, .UseEXDialog = True}
+                        If dialog.ShowDialog(Me) = DialogResult.OK Then
+                            document.Print()
+                        End If
+                    End Using
+                Catch noPrinter As InvalidPrinterException
+                    ' As Internet Explorer does, the user is told that no printer is installed.
+                    MessageBox.Show(Me, NoPrinterMessage, DocumentTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Try
             End Try
         End Sub
 

@@ -324,6 +324,8 @@ Public Class MenuJobTests
                     Assert.Equal(QuestionFileName(2), retry.CurrentQuestionFile.Name)
                     abort()
 
+                    ' The user picks the 分野別の結果 tab, then the section's study button.
+                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Find(Of TabLabel)(menu, "SectionTabLabel"), {EventArgs.Empty})
                     Dim formula As SectionBar = Find(Of SectionPanel)(menu, "ResultSectionPanel").Controls.OfType(Of SectionBar)().Last(Function(bar) bar.SkillName = "数式")
                     Find(Of Button)(formula, "StudyButton").PerformClick()
                     Dim study As TestContent = TestManager.Instance.CurrentTestContent

@@ -301,4 +301,24 @@ Public Class TestRunTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub EachTestOfASessionOpensWithItsFormsTiled()
+        ProgramThread.Run(
+            Sub()
+                ' The command form at the bottom of the screen, the instructions form on it.
+                Dim workingArea As Drawing.Rectangle = Screen.PrimaryScreen.WorkingArea
+                For Each run As Integer In {1, 2}
+                    Dim test As MosDataSet.TestRow = Nothing
+                    Dim data As MosDataSet = Prepare(test, 25)
+                    TestManager.Instance.StartTest(New TestContent(TestMode.Practice, test, data))
+                    Application.DoEvents()
+                    Dim instructionsForm As InstructionsForm = Application.OpenForms.OfType(Of InstructionsForm)().Single()
+                    Assert.Equal(New Drawing.Rectangle(workingArea.Left, workingArea.Bottom - OpenCommandForm.Height, workingArea.Width, OpenCommandForm.Height), OpenCommandForm.Bounds)
+                    Assert.Equal(OpenCommandForm.Top, instructionsForm.Bottom)
+
+                    PressAnswering("AbortTestButton", AddressOf Yes)
+                Next
+            End Sub)
+    End Sub
+
 End Class
