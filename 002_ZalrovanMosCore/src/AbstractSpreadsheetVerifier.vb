@@ -789,8 +789,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             Dim workTableColumn As TableColumn = workTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             Dim answerTableColumn As TableColumn = answerTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             ' Tableオブジェクト内に該当列名が存在するか比較。両方のTableに存在すれば比較続行。
-            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Value = workTable.TableColumns.Elements(Of TableColumn)().ToList().IndexOf(workTableColumn))
-            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Value = answerTable.TableColumns.Elements(Of TableColumn)().ToList().IndexOf(answerTableColumn))
+            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Value = workFilterColumns.IndexOf(workTableColumn))
+            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Value = answerFilterColumns.IndexOf(answerTableColumn))
 
             ' 比較結果がエラーなら形式誤り。
             ' 比較結果が正なら値比較。

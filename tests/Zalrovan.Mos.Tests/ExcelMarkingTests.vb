@@ -105,21 +105,28 @@ Public Class ExcelMarkingTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Writes a workbook whose sheet holds a table of the same name, styled as the answer
+    ''' (Medium9) when done and otherwise Light1.
+    ''' </summary>
+    Private Shared Function TableWorkbook(sheetName As String) As Action(Of Boolean, String)
+        Return Sub(done, file)
+                   Using workbook As New XLWorkbook()
+                       Dim sheet As IXLWorksheet = workbook.AddWorksheet(sheetName)
+                       sheet.Cell("A1").Value = "商品"
+                       sheet.Cell("B1").Value = "価格"
+                       sheet.Cell("A2").Value = "りんご"
+                       sheet.Cell("B2").Value = 120
+                       sheet.Range("A1:B2").CreateTable(sheetName).Theme = If(done, XLTableTheme.TableStyleMedium9, XLTableTheme.TableStyleLight1)
+                       workbook.SaveAs(file)
+                   End Using
+               End Sub
+    End Function
+
     <Fact>
     Public Sub TableStyleTaskPassesWithTheAnswersTableStyle()
         ' 3-07: the table 商品一覧 has the answer's table style.
-        AssertDonePassesAndUntouchedFails(3, 7,
-            Sub(done, file)
-                Using workbook As New XLWorkbook()
-                    Dim sheet As IXLWorksheet = workbook.AddWorksheet("商品一覧")
-                    sheet.Cell("A1").Value = "商品"
-                    sheet.Cell("B1").Value = "価格"
-                    sheet.Cell("A2").Value = "りんご"
-                    sheet.Cell("B2").Value = 120
-                    sheet.Range("A1:B2").CreateTable("商品一覧").Theme = If(done, XLTableTheme.TableStyleMedium9, XLTableTheme.TableStyleLight1)
-                    workbook.SaveAs(file)
-                End Using
-            End Sub)
+        AssertDonePassesAndUntouchedFails(3, 7, TableWorkbook("商品一覧"))
     End Sub
 
     <Fact>
@@ -175,18 +182,7 @@ Public Class ExcelMarkingTests
     Public Sub SecondMarkingOfAQuestionOpensTheModelAnswerAgain()
         ' 2-20 in real mode reads the practice model answer; VerifierFactory keeps the verifier
         ' for the session, so もう一度 marks with the same one.
-        Dim write As Action(Of Boolean, String) =
-            Sub(done, file)
-                Using workbook As New XLWorkbook()
-                    Dim sheet As IXLWorksheet = workbook.AddWorksheet("売上集計")
-                    sheet.Cell("A1").Value = "支店"
-                    sheet.Cell("B1").Value = "売上"
-                    sheet.Cell("A2").Value = "東京"
-                    sheet.Cell("B2").Value = 100
-                    sheet.Range("A1:B2").CreateTable("売上").Theme = If(done, XLTableTheme.TableStyleMedium9, XLTableTheme.TableStyleLight1)
-                    workbook.SaveAs(file)
-                End Using
-            End Sub
+        Dim write As Action(Of Boolean, String) = TableWorkbook("売上集計")
         Assert.True(Mark(2, 20, TestMode.Real, write, True), "first")
         Assert.True(Mark(2, 20, TestMode.Real, write, True), "second")
     End Sub
