@@ -236,6 +236,9 @@ Public Class ReportPanel
         Me.ResultPointLabel.DataBindings.Clear()
         Me.ResultPointLabel.DataBindings.Add("Text", Me.TestResultBindingSource, "Point", False)
         ' The score's right end lies over the point bar's picture; under Mono the picture is drawn over it.
+        ' Mono restacks the windows only when the label's index changes, and a test rebuilds them in
+        ' another order, so the label goes to the back first.
+        Me.ResultPointLabel.SendToBack()
         Me.ResultPointLabel.BringToFront()
 
         Me.ResultPointBar.DataBindings.Clear()

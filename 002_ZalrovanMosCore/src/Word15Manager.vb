@@ -253,8 +253,12 @@ Public Class Word15Manager
         If isMark Then
             ' 採点時のみ: 変更履歴の記録 (5_01)
             status.WordEx5_01Result = document.TrackRevisions
-            ' 採点時のみ: Normal テンプレートのマクロ (5_33)
-            status.MacroNames = GetMacroNames()
+            ' 採点時のみ: Normal テンプレートのマクロ (5_33)。読めないときは空のまま
+            Try
+                status.MacroNames = GetMacroNames()
+            Catch ex As Exception
+                LogUtility.WriteException(ex, TraceEventType.Error, "Normal テンプレートのマクロ取得")
+            End Try
         End If
         Return status
     End Function

@@ -160,23 +160,43 @@ Public Class WordMarkingTests
         Assert.False(Mark(Word2013Program, 2, 36, document, document))
     End Sub
 
-    <Fact>
-    Public Sub Word2013MacroRecordedInTheNormalTemplate()
-        Dim done As Action(Of Body) = Sub(b) b.Append(NewParagraph("動体視力", New RunProperties(New Bold(), New Emphasis() With {.Val = EmphasisMarkValues.Comma})))
-        ' Word keeps the Normal template under the roaming folder, which Mono takes from
-        ' XDG_CONFIG_HOME; a folder of the test's own keeps the user's files out of it.
+    ''' <summary>
+    ''' Runs test with the path of the Normal template. Word keeps it under the roaming folder,
+    ''' which Mono takes from XDG_CONFIG_HOME; a folder of the test's own keeps the user's files out of it.
+    ''' </summary>
+    Private Shared Sub WithNormalTemplate(test As Action(Of String))
         Dim previousConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "mos-roaming-" & Guid.NewGuid().ToString("N")))
         Try
             Dim normalDotm As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "Templates", "Normal.dotm")
             Directory.CreateDirectory(Path.GetDirectoryName(normalDotm))
-            WriteNormalTemplate(normalDotm, "Sub 傍点強調()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
-            Assert.True(Mark(Word2013Program, 5, 33, done, done))
-            WriteNormalTemplate(normalDotm, "Sub 太字()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
-            Assert.False(Mark(Word2013Program, 5, 33, done, done))
+            test(normalDotm)
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", previousConfigHome)
         End Try
+    End Sub
+
+    Private Shared ReadOnly MacroDone As Action(Of Body) = Sub(b) b.Append(NewParagraph("動体視力", New RunProperties(New Bold(), New Emphasis() With {.Val = EmphasisMarkValues.Comma})))
+
+    <Fact>
+    Public Sub Word2013MacroRecordedInTheNormalTemplate()
+        WithNormalTemplate(
+            Sub(normalDotm)
+                WriteNormalTemplate(normalDotm, "Sub 傍点強調()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
+                Assert.True(Mark(Word2013Program, 5, 33, MacroDone, MacroDone))
+                WriteNormalTemplate(normalDotm, "Sub 太字()" & vbCrLf & "    Selection.Font.Bold = True" & vbCrLf & "End Sub")
+                Assert.False(Mark(Word2013Program, 5, 33, MacroDone, MacroDone))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WordMarksTheRestWhenTheNormalTemplateCantBeRead()
+        WithNormalTemplate(
+            Sub(normalDotm)
+                File.WriteAllText(normalDotm, "not a template")
+                Assert.True(Mark(Word2013Program, 6, 30, MacroDone, MacroDone, view:=Sub(manager) manager.Application.ActiveWindow.View.Zoom.Percentage = 88))
+                Assert.False(Mark(Word2013Program, 5, 33, MacroDone, MacroDone))
+            End Sub)
     End Sub
 
     <Fact>
