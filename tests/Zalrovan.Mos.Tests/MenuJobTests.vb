@@ -751,19 +751,8 @@ Namespace My.Resources
         Friend ReadOnly Property AnswerFileNameFormat As String = "e{0}-{1}.xlsx,e{0}-{1}.xlsm"
         Friend ReadOnly Property InstructionBase As String = "<html><body><div>{0}</div><div>{1}</div><div>{2}</div><div>{3}</div></body></html>"
 
-        Friend ReadOnly Property Title As Global.System.Drawing.Bitmap
-            Get
-                Return New Global.System.Drawing.Bitmap(1, 1)
-            End Get
-        End Property
-
-        Friend ReadOnly Property MosIcon As Global.System.Drawing.Icon
-            Get
-                Using blank As New Global.System.Drawing.Bitmap(16, 16)
-                    Return Global.System.Drawing.Icon.FromHandle(blank.GetHicon())
-                End Using
-            End Get
-        End Property
+        Friend ReadOnly Property Title As New Global.System.Drawing.Bitmap(1, 1)
+        Friend ReadOnly Property MosIcon As Global.System.Drawing.Icon = Global.System.Drawing.SystemIcons.Application
     End Module
 
 End Namespace
