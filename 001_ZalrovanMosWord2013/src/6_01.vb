@@ -407,14 +407,16 @@ Public Class Verifier6_08_01
     ''' </summary>
     Private Function HasNumPicBulletTitle(numberingId As NumberingId) As Boolean
         Dim instance As NumberingInstance = WorkDocument.GetNumberingInstance(numberingId)
+        If instance Is Nothing Then Return False
         Dim abstractNumbering As AbstractNum = WorkDocument.GetAbstractNum(instance.AbstractNumId)
         Dim firstLevel As Level = abstractNumbering.Elements(Of Level)().FirstOrDefault()
         Dim indent As Indentation = firstLevel.PreviousParagraphProperties.Indentation
         ' Indents are in twips: a hanging indent of 340 is 17pt and a left indent of 1474 is
         ' 73.7pt, and both must match exactly.
-        If Not CDbl(indent.Hanging.Value) = 340 Then Return False
-        If Not CDbl(indent.Left.Value) = 1474 Then Return False
+        If indent.Hanging Is Nothing OrElse Not CDbl(indent.Hanging.Value) = 340 Then Return False
+        If indent.Left Is Nothing OrElse Not CDbl(indent.Left.Value) = 1474 Then Return False
         Dim pictureBulletId As LevelPictureBulletId = firstLevel.LevelPictureBulletId
+        If pictureBulletId Is Nothing Then Return False
         Dim pictureBullet As NumberingPictureBullet = WorkDocument.GetNumberingPictureBullet(firstLevel.LevelPictureBulletId.Val)
         Dim image As Vml.ImageData = pictureBullet.Descendants(Of Vml.ImageData)().FirstOrDefault()
         Dim title As String = image.Title.Value
