@@ -199,6 +199,10 @@ Public Class Verifier5_11_01
 
         Dim count = wShapes.Count()
 
+        If count <> aShapes.Count() Then
+            Return False
+        End If
+
         For i = 0 To (count - 1)
 
             Dim wShape = wShapes.ElementAtOrDefault(i)
@@ -395,18 +399,16 @@ Public Class Verifier5_13_01
             Return False
         End If
 
-        '折り返して文字列の後ろ(WrapSquare.WrapText)が同じことを確認する
-        Dim aWrapSquare = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.WrapSquare).FirstOrDefault()
+        '文字列の後ろ(WrapNone, Anchor.BehindDoc)が同じことを確認する
+        Dim aWrapNone = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.WrapNone).FirstOrDefault()
 
-        ' A work anchor that carries another wrap element instead of wrapSquare fails here.
-        If aWrapSquare Is Nothing Then
+        ' A work anchor that carries another wrap element instead of wrapNone fails here.
+        If aWrapNone Is Nothing Then
             Return False
         End If
 
-        Dim wWrapSquare = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.WrapSquare).FirstOrDefault()
-
-        ' WrapText holds bothSides, left, right or largest.
-        If Not IsSameVal_OpenXmlSimpleType(aWrapSquare.WrapText, wWrapSquare.WrapText) Then
+        ' BehindDoc tells behind-text apart from in-front-of-text, both saved with wrapNone.
+        If Not IsSameVal_OpenXmlSimpleType(aAnchorObject.BehindDoc, wAnchorObject.BehindDoc) Then
             Return False
         End If
 
