@@ -79,9 +79,8 @@ Public Class Verifier3_06_01
             Return False
         End If
 
-        ' The answer's base style is looked up by the learner's BasedOn reference, so the answer
-        ' must contain a style with that same ID.
-        Dim tbba As Style = AnswerDocument.GetStyle(wps.BasedOn)
+        ' The answer's base style is looked up by the answer style's own BasedOn reference.
+        Dim tbba As Style = AnswerDocument.GetStyle(ass.BasedOn)
         If Not IsSameVal_OpenXmlLeafElement(tbb.StyleName, tbba.StyleName) Then
             Return False
         End If
