@@ -37,7 +37,7 @@ Public Class Verifier3_17_01
 		If sprtTBP IsNot Nothing Then Return False
 
 		Dim listBR = WorkDocument.Body.Descendants(Of Break)()
-		Dim qBR = listBR.Where(Function(br) br.Type.Value = BreakValues.Page)
+		Dim qBR = listBR.Where(Function(br) br.Type IsNot Nothing AndAlso br.Type.Value = BreakValues.Page)
 		Dim cntBR = qBR.Count
 		' Exactly one page break in the whole body; none or several fail.
 		If Not cntBR = 1 Then Return False

@@ -133,6 +133,15 @@ Public Class WordMarkingTests
     End Sub
 
     <Fact>
+    Public Sub Word2013PageBreakBeforeTheStatementBesideALineBreak()
+        ' 3-17: one page break puts 請求明細書 on a new page; a line break (Shift+Enter) elsewhere is no page break.
+        Dim done As Action(Of Body) = Sub(b) b.Append(NewParagraph("請求書", New Break()), NewParagraph("", New Break() With {.Type = BreakValues.Page}), NewParagraph("請求明細書", New LastRenderedPageBreak()))
+        Dim untouched As Action(Of Body) = Sub(b) b.Append(NewParagraph("請求書", New Break()), NewParagraph("請求明細書"))
+        Assert.True(Mark(Word2013Program, 3, 17, done, done))
+        Assert.False(Mark(Word2013Program, 3, 17, done, untouched))
+    End Sub
+
+    <Fact>
     Public Sub Word2013PageMarginsOfTheModelAnswer()
         Dim margins As Func(Of UInt32, Action(Of Body)) =
             Function(side) Sub(b) b.Append(NewParagraph("トマト"), New SectionProperties(New PageMargin() With {.Top = 1440, .Bottom = 1440, .Left = side, .Right = side}))
