@@ -56,7 +56,8 @@ Public Class Verifier3_20_01
 
         '段落分割の内容
         Dim paragraphPropertiesBeforeSectionLast As ParagraphProperties = paragraphBeforeSectionLast.ParagraphProperties
-        ' Only the presence of properties is required here; their contents are not examined.
+        ' These properties must hold the section break that opens the column section; it is
+        ' read below.
         If paragraphPropertiesBeforeSectionLast Is Nothing Then
             Return False
         End If
@@ -72,12 +73,12 @@ Public Class Verifier3_20_01
         If sectionPropertiesBehindSectionFirst Is Nothing Then
             Return False
         End If
-        Dim sectionPropertiesBehindSectionLast As SectionProperties = paragraphPropertiesBehindSectionFirst.SectionProperties
+        Dim sectionPropertiesBehindSectionLast As SectionProperties = paragraphPropertiesBeforeSectionLast.SectionProperties
         If sectionPropertiesBehindSectionLast Is Nothing Then
             Return False
         End If
         '段組
-        Dim columns As Columns = sectionPropertiesBehindSectionLast.Elements(Of Columns)().FirstOrDefault()
+        Dim columns As Columns = sectionPropertiesBehindSectionFirst.Elements(Of Columns)().FirstOrDefault()
         If columns Is Nothing Then
             Return False
         End If
