@@ -98,9 +98,15 @@ Public Class Verifier4_12_01
     ''' </summary>
     Private Function HasNumPicBulletTitle(ByVal numberingId As NumberingId) As Boolean
         Dim numberingInstance = Me.WorkDocument.GetNumberingInstance(numberingId)
+        If numberingInstance Is Nothing Then
+            Return False
+        End If
         Dim abstractNum = Me.WorkDocument.GetAbstractNum(numberingInstance.AbstractNumId)
         Dim firstLevel = abstractNum.Elements(Of Level).FirstOrDefault()
         Dim levelPictureBulletId = firstLevel.LevelPictureBulletId
+        If levelPictureBulletId Is Nothing Then
+            Return False
+        End If
         Dim numberingPictureBullet = Me.WorkDocument.GetNumberingPictureBullet(firstLevel.LevelPictureBulletId.Val)
         Dim imageData = numberingPictureBullet.Descendants(Of DocumentFormat.OpenXml.Vml.ImageData).FirstOrDefault()
         Dim title = imageData.Title.Value
