@@ -32,7 +32,7 @@ Public Class Verifier4_19_01
         Dim beforeSectionPropInParagraph As SectionProperties = _
             WorkDocument.Body.Descendants(Of SectionProperties)().Where( _
                 Function(s As SectionProperties) _
-                    (s.RsidSect.Value = sectionProperty.RsidR.Value OrElse s.RsidSect.Value = sectionProperty.RsidSect.Value) _
+                    s.RsidSect IsNot Nothing AndAlso ((sectionProperty.RsidR IsNot Nothing AndAlso s.RsidSect.Value = sectionProperty.RsidR.Value) OrElse (sectionProperty.RsidSect IsNot Nothing AndAlso s.RsidSect.Value = sectionProperty.RsidSect.Value)) _
                     AndAlso Not s.Equals(sectionProperty)).LastOrDefault()
         If beforeSectionPropInParagraph Is Nothing Then
             beforeSectionPropInParagraph = _
