@@ -36,7 +36,13 @@ Public Class Verifier4_27_01
 
         ' Get content
         Dim tr As W.TableRow = [table].Elements(Of W.TableRow)().ElementAtOrDefault(2)
+        If tr Is Nothing Then
+            Return False
+        End If
         Dim tc As W.TableCell = tr.Elements(Of W.TableCell)().ElementAtOrDefault(1)
+        If tc Is Nothing Then
+            Return False
+        End If
 
         Dim contentBuilder As New System.Text.StringBuilder()
         For Each para As W.Paragraph In tc.Elements(Of W.Paragraph)()
@@ -57,7 +63,13 @@ Public Class Verifier4_27_01
 
         ' Get content
         Dim tr2 As W.TableRow = [table].Elements(Of W.TableRow)().ElementAtOrDefault(6)
+        If tr2 Is Nothing Then
+            Return False
+        End If
         Dim tc2 As W.TableCell = tr2.Elements(Of W.TableCell)().ElementAtOrDefault(3)
+        If tc2 Is Nothing Then
+            Return False
+        End If
 
         Dim contentBuilder2 As New System.Text.StringBuilder()
         For Each para As W.Paragraph In tc2.Elements(Of W.Paragraph)()
