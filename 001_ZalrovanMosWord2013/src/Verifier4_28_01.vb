@@ -44,6 +44,9 @@ Public Class Verifier4_28_01
         End If
 
         Dim targetIndex As Integer = WorkDocument.Body.ChildElements.IndexOf(targetGraphicPara)
+        If targetIndex < 0 Then
+            Return False
+        End If
         Dim nextElement As DocumentFormat.OpenXml.OpenXmlElement = WorkDocument.Body.ChildElements(targetIndex + 1)
 
         ' The caption must be immediately followed by a body-level table, that is, placed
