@@ -73,7 +73,7 @@ Public Class Verifier5_32_01
         ' Endnotes.EndnotePosition が存在する場合、文書の末尾であることの検証を行う。
         ' 存在しない場合、スキップする。
         Dim documentEndNoteProperty As EndnoteDocumentWideProperties = GetEndnoteDocumentWideProperties(WorkDocument)
-        If Not IsNothing(documentEndNoteProperty.EndnotePosition) AndAlso Not documentEndNoteProperty.EndnotePosition.Val.Value = EndnotePositionValues.DocumentEnd Then
+        If Not IsNothing(documentEndNoteProperty) AndAlso Not IsNothing(documentEndNoteProperty.EndnotePosition) AndAlso Not documentEndNoteProperty.EndnotePosition.Val.Value = EndnotePositionValues.DocumentEnd Then
             Return False
         End If
 
