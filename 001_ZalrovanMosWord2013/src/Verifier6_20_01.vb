@@ -78,7 +78,7 @@ Public Class Verifier6_20_01
 
             'テキスト枠直下のパラグラフを取得する
             Dim workSelectPrgIndex As Integer = WorkDocument.Body.Elements(Of Paragraph).IndexOf(workSelectedPrg)
-            Dim workAfterPrg As Paragraph = WorkDocument.Body.Elements(Of Paragraph).ElementAt(workSelectPrgIndex + 1)
+            Dim workAfterPrg As Paragraph = If(workSelectPrgIndex < 0, Nothing, WorkDocument.Body.Elements(Of Paragraph).ElementAt(workSelectPrgIndex + 1))
 
             If workParagraph Is Nothing Then
                 Return False
