@@ -133,7 +133,7 @@ Public Class Verifier7_12_01
             ' The diagram must sit in the body paragraph immediately after this heading
             ' paragraph.
             Dim paragraph_Work_REF_Next As Paragraph =
-                paragraphs.ElementAt(num + 1)
+                If(num < 0, Nothing, paragraphs.ElementAt(num + 1))
 
             If paragraph_Work Is Nothing OrElse
                paragraph_Work_REF_Next Is Nothing Then
