@@ -100,7 +100,7 @@ Public Class Verifier7_13_01
         For i As Integer = 0 To (answerShapeCount - 1)
             Dim workShapeProperties As ShapeProperties = workeShapes.ElementAtOrDefault(i).ShapeProperties
             Dim sp As A.PresetGeometry = workShapeProperties.Elements(Of A.PresetGeometry).FirstOrDefault
-            If IgnoreShapeTypeValues.Contains(sp.Preset.Value) Then
+            If sp IsNot Nothing AndAlso IgnoreShapeTypeValues.Contains(sp.Preset.Value) Then
                 Continue For
             End If
 
