@@ -39,6 +39,8 @@ Public Class Verifier7_16_01
         ' anchor and fails here.
         Dim workAnchor As DW.Anchor = workDrawing.Descendants(Of DW.Anchor)().FirstOrDefault
         If workAnchor Is Nothing Then Return False
+        If workAnchor.GetFirstChild(Of DW.WrapNone)() Is Nothing Then Return False
+        If workAnchor.BehindDoc IsNot Nothing AndAlso workAnchor.BehindDoc.Value Then Return False
         Dim answerAnchor As DW.Anchor = answerDrawing.Descendants(Of DW.Anchor)().FirstOrDefault
         Dim workHorizontalPosition As DW.HorizontalPosition = workAnchor.Descendants(Of DW.HorizontalPosition).FirstOrDefault
         If workHorizontalPosition Is Nothing Then Return False
