@@ -116,14 +116,14 @@ Public Class Verifier7_17_01
 
   ''' <summary>
   ''' Returns the first drawing in the body that has a rectangle preset geometry anywhere inside
-  ''' it, or Nothing if there is none.
+  ''' it and holds text box content, or Nothing if there is none.
   ''' </summary>
   Private Function GetRectangleDrawing(ByVal document As WordprocessingDocument) As Drawing
     For Each drawing As Drawing In document.Body.Descendants(Of Drawing)
       'プリセット図形名取得
       Dim presetGeometry As A.PresetGeometry =
               drawing.Descendants(Of A.PresetGeometry)().Where(Function(p) p.Preset.Value = A.ShapeTypeValues.Rectangle).FirstOrDefault
-      If presetGeometry Is Nothing Then
+      If presetGeometry Is Nothing OrElse Not drawing.Descendants(Of TextBoxContent).Any() Then
         Continue For
       End If
       Return drawing
