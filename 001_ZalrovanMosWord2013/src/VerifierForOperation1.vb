@@ -219,7 +219,7 @@ Public Class Verifier1_07_01
            If prop Is Nothing Then
                Return False
            End If
-           If prop.SpacingBetweenLines Is Nothing Then
+           If prop.SpacingBetweenLines Is Nothing OrElse prop.SpacingBetweenLines.Line Is Nothing Then
                Return False
            Else
                Dim prop2 = answerP.Elements(Of ParagraphProperties).FirstOrDefault
