@@ -459,7 +459,7 @@ Public MustInherit Class AbstractOfficeManager
             If (childWindowProcessId = pProcess) Then
                 Exit While
             End If
-            childWindowHandle = User32APIUtility.FindWindowEx(IntPtr.Zero, childWindowHandle, className, String.Empty)
+            childWindowHandle = User32APIUtility.FindWindowEx(IntPtr.Zero, childWindowHandle, className, Nothing)
         End While
         Return childWindowHandle
     End Function
