@@ -224,6 +224,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             ' Only x14 rules whose type is in this list are counted and compared. Rules of any
             ' other type in the x14 part are ignored.
             expectedTypes.Add(ConditionalFormatValues.DataBar)
+            expectedTypes.Add(ConditionalFormatValues.IconSet)
 
             ' 比較対象の条件付き書式の規則
             Dim exCondFmtRules = expression2010.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.ConditionalFormattingRule).Where(Function(cfr) expectedTypes.Contains(cfr.Type.Value)).OrderBy(Function(cfr) cfr.Priority.Value)
