@@ -119,7 +119,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             Dim workInnerText As String = workComment.InnerText
             Dim answerInnerText As String = answerComment.InnerText
             Dim workAuthor As Author = WorkDocument.GetAuthorOfComment(sheetIndex, workComment)
-            Dim answerAuthor As Author = AnswerDocument.GetAuthorOfComment(answerSheetIndex, workComment)
+            Dim answerAuthor As Author = AnswerDocument.GetAuthorOfComment(answerSheetIndex, answerComment)
             If Not workAuthor Is Nothing Then
                 ' Regex.Escape makes characters in the author name literal, and the anchor strips
                 ' only a leading "Name:" prefix, so "Author:Check" becomes "Check" while a later
@@ -250,7 +250,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         If IsExistEither(workTitleAttribute.LocalName, answerTitleAttribute.LocalName) Then Return False
 
         ' Equals is ordinal, so the alt text must match in case and spacing.
-        If Not workTitleAttribute.Value.Equals(answerTitleAttribute.Value) Then Return False
+        If Not String.Equals(workTitleAttribute.Value, answerTitleAttribute.Value) Then Return False
 
         Return True
     End Function
