@@ -62,6 +62,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             Return False
         ElseIf Me.IsExistEither(work.ParentId, answer.ParentId) Then
             Return False
+        ElseIf Me.IsSameVal_OpenXmlSimpleType(work.ParentId, answer.ParentId) = False Then
+            Return False
         Else
             ' Every grouping setting must match, including the interval, auto start and end,
             ' and the date and number bounds, so a group that differs only in its interval
@@ -193,6 +195,9 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
                 For i As Integer = 0 To workInputCellsList.Count - 1
                     Dim work_inputCells As InputCells = workInputCellsList.ElementAtOrDefault(i)
                     Dim answer_inputCells As InputCells = answerInputCellsList.ElementAtOrDefault(i)
+                    If Me.IsSameInputCells(work_inputCells, answer_inputCells) = False Then
+                        Return False
+                    End If
                 Next
             End If
 
