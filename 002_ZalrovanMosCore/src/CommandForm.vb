@@ -161,7 +161,10 @@ Public Class CommandForm
       ' The timer stays stopped while the Office check and the confirmation run, so neither
       ' counts toward elapsed time. If the candidate confirms, the timer is left stopped for the
       ' AbortTestClicked handler.
-      If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then Return
+      If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then
+        TestManager.Instance.StartTimer()
+        Return
+      End If
       Dim ret As DialogResult = MessageBox.Show(
         My.Resources.MessageAbortTest, Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
       If ret = DialogResult.Yes Then
@@ -185,7 +188,10 @@ Public Class CommandForm
 
   Private Sub TileButton_Click(sender As Object, e As EventArgs) Handles TileButton.Click
     TestManager.Instance.StopTimer()
-    If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then Return
+    If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then
+      TestManager.Instance.StartTimer()
+      Return
+    End If
     RaiseEvent TileClicked(Me, e)
     TestManager.Instance.StartTimer()
   End Sub
@@ -194,7 +200,10 @@ Public Class CommandForm
     Try
       Me.ButtonsFlowLayoutPanel.Enabled = False
       TestManager.Instance.StopTimer()
-      If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then Return
+      If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then
+        TestManager.Instance.StartTimer()
+        Return
+      End If
       ' Practice mode resets at once with no confirmation, and the timer stays stopped for the
       ' ResetClicked handler.
       If Me._testMode = TestMode.Practice Then
