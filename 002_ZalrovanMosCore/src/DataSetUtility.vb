@@ -49,7 +49,7 @@ Public Class DataSetUtility
                 dataSet.TestResult.TestResultIdColumn.AutoIncrementSeed = CType(testResultRow.TestResultId - 1, Long)
             End If
 
-            Dim minTestResultDetailRow = dataSet.TestResultDetail.Select("TestResultId = Min(TestResultId)").FirstOrDefault()
+            Dim minTestResultDetailRow = dataSet.TestResultDetail.Select("TestResultDetailId = Min(TestResultDetailId)").FirstOrDefault()
             If minTestResultDetailRow IsNot Nothing Then
                 Dim testResultDetailRow As MosDataSet.TestResultDetailRow = _
                     CType(minTestResultDetailRow, MosDataSet.TestResultDetailRow)
