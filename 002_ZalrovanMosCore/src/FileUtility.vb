@@ -240,10 +240,11 @@ Public Class FileUtility
         End If
 
         Try
-            Dim process As Process = Global.System.Diagnostics.Process.Start(startInfo)
-            ' When waitExit is set, the calling thread blocks until the process ends; on the
-            ' UI thread the form stops responding meanwhile.
-            If waitExit Then process.WaitForExit()
+            Using process As Process = Global.System.Diagnostics.Process.Start(startInfo)
+                ' When waitExit is set, the calling thread blocks until the process ends; on the
+                ' UI thread the form stops responding meanwhile.
+                If waitExit Then process.WaitForExit()
+            End Using
         Catch ex As System.ComponentModel.Win32Exception
             Return False
         End Try
@@ -457,7 +458,9 @@ Public Class FileUtility
         Dim versionText As String = String.Empty
         Try
             ' Any failure to open or read the Version file returns the fallback version.
-            versionText = GetVersionFileInfo.OpenText.ReadToEnd
+            Using reader As StreamReader = GetVersionFileInfo.OpenText
+                versionText = reader.ReadToEnd
+            End Using
         Catch
             Return "5.00.1000.00"
         End Try
@@ -859,7 +862,7 @@ Public Class FileUtility
 
         ' The move is skipped when there is no source file, or when both paths point to the
         ' same file, so that the delete does not remove the only copy.
-        If fromFileInfo.Exists AndAlso (Not fromFileInfo.FullName.Equals(toFileInfo.FullName)) Then
+        If fromFileInfo.Exists AndAlso (Not fromFileInfo.FullName.Equals(toFileInfo.FullName, StringComparison.OrdinalIgnoreCase)) Then
             If toFileInfo.Exists Then toFileInfo.Delete()
             ' FileInfo.MoveTo throws when the destination exists, which is why the existing
             ' target is deleted just before the move.

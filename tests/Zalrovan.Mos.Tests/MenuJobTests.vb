@@ -500,6 +500,9 @@ Public Class MenuJobTests
                         Assert.Equal("花子", SettingUtility.Instance.UserName)
                         Assert.True(File.Exists(Path.Combine(newFolder, FileUtility.ResultDataFileName)))
                         Assert.False(File.Exists(Path.Combine(oldFolder, FileUtility.ResultDataFileName)))
+                        ' The same folder named in other letter case keeps its results.
+                        settingsChanged("ResultDatSavePath", newFolder.ToUpperInvariant())
+                        Assert.True(File.Exists(Path.Combine(newFolder, FileUtility.ResultDataFileName)))
                     Finally
                         CloseMenu(menu)
                     End Try
