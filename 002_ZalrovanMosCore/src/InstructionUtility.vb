@@ -201,9 +201,11 @@ Public Class InstructionUtility
                 ' the Sort of this test.
                 tRow = sampleGroup.TestRow
                 content = sampleGroup.Name
-                If sampleGroup.GetQuestionRows().Count = 0 Then
-                    ' currentGroup must already be set, so in Number order an image of a group
-                    ' without questions has to come after one of a group with questions.
+                If sampleGroup.GetQuestionRows().Count = 0 AndAlso currentGroup Is Nothing Then
+                    samplePart.AppendLine(String.Format(NoGroupSampleFormat, result.TestResultImageId, sampleGroup.Name, tRow.Sort, result.Name))
+                ElseIf sampleGroup.GetQuestionRows().Count = 0 Then
+                    ' An image of a group without questions links back to the current group when
+                    ' one is set; before that it is written without a link.
                     samplePart.AppendLine(String.Format(SampleFormat, result.TestResultImageId, currentGroup.QuestionGroupId, sampleGroup.Name, tRow.Sort, result.Name))
                 Else
                     samplePart.AppendLine(String.Format(SampleFormat, result.TestResultImageId, sampleGroup.QuestionGroupId, sampleGroup.Name, tRow.Sort, result.Name))
@@ -353,7 +355,9 @@ Public Class InstructionUtility
                 End If
             Else
                 tRow = sampleGroup.TestRow
-                If sampleGroup.GetQuestionRows().Count = 0 Then
+                If sampleGroup.GetQuestionRows().Count = 0 AndAlso currentGroup Is Nothing Then
+                    samplePart.AppendLine(String.Format(NoGroupSampleFormat, result.TestResultImageId, sampleGroup.Name, tRow.Sort, result.Name))
+                ElseIf sampleGroup.GetQuestionRows().Count = 0 Then
                     samplePart.AppendLine(String.Format(SampleFormat, result.TestResultImageId, currentGroup.QuestionGroupId, sampleGroup.Name, tRow.Sort, result.Name))
                 Else
                     samplePart.AppendLine(String.Format(SampleFormat, result.TestResultImageId, sampleGroup.QuestionGroupId, sampleGroup.Name, tRow.Sort, result.Name))
