@@ -185,7 +185,7 @@ Public Class MenuForm
     Private Sub UpdateManager_UpdateInfoChanged(sender As Object, e As EventArgs)
 
         If UpdateManager.Instance.UpdateInfo Is Nothing Then
-            Me.UpdateButton.Text = "更新プログラムの確認"
+            SetUpdateButtonText("更新プログラムの確認")
         Else
             ' The row count is shown in parentheses. 3 rows gives "更新プログラムの確認 (3)", and 0 rows
             ' gives the plain label.
