@@ -109,7 +109,7 @@ Public Class MovieUtility
             filePath = Path.Combine(folderInfo.FullName, FileName)
             targetFileInfo = New FileInfo(filePath)
             If Not targetFileInfo.Exists Then
-                Exit For
+                Continue For
             End If
 
             Return targetFileInfo
