@@ -53,7 +53,7 @@ Public Class NtDllAPIUtility
     ''' <remarks>
     ''' RtlGetVersionの引数で使用する構造体
     ''' </remarks>
-    <StructLayout(LayoutKind.Sequential)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
     Public Class RTL_OSVERSIONINFOEXW
         ''' <summary>
         ''' Fields are marshalled in declaration order, so their order and types must match the
