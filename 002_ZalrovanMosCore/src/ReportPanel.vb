@@ -354,6 +354,9 @@ Public Class ReportPanel
     Private Sub ResultDataGridView_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles ResultDataGridView.CellFormatting
 
         Static blank As Long = 0 '    1行の高さを取得  行数計算用変数として利用
+        Static groupRowImage As Image = New Bitmap(1, 1)
+        Static boldFont As Font = Nothing
+        Static boldBaseFont As Font = Nothing
 
         Dim columnName As String
 
@@ -383,21 +386,25 @@ Public Class ReportPanel
         If isSuccessValue Is DBNull.Value Then
             '問題選択不可項目設定
             e.CellStyle.BackColor = Color.FromArgb(255, 237, 238, 240)
+            If boldFont Is Nothing OrElse Not e.CellStyle.Font.Equals(boldBaseFont) Then
+                boldBaseFont = e.CellStyle.Font
+                boldFont = New Font(e.CellStyle.Font, FontStyle.Bold)
+            End If
 
             'コラム名判定
             Select Case columnName
                 Case ReportPanel.Columns.IsSuccessColumn.ToString
                     ' A 1x1 bitmap replaces the column's NullValue image, so group rows show no
                     ' mark.
-                    e.Value = New Bitmap(1, 1)
+                    e.Value = groupRowImage
                     e.FormattingApplied = True
                 Case ReportPanel.Columns.TargetNameColumn.ToString
                     ''太文字(20110720)
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = boldFont
                     e.FormattingApplied = True
                 Case ReportPanel.Columns.ContextColumn.ToString
                     ''太文字(20110720)
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = boldFont
                     e.FormattingApplied = True
             End Select
 
@@ -483,8 +490,11 @@ Public Class ReportPanel
         Dim dataGridView As DataGridView = DirectCast(sender, DataGridView)
 
         Dim isEnabled As Boolean = False
-        ' With no selected row, the buttons keep whatever state they had before.
+        ' With no selected row, the three question buttons are disabled.
         If dataGridView.SelectedRows.Count = 0 Then
+            Me.ViewMovieButton.Enabled = False
+            Me.RetryButton.Enabled = False
+            Me.ViewAnswerButton.Enabled = False
 
             Return
 
