@@ -84,6 +84,15 @@ Public Class SectionPanel
 
   Private Sub SetupSectionBars(dataSource As MosDataSet)
 
+    If _bars IsNot Nothing Then
+      For Each oldBar As SectionBar In _bars.Values
+        RemoveHandler oldBar.StudyButton_Clicked, AddressOf StudyButton_Click
+        Me.Controls.Remove(oldBar)
+        oldBar.Dispose()
+      Next
+      _bars = Nothing
+    End If
+
     If dataSource Is Nothing Then Exit Sub
     If Me.TestResult Is Nothing Then Exit Sub
 
