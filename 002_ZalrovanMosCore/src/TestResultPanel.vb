@@ -237,6 +237,7 @@ Public Class TestResultPanel
 
         ' The loop ends only when the save returns True or the user chooses Cancel after an
         ' IOException; any other exception is thrown on to the caller.
+        Dim isDeleted As Boolean = False
         While True
             Try
                 If Not FileUtility.HasEnoughSpaceAndReady(ResultDataPath) Then
@@ -244,7 +245,7 @@ Public Class TestResultPanel
                 End If
 
                 ' クリックされた位置を判定する
-                If hti.Type = DataGridViewHitTestType.Cell AndAlso Not SelectedTestResult Is Nothing Then
+                If Not isDeleted AndAlso hti.Type = DataGridViewHitTestType.Cell AndAlso Not SelectedTestResult Is Nothing Then
                     ' 選択された行のレコードを取得し削除フラグを立てる
                     For Each testResultDetailRow As MosDataSet.TestResultDetailRow In SelectedTestResult.GetTestResultDetailRows
                         ' The detail rows of the result are marked deleted before the result row
@@ -253,6 +254,7 @@ Public Class TestResultPanel
                     Next
 
                     SelectedTestResult.Delete()
+                    isDeleted = True
                 End If
 
                 ' リソースデータファイルの書き込み処理
@@ -438,8 +440,9 @@ Public Class TestResultPanel
             cellLocation.Offset(8, 8)
             Dim buttonSize As Size = New Size(cellBounds.Size.Width - 16 - 5, cellBounds.Size.Height - 16)
             Dim cellBoundsRect As Rectangle = New Rectangle(cellLocation, buttonSize)
-            Dim buttonFont As New Font("Meiryo UI", 10)
-            ButtonRenderer.DrawButton(graphics, cellBoundsRect, "削除", buttonFont, False, Windows.Forms.VisualStyles.PushButtonState.Normal)
+            Using buttonFont As New Font("Meiryo UI", 10)
+                ButtonRenderer.DrawButton(graphics, cellBoundsRect, "削除", buttonFont, False, Windows.Forms.VisualStyles.PushButtonState.Normal)
+            End Using
 
         End Sub
 
