@@ -11,6 +11,10 @@ Public Class User32APIUtility
     <DllImport("shell32.dll")>
     Private Shared Function SHGetStockIconInfo(siid As UInteger, uFlags As UInteger, ByRef sii As SHSTOCKICONINFO) As Integer
     End Function
+
+    <DllImport("user32.dll", SetLastError:=True)>
+    Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+    End Function
 #End Region
 
     ''' <summary>
@@ -202,6 +206,21 @@ ByVal lpWindowName As String) As IntPtr
                 ByVal hwnd As Long
             ) As Long
 
+    Private Declare Function GetSystemMenuNative Lib "user32" Alias "GetSystemMenu" (
+            ByVal hwnd As IntPtr,
+            ByVal bRevert As Integer
+        ) As IntPtr
+
+    Private Declare Function DeleteMenuNative Lib "user32" Alias "DeleteMenu" (
+            ByVal hMenu As IntPtr,
+            ByVal nPosition As Integer,
+            ByVal wFlags As Integer
+        ) As Integer
+
+    Private Declare Function DrawMenuBarNative Lib "user32" Alias "DrawMenuBar" (
+            ByVal hwnd As IntPtr
+        ) As Integer
+
     ''' <summary>
     ''' These are special hWndInsertAfter values for SetWindowPos, not real window handles.
     ''' </summary>
@@ -264,27 +283,31 @@ ByVal lpWindowName As String) As IntPtr
             Marshal.ThrowExceptionForHR(res)
         End If
 
-        Return Icon.FromHandle(sii.hIcon)
+        Dim shield As Icon = Icon.FromHandle(sii.hIcon)
+        Dim result As Icon = CType(shield.Clone(), Icon)
+        shield.Dispose()
+        DestroyIcon(sii.hIcon)
+        Return result
     End Function
 
     ''' <summary>
     ''' Removes Close from the window's system menu.
     ''' </summary>
     Public Shared Sub UserForm_Initialize(ByVal hwnd As Long)
-        Dim lngSysMenu As Long
+        Dim lngSysMenu As IntPtr
         Dim lngReturn As Long
         Dim strClass As String
 
         strClass = "ThunderDFrame"
 
         'get the current system menu of the userform
-        lngSysMenu = GetSystemMenu(hwnd, 0)
+        lngSysMenu = GetSystemMenuNative(New IntPtr(hwnd), 0)
 
         'delete the close option from the system menu
-        lngReturn = DeleteMenu(lngSysMenu, SC_CLOSE, MF_BYCOMMAND)
+        lngReturn = DeleteMenuNative(lngSysMenu, CInt(SC_CLOSE), CInt(MF_BYCOMMAND))
 
         'refresh the userforms menubar
-        lngReturn = DrawMenuBar(hwnd)
+        lngReturn = DrawMenuBarNative(New IntPtr(hwnd))
     End Sub
 
 End Class
