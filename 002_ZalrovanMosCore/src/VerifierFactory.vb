@@ -94,6 +94,7 @@ Public Class VerifierFactory
                         Next
                     Next
                 Next
+                _verifiers.Clear()
 
             End If
 
