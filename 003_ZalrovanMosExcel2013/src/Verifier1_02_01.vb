@@ -111,7 +111,7 @@ Public Class Verifier1_02_01
 
     ''' <summary>
     ''' Passes unless a listed column has BestFit set to True. A column with no definition or no
-    ''' BestFit ends the check with True.
+    ''' BestFit is skipped.
     ''' </summary>
     Protected Overrides Function VerifyInnerMistake() As Boolean
         'NGは「書式なしの設定」を設定されていないことのチェック
@@ -119,11 +119,11 @@ Public Class Verifier1_02_01
             Dim workColumn = WorkDocument.GetColumn(0, column)
             Dim answerColumn = AnswerDocument.GetColumn(0, column)
             If workColumn Is Nothing Then
-                Return True
+                Continue For
             End If
 
             If workColumn.BestFit Is Nothing Then
-                Return True
+                Continue For
             End If
 
             If workColumn.BestFit.Value Then
