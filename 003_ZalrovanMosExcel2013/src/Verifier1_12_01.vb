@@ -37,7 +37,7 @@ Public Class Verifier1_12_01
         Dim aCellAlignment As Alignment = AnswerDocument.GetCellAlignment(SheetIndex, 1, 1)
 
         '文字列の配置
-        If wCellAlignment.Horizontal.HasValue Then
+        If wCellAlignment.Horizontal IsNot Nothing AndAlso wCellAlignment.Horizontal.HasValue Then
             ' Horizontal alignment is compared only when the work sets it, so an unset value
             ' passes.
             If wCellAlignment.Horizontal.Value <> aCellAlignment.Horizontal.Value Then
@@ -110,7 +110,7 @@ Public Class Verifier1_12_01
         End If
 
         ' The Color element must match the answer, and then its Rgb value must match as well.
-        If IsSameVal_OpenXmlSimpleType(Of HexBinaryValue)(wCellFont.Color.Rgb, aCellFont.Color.Rgb) = False Then
+        If wCellFont.Color IsNot Nothing AndAlso aCellFont.Color IsNot Nothing AndAlso IsSameVal_OpenXmlSimpleType(Of HexBinaryValue)(wCellFont.Color.Rgb, aCellFont.Color.Rgb) = False Then
             Return False
         End If
 
