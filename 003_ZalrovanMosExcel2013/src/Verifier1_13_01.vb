@@ -92,7 +92,7 @@ Public Class Verifier1_13_01
         If arg0 Is Nothing OrElse arg1 Is Nothing Then Return False
 
         ' 水平位置
-        If arg0.Horizontal.HasValue AndAlso arg1.Horizontal.HasValue Then
+        If arg0.Horizontal IsNot Nothing AndAlso arg1.Horizontal IsNot Nothing AndAlso arg0.Horizontal.HasValue AndAlso arg1.Horizontal.HasValue Then
             ' Horizontal alignment is compared only when both sides set it, so a side that
             ' leaves it unset passes.
             If arg0.Horizontal.Value <> arg1.Horizontal.Value Then
