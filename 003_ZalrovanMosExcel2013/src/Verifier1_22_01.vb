@@ -96,7 +96,7 @@ Public Class Verifier1_22_01
             End If
             ' Any filter column whose button is hidden fails the check.
             For Each workFilterColumn As FilterColumn In workAutoFilter.Elements(Of FilterColumn)()
-                If workFilterColumn.HiddenButton.Value Then
+                If workFilterColumn.HiddenButton IsNot Nothing AndAlso workFilterColumn.HiddenButton.Value Then
                     Return False
                 End If
             Next
