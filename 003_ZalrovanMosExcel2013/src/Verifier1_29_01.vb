@@ -76,8 +76,8 @@ Public Class Verifier1_29_01
         Dim answerCrosses As Crosses = answerValueAxis.Descendants(Of Crosses)().FirstOrDefault()
         Dim answerCrossBetween As CrossBetween = answerValueAxis.Descendants(Of CrossBetween).FirstOrDefault()
         Dim answerCrossesAt As CrossesAt = answerValueAxis.Descendants(Of CrossesAt).FirstOrDefault()
-        Dim answerLabelAlignment As LabelAlignment = answerValueAxis.Descendants(Of LabelAlignment).FirstOrDefault()
-        Dim answerNoMultiLevelLabel As NoMultiLevelLabels = answerValueAxis.Descendants(Of NoMultiLevelLabels).FirstOrDefault()
+        Dim answerLabelAlignment As LabelAlignment = answerCategoryAxis.Descendants(Of LabelAlignment).FirstOrDefault()
+        Dim answerNoMultiLevelLabel As NoMultiLevelLabels = answerCategoryAxis.Descendants(Of NoMultiLevelLabels).FirstOrDefault()
 
 
         For Each workCategoryAxis In workCategoryAxises
@@ -132,12 +132,12 @@ Public Class Verifier1_29_01
                 Continue For
             End If
 
-            Dim workLabelAlignment As LabelAlignment = workValueAxis.Descendants(Of LabelAlignment).FirstOrDefault()
+            Dim workLabelAlignment As LabelAlignment = workCategoryAxis.Descendants(Of LabelAlignment).FirstOrDefault()
             If Not IsSameVal_OpenXmlLeafElement(workLabelAlignment, answerLabelAlignment) Then
                 Continue For
             End If
 
-            Dim workNoMultiLevelLabel As NoMultiLevelLabels = workValueAxis.Descendants(Of NoMultiLevelLabels).FirstOrDefault()
+            Dim workNoMultiLevelLabel As NoMultiLevelLabels = workCategoryAxis.Descendants(Of NoMultiLevelLabels).FirstOrDefault()
             If Not IsSameVal_OpenXmlLeafElement(workNoMultiLevelLabel, answerNoMultiLevelLabel) Then
                 Continue For
             End If
