@@ -129,9 +129,9 @@ Public Class Verifier1_31_01
     ''' <param name="arg1">グラフ２</param>
     Private Function IsSameDataLabel(arg0 As BarChart, arg1 As BarChart) As Boolean
         ' Either label may be Nothing, and the helpers then treat every flag as equal.
-        Dim dataLabel0 As DataLabel = (From dataLabel As DataLabel In arg0.Descendants(Of DataLabel)()
+        Dim dataLabel0 As DataLabels = (From dataLabel As DataLabels In arg0.Descendants(Of DataLabels)()
                                        Select dataLabel).FirstOrDefault()
-        Dim dataLabel1 As DataLabel = (From dataLabel As DataLabel In arg1.Descendants(Of DataLabel)()
+        Dim dataLabel1 As DataLabels = (From dataLabel As DataLabels In arg1.Descendants(Of DataLabels)()
                                        Select dataLabel).FirstOrDefault()
 
         ' A flag missing on either side counts as a match. Only two explicit, differing values
@@ -177,9 +177,9 @@ Public Class Verifier1_31_01
         End If
 
         ' 目盛線
-        Dim majorGridlines0 As MajorGridlines = (From majorGridlines As MajorGridlines In arg0.Descendants(Of MajorGridlines)()
+        Dim majorGridlines0 As MajorGridlines = (From majorGridlines As MajorGridlines In arg0.Parent.Descendants(Of ValueAxis)().SelectMany(Function(axis) axis.Elements(Of MajorGridlines)())
                                                  Select majorGridlines).FirstOrDefault()
-        Dim majorGridlines1 As MajorGridlines = (From majorGridlines As MajorGridlines In arg1.Descendants(Of MajorGridlines)()
+        Dim majorGridlines1 As MajorGridlines = (From majorGridlines As MajorGridlines In arg1.Parent.Descendants(Of ValueAxis)().SelectMany(Function(axis) axis.Elements(Of MajorGridlines)())
                                                  Select majorGridlines).FirstOrDefault()
 
         If majorGridlines0 Is Nothing AndAlso majorGridlines1 Is Nothing Then
