@@ -48,7 +48,7 @@ Public Class Verifier2_22_01
 
         ' 8行目の書式
         Dim work = WorkDocument.GetRow(work_sheet_index, 8)
-        Dim exp = AnswerDocument.GetRow(work_sheet_index, 8)
+        Dim exp = AnswerDocument.GetRow(answer_sheet_index, 8)
         If IsExistEither(work, exp) Then
             Return False
         End If
