@@ -30,8 +30,7 @@ Public Class Verifier3_19_01
         '要件5
         For columnNumber As Integer = columnNumberD To columnNumberF
             For rowNumber As Integer = 9 To 13
-                If Me.IsSameCellStyle(workSheetIndex, rowNumber, columnNumber, Me.ExpectedNumberFormats) Then
-                End If
+                If Not Me.IsSameCellStyle(workSheetIndex, rowNumber, columnNumber, Me.ExpectedNumberFormats) Then Return False
             Next
         Next
 

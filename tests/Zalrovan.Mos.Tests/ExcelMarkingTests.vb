@@ -105,6 +105,23 @@ Public Class ExcelMarkingTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub CurrencyAndNumberFormatTaskChecksEveryAmountCell()
+        ' 3-19: B6 shows a yen format and D9:F13 the thousands separator; amounts left in the
+        ' standard format fail even with B6 done.
+        AssertDonePassesAndUntouchedFails(3, 19,
+            Sub(done, file)
+                Using workbook As New XLWorkbook()
+                    Dim sheet As IXLWorksheet = workbook.AddWorksheet("請求書")
+                    sheet.Cell("B6").Value = 52000
+                    sheet.Cell("B6").Style.NumberFormat.Format = """¥""#,##0_);\(""¥""#,##0\)"
+                    sheet.Range("D9:F13").Value = 1200
+                    If done Then sheet.Range("D9:F13").Style.NumberFormat.Format = "#,##0_ "
+                    workbook.SaveAs(file)
+                End Using
+            End Sub)
+    End Sub
+
     ''' <summary>
     ''' Writes a workbook whose sheet holds a table of the same name, styled as the answer
     ''' (Medium9) when done and otherwise Light1.
