@@ -21,7 +21,7 @@ Public Class Verifier5_31_01
 
         'テーブル情報
         Dim _questionTbl = WorkDocument.GetTables(sheetIndex).FirstOrDefault(Function(t) t.Reference.Value.Equals("A3:F23"))
-        Dim _answerTbl = AnswerDocument.GetTables(sheetIndex).FirstOrDefault(Function(t) t.Reference.Value.Equals("A3:F23"))
+        Dim _answerTbl = AnswerDocument.GetTables(answerSheetIndex).FirstOrDefault(Function(t) t.Reference.Value.Equals("A3:F23"))
 
         If Not IsSameTableStyle(_questionTbl, _answerTbl) Then
             Return False
@@ -45,7 +45,7 @@ Public Class Verifier5_31_01
             If _questionTbl IsNot Nothing Then
                 ' For real data the style is compared against AnswerDocumentForPractice, not
                 ' AnswerDocument.
-                Dim _answerTbl = AnswerDocumentForPractice.GetTables(sheetIndex).FirstOrDefault(Function(t) t.Reference.Value.Equals("A3:F23"))
+                Dim _answerTbl = AnswerDocumentForPractice.GetTables(AnswerDocumentForPractice.GetSheetIndex(TargetSheetName)).FirstOrDefault(Function(t) t.Reference.Value.Equals("A3:F23"))
 
                 If Not IsSameTableStyle(_questionTbl, _answerTbl) Then
                     Return False
