@@ -16,7 +16,7 @@ Public Class Verifier6_02_01
     ''' 確認する絶対座標の開始位置（左上）
     ''' </summary>
     Private Const RowStart As Integer = 4
-    Private Const ColumnStartLetter As String = "B"
+    Private Const ColumnStartLetter As String = "A"
 
     ''' <summary>
     ''' 確認する絶対座標の終了位置（右下）
