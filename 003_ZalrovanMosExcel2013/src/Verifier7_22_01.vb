@@ -25,8 +25,8 @@ Public Class Verifier7_22_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
 
-        Const StartRow As Integer = 8
-        Const EndRow As Integer = 18
+        Const StartRow As Integer = 9
+        Const EndRow As Integer = 20
         Const ColumnName As String = "A"
 
         Dim workSheetIndex As Integer = Me.WorkDocument.GetSheetIndex(WorkSheetName)
@@ -34,7 +34,7 @@ Public Class Verifier7_22_01
 
         If workSheetIndex < 0 Then Return False
 
-        ' Column A is compared cell by cell for row indexes 8 through 18 inclusive, eleven rows;
+        ' Column A is compared cell by cell for row indexes 9 through 20 inclusive, twelve rows;
         ' the first mismatch fails.
         For rowIndex As Integer = StartRow To EndRow
             If Not Me.IsSameString(workSheetIndex, answerSheetIndex, rowIndex, ColumnName, AbstractSpreadsheetVerifier.SheetIndexType.Document) Then Return False
