@@ -297,6 +297,8 @@ Public Class Verifier7_25_01
                 Dim answerRun = answerTitleList(i).Descendants(Of A.Run).FirstOrDefault()
                 If IsExistEither(workRun, answerRun) Then
                     Return False
+                ElseIf workRun Is Nothing Then
+                    Continue For
                 End If
 
                 If IsExistEither(workRun.Text, answerRun.Text) Then
@@ -362,6 +364,8 @@ Public Class Verifier7_25_01
                 Dim answerRun = answerTitleList(i).Descendants(Of A.Run).FirstOrDefault()
                 If IsExistEither(workRun, answerRun) Then
                     Return False
+                ElseIf workRun Is Nothing Then
+                    Continue For
                 End If
 
                 If IsExistEither(workRun.Text, answerRun.Text) Then
