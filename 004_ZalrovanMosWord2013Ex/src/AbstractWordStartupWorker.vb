@@ -135,16 +135,18 @@ Public MustInherit Class AbstractWordStartupWorker
             Dim param As New CheckAndCloseDialogParameter(caption, closeDialogType)
             workThread.Start(param)
 
-            'Interop同期ダイアログ表示
-            Me.InteropDioalogMethod()
-
-            'ダイアログが終了していたらWorkThreadを停止
-            If workThread.IsAlive Then
-                ' Without the abort the watcher keeps polling for up to about 10 s. In that
-                ' time it could act on a later window with the same caption.
-                workThread.Abort()
-                LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod(), "CheckAndCloseDialog Aborted", TraceEventType.Information)
-            End If
+            Try
+                'Interop同期ダイアログ表示
+                Me.InteropDioalogMethod()
+            Finally
+                'ダイアログが終了していたらWorkThreadを停止
+                If workThread.IsAlive Then
+                    ' Without the abort the watcher keeps polling for up to about 10 s. In that
+                    ' time it could act on a later window with the same caption.
+                    workThread.Abort()
+                    LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod(), "CheckAndCloseDialog Aborted", TraceEventType.Information)
+                End If
+            End Try
         Catch ex As Exception
             ' Exceptions are logged and not rethrown, so the caller goes on to its next steps
             ' even if the dialog step failed.
@@ -236,6 +238,9 @@ Public MustInherit Class AbstractWordStartupWorker
                 ' be brought to the front.
                 If foreResult = False Then
                     'ForegroundWindowセット失敗時は終了メッセージを送らずに抜ける
+                    SyncLock Me.lockObject
+                        dialogHandles.Remove(dialogHandle)
+                    End SyncLock
                     Continue While
                 End If
 
