@@ -186,9 +186,8 @@ Public MustInherit Class SettingsWorkerBase
 	''' </summary>
 	Private Sub RestoreDirectory(backUp As DirectoryInfo, restoreTo As DirectoryInfo, ignoreFileName As String)
 		If restoreTo.Exists Then
-			' A file that survives a failed delete makes the later MoveTo of the same name
-			' fail. That failure is also swallowed, and the backed-up copy stays in the backup
-			' folder.
+			' A file that survives a failed delete is overwritten by the later move of the
+			' same name.
 			For Each fileInfo As FileInfo In restoreTo.GetFiles()
 				Try
 					fileInfo.Delete()
@@ -203,7 +202,7 @@ Public MustInherit Class SettingsWorkerBase
 				End If
 
 				Try
-					backupFileInfo.MoveTo(Path.Combine(restoreTo.FullName, backupFileInfo.Name))
+					My.Computer.FileSystem.MoveFile(backupFileInfo.FullName, Path.Combine(restoreTo.FullName, backupFileInfo.Name), True)
 				Catch ex As IOException
 				End Try
 			Next
