@@ -9,10 +9,10 @@ Public Class Verifier2_13_01 : Inherits AbstractWordprocessingDocumentVerifier
         ' The picture is the first one whose description contains ImageFileName, a
         ' case-sensitive substring match. The same rule picks the picture in the answer.
         Dim nonVisualDrawingProperties As DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties) _
-.Where(Function(cNvPr) cNvPr.Description.ToString.Contains(ImageFileName)).FirstOrDefault()
+.Where(Function(cNvPr) cNvPr.Description IsNot Nothing AndAlso cNvPr.Description.ToString.Contains(ImageFileName)).FirstOrDefault()
         If nonVisualDrawingProperties Is Nothing Then Return False
         Dim answerNonVisualDrawingProperties As DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties = AnswerDocument.Document.MainDocumentPart.Document.Descendants(Of DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties) _
-.Where(Function(cNvPr) cNvPr.Description.ToString.Contains(ImageFileName)).FirstOrDefault()
+.Where(Function(cNvPr) cNvPr.Description IsNot Nothing AndAlso cNvPr.Description.ToString.Contains(ImageFileName)).FirstOrDefault()
         ' An inline picture has no Anchor, so only a picture with text wrapping set can pass.
         Dim anchor As Wordprocessing.Anchor = nonVisualDrawingProperties.Ancestors(Of Wordprocessing.Anchor).FirstOrDefault()
         If anchor Is Nothing Then Return False
