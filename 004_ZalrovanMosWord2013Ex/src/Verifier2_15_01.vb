@@ -19,7 +19,7 @@ Public Class Verifier2_15_01
                 Dim paraElement = CType(element, Paragraph)
                 '改ページを1つだけ含むRunが1つ
                 If paraElement.Elements(Of Run)().Where(Function(r)
-                    Return r.Elements(Of Break)().Where(Function(br) br.Type.Value = BreakValues.Page).Count() = 1
+                    Return r.Elements(Of Break)().Where(Function(br) br.Type IsNot Nothing AndAlso br.Type.Value = BreakValues.Page).Count() = 1
                 End Function).Count() = 1 Then
 
                     paraIndex = i
@@ -34,8 +34,8 @@ Public Class Verifier2_15_01
 
             Return False
         Else
-            Dim nextElement = WorkDocument.Body.Elements().Where(Function(o) TypeOf (o) IsNot BookmarkStart AndAlso TypeOf (o) IsNot BookmarkEnd). _
-                            ElementAtOrDefault(paraIndex + 1)
+            Dim nextElement = WorkDocument.Body.Elements().Skip(paraIndex + 1).Where(Function(o) TypeOf (o) IsNot BookmarkStart AndAlso TypeOf (o) IsNot BookmarkEnd). _
+                            FirstOrDefault()
 
             ' The content control must be the next body element after the break paragraph.
             If TypeOf nextElement IsNot SdtBlock Then
