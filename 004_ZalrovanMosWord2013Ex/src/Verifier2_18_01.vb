@@ -37,7 +37,7 @@ Public Class Verifier2_18_01
             Next
         Next
 
-        If Not Regex.IsMatch(sb.ToString(), "^[ ]?\d\ |.*$") Then
+        If Not Regex.IsMatch(sb.ToString(), "^[ ]?\d\ \|.*$") Then
             Return False
         End If
 
