@@ -91,7 +91,7 @@ Public Class Verifier2_20_01
           builder.Append(textElement.Text)
         Next
       Next
-      If (Not Regex.IsMatch(builder.ToString(), "^[ ]?\d\ |.*$")) Then
+      If (Not Regex.IsMatch(builder.ToString(), "^[ ]?\d\ \|.*$")) Then
         Return False
       End If
     End Using
