@@ -91,7 +91,7 @@ Public Class Verifier2_21_01
 		If Me.Mode = TestMode.Practice Then
 			'「図形のスタイル」：「枠線-強調色」
 			If shpre.LineReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Accent1 OrElse
-					shpre.FillReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Accent1 OrElse
+					shpre.FillReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Light1 OrElse
 					shpre.EffectReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Accent1 OrElse
 					shpre.FontReference.SchemeColor.Val.Value <> Dr.SchemeColorValues.Dark1 Then
 				Return False
