@@ -53,7 +53,7 @@ Public Class Verifier2_26_01
         End If
 
         Dim wRev As TrackRevisions = workSettings.GetFirstChild(Of TrackRevisions)()
-        If wRev IsNot Nothing Then
+        If wRev Is Nothing Then
             Return False
         End If
 
