@@ -42,20 +42,20 @@ Public Class Verifier3_15_01
         End If
 
         Dim [graphic] As DrawingOpenXml.Graphic = content.Descendants(Of DrawingOpenXml.Graphic)().FirstOrDefault()
-        ' All four style references must match for the check to pass: line, fill and effect on
-        ' Accent4, and font on Dark1.
+        ' All four style references must match for the check to pass: line and effect on
+        ' Accent2, fill on Light1, and font on Dark1.
         Dim shapeStyle As Drawing14OpenXml.ShapeStyle = [graphic].Descendants(Of Drawing14OpenXml.ShapeStyle)().FirstOrDefault()
 
         '(2)テキストボックスのスタイルが「枠線(オレンジ、アクセント2)」となっていること
-        If shapeStyle.LineReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.LineReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent2 Then
             Return False
         End If
 
-        If shapeStyle.FillReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.FillReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Light1 Then
             Return False
         End If
 
-        If shapeStyle.EffectReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.EffectReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent2 Then
             Return False
         End If
 
