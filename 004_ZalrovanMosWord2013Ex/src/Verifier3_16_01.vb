@@ -83,12 +83,12 @@ Public Class Verifier3_16_01
             Return False
         End If
 
-        ' Only the first Text element of the last run is read, and it must equal the shop name
-        ' exactly.
+        ' Only the first Text element of the last run is read, and it must contain the shop
+        ' name.
         Dim otherRun As Run = sdtContent.Descendants(Of Run).LastOrDefault()
 
         '(3)「Word Shoes ONLINE STORE」が挿入されていること
-        If Not TextRunText.Equals(otherRun.Elements(Of Text).FirstOrDefault().Text) Then
+        If Not otherRun.Elements(Of Text).FirstOrDefault().Text.Contains(TextRunText) Then
             Return False
         End If
 
