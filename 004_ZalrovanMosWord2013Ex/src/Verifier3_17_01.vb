@@ -27,9 +27,10 @@ Public Class Verifier3_17_01
 
         Dim targetParagraph As Paragraph = Nothing
         Dim paragraphs As IEnumerable(Of Paragraph) = footerPart.Descendants(Of Paragraph)()
-        ' With a single paragraph no target is chosen, and Nothing is passed on to GetText.
+        ' With a single paragraph, that paragraph is the target.
         If paragraphs.Count() = 1 Then
             '開始がpt02抜けている場合、フッターは空欄の状態なのでOKとする
+            targetParagraph = paragraphs(0)
         ElseIf 2 < paragraphs.Count Then
             Return False
         Else
