@@ -51,20 +51,20 @@ Public Class Verifier3_19_01
         ' Style and position are checked on the second, linked box, not on the box holding the
         ' text.
         Dim [graphic] As DrawingOpenXml.Graphic = AlternateContent_2.Descendants(Of DrawingOpenXml.Graphic)().FirstOrDefault()
-        ' All four style references must match: line, fill and effect on Accent4, and font on
-        ' Dark1.
+        ' All four style references must match: line and effect on Accent2, fill on Light1, and
+        ' font on Dark1.
         Dim shapeStyle As Drawing14OpenXml.ShapeStyle = [graphic].Descendants(Of Drawing14OpenXml.ShapeStyle)().FirstOrDefault()
 
         '(1)テキストボックスのスタイルが「枠線(オレンジ、アクセント2)」となっていること
-        If shapeStyle.LineReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.LineReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent2 Then
             Return False
         End If
 
-        If shapeStyle.FillReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.FillReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Light1 Then
             Return False
         End If
 
-        If shapeStyle.EffectReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent4 Then
+        If shapeStyle.EffectReference.SchemeColor.Val.Value <> DrawingOpenXml.SchemeColorValues.Accent2 Then
             Return False
         End If
 
