@@ -73,7 +73,7 @@ Public Class Verifier3_21_01
 		Next
 		' Count covers every child of the list, so each child must have matched an entry for
 		' this to pass.
-		If sdtRunShippingPrice.Count <> sel Then Return False
+		If sdtRunShippingPrice.Count <> sel OrElse sel <> Me.DropDownListItems.Count Then Return False
 
 		Dim sdtContentRunShippingPrice As SdtContentRun = sdtDropDownListFors01.Elements(Of SdtContentRun).FirstOrDefault
 		Dim runShippingPrice As Run = sdtContentRunShippingPrice.Elements(Of Run).FirstOrDefault
