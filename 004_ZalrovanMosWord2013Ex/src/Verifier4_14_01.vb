@@ -46,13 +46,13 @@ Public Class Verifier4_14_01
 
         ' The paragraphs just before the first item and just after the last must not use the
         ' style. A neighbour with no paragraph properties counts as unstyled.
-        If before.ParagraphProperties IsNot Nothing Then
+        If before IsNot Nothing AndAlso before.ParagraphProperties IsNot Nothing Then
             If StyleName.Equals(WorkDocument.GetStyle(before.ParagraphProperties.ParagraphStyleId, Nothing).StyleName.Val.Value) Then
                 Return False
             End If
         End If
 
-        If after.ParagraphProperties IsNot Nothing Then
+        If after IsNot Nothing AndAlso after.ParagraphProperties IsNot Nothing Then
             If StyleName.Equals(WorkDocument.GetStyle(after.ParagraphProperties.ParagraphStyleId, Nothing).StyleName.Val.Value) Then
                 Return False
             End If
