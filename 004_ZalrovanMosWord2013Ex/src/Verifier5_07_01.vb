@@ -43,6 +43,11 @@ Public Class Verifier5_07_01
             Return False
         End If
 
+        ' A return of -1 means some footnote still holds the old spelling.
+        If Me.CountInFootNote() = -1 Then
+            Return False
+        End If
+
         Return True
     End Function
 
