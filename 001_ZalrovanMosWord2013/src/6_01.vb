@@ -443,7 +443,8 @@ Public Class Verifier6_09_01
         Dim paragraphs As IEnumerable(Of Paragraph) = WorkDocument.GetParagraphs()
         Dim startIndex As Integer = EnumerableExtensions.IndexOf(paragraphs, startParagraph)
         Dim endIndex As Integer = EnumerableExtensions.IndexOf(paragraphs, endParagraph)
-        ' The paragraph just before the range must have no text but must carry properties.
+        ' The paragraph just before the range must have no text and must hold the section break
+        ' that opens the range.
         Dim before As Paragraph = paragraphs.ElementAtOrDefault(startIndex - 1)
         Dim after As Paragraph = paragraphs.ElementAtOrDefault(endIndex + 1)
         Dim wrapper As New Zalrovan.Mos.Core.WordprocessingDocument.ParagraphWrapper(WorkDocument, before)
@@ -456,9 +457,9 @@ Public Class Verifier6_09_01
         ' holds it, so that paragraph must end a section.
         Dim sectionProps As SectionProperties = afterProps.SectionProperties
         If sectionProps Is Nothing Then Return False
-        Dim afterSection As SectionProperties = afterProps.SectionProperties
-        If afterSection Is Nothing Then Return False
-        Dim cols As Columns = afterSection.Elements(Of Columns)().FirstOrDefault()
+        Dim beforeSection As SectionProperties = beforeProps.SectionProperties
+        If beforeSection Is Nothing Then Return False
+        Dim cols As Columns = sectionProps.Elements(Of Columns)().FirstOrDefault()
         If cols Is Nothing Then Return False
         ' Exactly two columns are required. A line between the columns fails, while an absent
         ' separator setting passes.

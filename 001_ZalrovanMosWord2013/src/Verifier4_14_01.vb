@@ -26,17 +26,17 @@ Public Class Verifier4_14_01
         ' found here therefore apply to the block above it.
         Dim ParagraphNext As Paragraph = paragraphs(indexEnd + 1)
         Dim paragraphProperties = paragraphPrevious.ParagraphProperties
-        ' Only the presence of the previous paragraph's properties is required; its section
-        ' settings are not read.
+        ' The previous paragraph's properties must hold the section break that opens the block;
+        ' it is read below.
         If paragraphProperties Is Nothing Then Return False
 
         Dim paragraphPropertiesNext = ParagraphNext.ParagraphProperties
         If paragraphPropertiesNext Is Nothing Then Return False
         Dim sectionProperties = paragraphPropertiesNext.SectionProperties
         If sectionProperties Is Nothing Then Return False
-        Dim sectionProperties1 = paragraphPropertiesNext.SectionProperties
+        Dim sectionProperties1 = paragraphProperties.SectionProperties
         If sectionProperties1 Is Nothing Then Return False
-        Dim sections = sectionProperties1.Elements(Of Columns)().FirstOrDefault()
+        Dim sections = sectionProperties.Elements(Of Columns)().FirstOrDefault()
 
         If sections Is Nothing Then Return False
 

@@ -23,8 +23,8 @@ Public Class Verifier5_34_01
         Dim paragraphs = WorkDocument.GetParagraphs()
         Dim startIndex = paragraphs.IndexOf(startP)
         Dim endIndex = paragraphs.IndexOf(endP)
-        ' The paragraph before the start closes the previous section, and only the presence of its
-        ' properties is required.
+        ' The paragraph before the start closes the previous section, so its properties must hold
+        ' that section break.
         Dim changeP = paragraphs.ElementAtOrDefault(startIndex - 1)
         ' The paragraph after the end carries the section properties that apply to the column
         ' range.
@@ -42,12 +42,12 @@ Public Class Verifier5_34_01
             Return False
         End If
 
-        Dim sectionP = continueRP.SectionProperties
+        Dim sectionP = changeRP.SectionProperties
         If IsNothing(sectionP) Then
             Return False
         End If
 
-        Dim columns = sectionP.Elements(Of Columns).FirstOrDefault
+        Dim columns = section.Elements(Of Columns).FirstOrDefault
         If IsNothing(columns) Then
             Return False
         End If

@@ -74,8 +74,8 @@ Public Class Verifier7_10_01
         Dim properties_previous As ParagraphProperties =
             GappedParagraphPrevious.ParagraphProperties
 
-        ' The blank paragraph must have its own paragraph properties element. A bare empty
-        ' paragraph fails.
+        ' The blank paragraph must hold the section break that opens the two-column section; it is
+        ' read below. A bare empty paragraph fails.
         If properties_previous Is Nothing Then
             Return False
         End If
@@ -98,14 +98,14 @@ Public Class Verifier7_10_01
         End If
 
         Dim sectionProperties As SectionProperties =
-            properties_next.SectionProperties
+            properties_previous.SectionProperties
 
         If sectionProperties Is Nothing Then
             Return False
         End If
 
         Dim column As Columns =
-            sectionProperties.Elements(Of Columns).FirstOrDefault
+            sectionProperties_next.Elements(Of Columns).FirstOrDefault
         If column Is Nothing Then
             Return False
         End If
