@@ -151,7 +151,7 @@ Public Class Verifier2_22_01
 		' Only numbering set directly on the paragraph is read, so numbering that comes from a
 		' style is not seen.
 		Dim numberingProperties As NumberingProperties = paragraph.ParagraphProperties.Elements(Of NumberingProperties)().FirstOrDefault()
-		If numberingProperties Is Nothing Then
+		If numberingProperties Is Nothing OrElse numberingProperties.NumberingId Is Nothing Then
 			Return Nothing
 		End If
 

@@ -184,7 +184,7 @@ Public Class Verifier4_17_01
         End If
 
         Dim numberingPro As NumberingProperties = paragraphProperty.Elements(Of NumberingProperties)().FirstOrDefault()
-        If numberingPro Is Nothing Then
+        If numberingPro Is Nothing OrElse numberingPro.NumberingId Is Nothing Then
             Return Nothing
         End If
 

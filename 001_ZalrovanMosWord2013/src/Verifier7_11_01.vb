@@ -363,7 +363,7 @@ Public Class Verifier7_11_01
         ' 段落に設定されている箇条書きIDを取得
         Dim numberingProperties_Work As NumberingProperties =
             paragraph.ParagraphProperties.Elements(Of NumberingProperties).FirstOrDefault
-        If numberingProperties_Work Is Nothing Then
+        If numberingProperties_Work Is Nothing OrElse numberingProperties_Work.NumberingId Is Nothing Then
             Return Nothing
         End If
 

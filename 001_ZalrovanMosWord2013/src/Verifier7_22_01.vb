@@ -211,7 +211,7 @@ Public Class Verifier7_22_01
         End If
 
         Dim numberingProp As NumberingProperties = paragraph.ParagraphProperties.Elements(Of NumberingProperties).FirstOrDefault()
-        If numberingProp Is Nothing Then
+        If numberingProp Is Nothing OrElse numberingProp.NumberingId Is Nothing Then
             Return Nothing
         End If
 
