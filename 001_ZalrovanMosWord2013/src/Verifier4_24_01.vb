@@ -43,6 +43,9 @@ Public Class Verifier4_24_01
 
         ' (3)
         Dim idx As Integer = WorkDocument.Body.ChildElements.IndexOf(para)
+        If idx < 0 Then
+            Return False
+        End If
         ' IndexOf on the body's direct children requires the caption to be a top-level
         ' paragraph. The table must be the very next body element, so an empty paragraph in
         ' between fails.

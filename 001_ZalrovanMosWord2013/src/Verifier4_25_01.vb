@@ -25,6 +25,9 @@ Public Class Verifier4_25_01
         ' Only the next body-level sibling is examined, so any element between the text and
         ' the table fails the check. TypeOf on Nothing also yields False.
         Dim targetIndex As Integer = WorkDocument.Body.ChildElements.IndexOf(targetPara)
+        If targetIndex < 0 Then
+            Return False
+        End If
         Dim nextElement As DocumentFormat.OpenXml.OpenXmlElement = WorkDocument.Body.ChildElements(targetIndex + 1)
         If Not TypeOf nextElement Is W.Table Then
             Return False
@@ -69,6 +72,9 @@ Public Class Verifier4_25_01
         ' Unlike VerifyInner, one element may sit between the paragraph and the table. The
         ' style only has to exist; its name is not compared.
         Dim targetIndex As Integer = WorkDocument.Body.ChildElements.IndexOf(targetPara)
+        If targetIndex < 0 Then
+            Return False
+        End If
         Dim nextElement As DocumentFormat.OpenXml.OpenXmlElement = WorkDocument.Body.ChildElements(targetIndex + 1)
         If Not TypeOf nextElement Is W.Table Then
             ' バザー終了後に感想を各自ノートに記入し、
