@@ -66,15 +66,15 @@ Public Class Verifier7_18_01
   End Function
 
   ''' <summary>
-  ''' Returns the first drawing in the body that has a rectangle preset geometry, or Nothing if
-  ''' there is none.
+  ''' Returns the first drawing in the body that has a rectangle preset geometry and holds text
+  ''' box content, or Nothing if there is none.
   ''' </summary>
   Private Function GetRectangleDrawing(ByVal document As WordprocessingDocument) As Drawing
     For Each drawing As Drawing In document.Body.Descendants(Of Drawing)
       'プリセット図形名取得
       Dim presetGeometry As A.PresetGeometry =
               drawing.Descendants(Of A.PresetGeometry)().Where(Function(p) p.Preset.Value = A.ShapeTypeValues.Rectangle).FirstOrDefault
-      If presetGeometry Is Nothing Then
+      If presetGeometry Is Nothing OrElse Not drawing.Descendants(Of TextBoxContent).Any() Then
         Continue For
       End If
       Return drawing
