@@ -32,7 +32,7 @@ Public Class Verifier2_19_01
         ' Looks for the last other section properties in the work body that share an rsid with the
         ' break.
         Dim answerSectionPro As SectionProperties = Me.WorkDocument.Body.Descendants(Of SectionProperties)() _
-                .Where(Function(s) (s.RsidSect.Value = workSectionPro.RsidR.Value OrElse s.RsidSect.Value = workSectionPro.RsidSect.Value) AndAlso
+                .Where(Function(s) s.RsidSect IsNot Nothing AndAlso ((workSectionPro.RsidR IsNot Nothing AndAlso s.RsidSect.Value = workSectionPro.RsidR.Value) OrElse (workSectionPro.RsidSect IsNot Nothing AndAlso s.RsidSect.Value = workSectionPro.RsidSect.Value)) AndAlso
                                                Not s.Equals(workSectionPro)).LastOrDefault
         'not find workSectionPro, pick up last one.
         If answerSectionPro Is Nothing Then

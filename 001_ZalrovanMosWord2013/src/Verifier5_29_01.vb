@@ -21,7 +21,7 @@ Public Class Verifier5_29_01
         Dim workSectionProperties = workPreviousPara.Descendants(Of SectionProperties).FirstOrDefault
         If workSectionProperties Is Nothing Then Return False
         'すべてのセクションにおいてsectionprops.RsidSectを確認し、workSectionPropertiesのRsidRまたはRsidSectと一致する値を検索する
-        Dim workSectionPropertiesTarget = MyBase.WorkDocument.Body.Descendants(Of SectionProperties).Where(Function(s) (s.RsidSect.Value = workSectionProperties.RsidR.Value OrElse s.RsidSect.Value = workSectionProperties.RsidSect.Value) AndAlso Not s.Equals(workSectionProperties)).LastOrDefault
+        Dim workSectionPropertiesTarget = MyBase.WorkDocument.Body.Descendants(Of SectionProperties).Where(Function(s) s.RsidSect IsNot Nothing AndAlso ((workSectionProperties.RsidR IsNot Nothing AndAlso s.RsidSect.Value = workSectionProperties.RsidR.Value) OrElse (workSectionProperties.RsidSect IsNot Nothing AndAlso s.RsidSect.Value = workSectionProperties.RsidSect.Value)) AndAlso Not s.Equals(workSectionProperties)).LastOrDefault
         If workSectionPropertiesTarget Is Nothing Then
             '「同じ内容のRsidRまたはRsidSectが存在しない」場合は最後のSectionPropertiesを取得する
             workSectionPropertiesTarget = MyBase.WorkDocument.Body.Descendants(Of SectionProperties).LastOrDefault()
