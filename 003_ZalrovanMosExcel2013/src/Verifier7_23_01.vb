@@ -66,13 +66,13 @@ Public Class Verifier7_23_01
     End Function
 
     ''' <summary>
-    ''' Same cell check as Verifier7_22_01: column A, row indexes 8 through 18, against the answer
+    ''' Same cell check as Verifier7_22_01: column A, row indexes 9 through 20, against the answer
     ''' sheet.
     ''' </summary>
     Protected Overrides Function VerifyRealInner() As Boolean
 
-        Const StartRow As Integer = 8
-        Const EndRow As Integer = 18
+        Const StartRow As Integer = 9
+        Const EndRow As Integer = 20
         Const ColumnName As String = "A"
 
         Dim workSheetIndex As Integer = Me.WorkDocument.GetSheetIndex(WorkSheetName)
