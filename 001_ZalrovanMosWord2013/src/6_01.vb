@@ -407,14 +407,16 @@ Public Class Verifier6_08_01
     ''' </summary>
     Private Function HasNumPicBulletTitle(numberingId As NumberingId) As Boolean
         Dim instance As NumberingInstance = WorkDocument.GetNumberingInstance(numberingId)
+        If instance Is Nothing Then Return False
         Dim abstractNumbering As AbstractNum = WorkDocument.GetAbstractNum(instance.AbstractNumId)
         Dim firstLevel As Level = abstractNumbering.Elements(Of Level)().FirstOrDefault()
         Dim indent As Indentation = firstLevel.PreviousParagraphProperties.Indentation
         ' Indents are in twips: a hanging indent of 340 is 17pt and a left indent of 1474 is
         ' 73.7pt, and both must match exactly.
-        If Not CDbl(indent.Hanging.Value) = 340 Then Return False
-        If Not CDbl(indent.Left.Value) = 1474 Then Return False
+        If indent.Hanging Is Nothing OrElse Not CDbl(indent.Hanging.Value) = 340 Then Return False
+        If indent.Left Is Nothing OrElse Not CDbl(indent.Left.Value) = 1474 Then Return False
         Dim pictureBulletId As LevelPictureBulletId = firstLevel.LevelPictureBulletId
+        If pictureBulletId Is Nothing Then Return False
         Dim pictureBullet As NumberingPictureBullet = WorkDocument.GetNumberingPictureBullet(firstLevel.LevelPictureBulletId.Val)
         Dim image As Vml.ImageData = pictureBullet.Descendants(Of Vml.ImageData)().FirstOrDefault()
         Dim title As String = image.Title.Value
@@ -441,7 +443,8 @@ Public Class Verifier6_09_01
         Dim paragraphs As IEnumerable(Of Paragraph) = WorkDocument.GetParagraphs()
         Dim startIndex As Integer = EnumerableExtensions.IndexOf(paragraphs, startParagraph)
         Dim endIndex As Integer = EnumerableExtensions.IndexOf(paragraphs, endParagraph)
-        ' The paragraph just before the range must have no text but must carry properties.
+        ' The paragraph just before the range must have no text and must hold the section break
+        ' that opens the range.
         Dim before As Paragraph = paragraphs.ElementAtOrDefault(startIndex - 1)
         Dim after As Paragraph = paragraphs.ElementAtOrDefault(endIndex + 1)
         Dim wrapper As New Zalrovan.Mos.Core.WordprocessingDocument.ParagraphWrapper(WorkDocument, before)
@@ -454,9 +457,9 @@ Public Class Verifier6_09_01
         ' holds it, so that paragraph must end a section.
         Dim sectionProps As SectionProperties = afterProps.SectionProperties
         If sectionProps Is Nothing Then Return False
-        Dim afterSection As SectionProperties = afterProps.SectionProperties
-        If afterSection Is Nothing Then Return False
-        Dim cols As Columns = afterSection.Elements(Of Columns)().FirstOrDefault()
+        Dim beforeSection As SectionProperties = beforeProps.SectionProperties
+        If beforeSection Is Nothing Then Return False
+        Dim cols As Columns = sectionProps.Elements(Of Columns)().FirstOrDefault()
         If cols Is Nothing Then Return False
         ' Exactly two columns are required. A line between the columns fails, while an absent
         ' separator setting passes.
