@@ -156,14 +156,11 @@ Public Class Verifier5_17_01
             Return Nothing
         End If
         Dim numProp = paragraph.ParagraphProperties.Elements(Of NumberingProperties)().FirstOrDefault()
-        If numProp Is Nothing Then
+        If numProp Is Nothing OrElse numProp.NumberingId Is Nothing Then
             Return Nothing
         End If
 
         ' リストID（abstractNumId）とレベルindexを取得
-        If numProp.NumberingId Is Nothing Then
-            Return Nothing
-        End If
         Dim workNumbering = CType(document.NumberingDefinitionsPart.RootElement, Numbering)
         ' If numbering IDs repeat, the first match is used.
         Dim instance = workNumbering.Elements(Of NumberingInstance).FirstOrDefault(Function(ni) Me.IsSameVal_OpenXmlSimpleType(Of Int32Value)(ni.NumberID, numProp.NumberingId.Val))

@@ -192,34 +192,19 @@ ByVal lpWindowName As String) As IntPtr
             ) As Long
 
     Public Declare Function GetSystemMenu Lib "user32" ( _
-            ByVal hwnd As Long,
-            ByVal bRevert As Long
-        ) As Long
-
-    Public Declare Function DeleteMenu Lib "user32" ( _
-            ByVal hMenu As Long,
-            ByVal nPosition As Long,
-                ByVal wFlags As Long
-        ) As Long
-
-    Public Declare Function DrawMenuBar Lib "user32" (
-                ByVal hwnd As Long
-            ) As Long
-
-    Private Declare Function GetSystemMenuNative Lib "user32" Alias "GetSystemMenu" (
             ByVal hwnd As IntPtr,
             ByVal bRevert As Integer
         ) As IntPtr
 
-    Private Declare Function DeleteMenuNative Lib "user32" Alias "DeleteMenu" (
+    Public Declare Function DeleteMenu Lib "user32" ( _
             ByVal hMenu As IntPtr,
             ByVal nPosition As Integer,
-            ByVal wFlags As Integer
+                ByVal wFlags As Integer
         ) As Integer
 
-    Private Declare Function DrawMenuBarNative Lib "user32" Alias "DrawMenuBar" (
-            ByVal hwnd As IntPtr
-        ) As Integer
+    Public Declare Function DrawMenuBar Lib "user32" (
+                ByVal hwnd As IntPtr
+            ) As Integer
 
     ''' <summary>
     ''' These are special hWndInsertAfter values for SetWindowPos, not real window handles.
@@ -301,13 +286,13 @@ ByVal lpWindowName As String) As IntPtr
         strClass = "ThunderDFrame"
 
         'get the current system menu of the userform
-        lngSysMenu = GetSystemMenuNative(New IntPtr(hwnd), 0)
+        lngSysMenu = GetSystemMenu(New IntPtr(hwnd), 0)
 
         'delete the close option from the system menu
-        lngReturn = DeleteMenuNative(lngSysMenu, CInt(SC_CLOSE), CInt(MF_BYCOMMAND))
+        lngReturn = DeleteMenu(lngSysMenu, CInt(SC_CLOSE), CInt(MF_BYCOMMAND))
 
         'refresh the userforms menubar
-        lngReturn = DrawMenuBarNative(New IntPtr(hwnd))
+        lngReturn = DrawMenuBar(New IntPtr(hwnd))
     End Sub
 
 End Class
