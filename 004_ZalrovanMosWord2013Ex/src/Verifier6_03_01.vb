@@ -16,6 +16,7 @@ Public Class Verifier6_03_01
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim commentPart As WordprocessingCommentsPart = WorkDocument.Document.MainDocumentPart.WordprocessingCommentsPart
+        If commentPart Is Nothing Then Return True
 
         ' 1人目の作成者のコメントは残っていない
         If commentPart.Comments.Elements(Of Comment)().Where(Function(c) InvalidAuthodName1.Equals(c.Author.Value)).Count() <> 0 Then Return False
