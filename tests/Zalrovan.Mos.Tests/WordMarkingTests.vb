@@ -253,4 +253,10 @@ Public Class WordMarkingTests
         Assert.False(Mark(Word2013ExProgram, 5, 3, document, document))
     End Sub
 
+    <Fact>
+    Public Sub Word2013ExAllCommentsDeletedLeaveNoCommentsPart()
+        Dim document As Action(Of Body) = Sub(b) b.Append(NewParagraph("ワイン"))
+        Assert.True(Mark(Word2013ExProgram, 6, 3, document, document))
+    End Sub
+
 End Class
