@@ -200,8 +200,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
                 ' the formats match here whatever their Alignment elements hold.
                 If Not answerCellFormat.ApplyAlignment Is Nothing AndAlso answerCellFormat.ApplyAlignment.Value Then
                     If Not Me.IsSameVal_OpenXmlSimpleType(Of BooleanValue)( _
-                        If(workCellFormat.Alignment Is Nothing, Nothing, workCellFormat.Alignment.WrapText), _
-                        If(answerCellFormat.Alignment Is Nothing, Nothing, answerCellFormat.Alignment.WrapText)) Then
+                        workCellFormat.Alignment?.WrapText, _
+                        answerCellFormat.Alignment?.WrapText) Then
 
                         Return False
                     End If
