@@ -10,11 +10,6 @@ Public Class Main
 
     <STAThread()>
     Public Shared Sub Main()
-        ap()
-    End Sub
-
-    <STAThread()>
-    Public Shared Sub ap()
         ' Counts processes with this process's name. More than one means another copy is
         ' running, so this copy stops here. This return is outside the Try, so Finally does
         ' not run and no office applications are quit.
