@@ -34,7 +34,7 @@ Public Class Verifier7_31_01
         End If
 
         '「中央町注文数」ワークシートの「A 列から I列」のすべての列の幅を「8（文字）」にする」を検定する.
-        '2.17追加 2015/05/30 from (チケット #37465)
+        '2.17追加 2015/05/30 from
         Dim c1 As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A")
         ' The letters are turned into numbers so the loop can run over columns A to I, which
         ' is 9 columns.
