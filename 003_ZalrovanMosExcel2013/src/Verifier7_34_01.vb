@@ -69,11 +69,10 @@ Public Class Verifier7_34_01
 
 
 
-        ' Despite its name, this variable holds the Keywords property.
-        Dim titleAtWorkDocument As String = Me.WorkOfficeDocument.Properties.Keywords
+        Dim keywordsAtWorkDocument As String = Me.WorkOfficeDocument.Properties.Keywords
 
         '「KeyWordが設定されていない事及び、KeyWordプロパティを編集可能な編集ボックスにする.」を検定する.
-        If String.IsNullOrEmpty(titleAtWorkDocument) = False Then
+        If String.IsNullOrEmpty(keywordsAtWorkDocument) = False Then
             ' Nothing and an empty string both count as unset. Every property checked below
             ' must be unset too, or this check fails.
             Return False
@@ -89,24 +88,23 @@ Public Class Verifier7_34_01
             Return False
         End If
 
-        '2.16追加 2015/02/12 from(チケット #34900）
+        '2.16追加 2015/02/12 from
         Dim categoryWorkDoc As String = Me.WorkOfficeDocument.Properties.Category
         If String.IsNullOrEmpty(categoryWorkDoc) = False Then
             Return False
         End If
         '2.16追加 2015/02/12 to
 
-        '2.16追加 2015/03/31 from(チケット #36368）
+        '2.16追加 2015/03/31 from
         Dim hyperlinkBase = Me.WorkDocument.GetHyperlinkBase()
         ' The hyperlink base is read through the workbook document rather than through the
         ' package properties.
         If String.IsNullOrEmpty(hyperlinkBase) = False Then
             Return False
         End If
-        '2.17 2015/05/27 追加 from (チケット #37451)
-        Dim manager = Me.WorkOfficeDocument.Properties.Company
-        ' This variable holds the Company property, which must be left blank like the others.
-        If String.IsNullOrEmpty(manager) = False Then
+        '2.17 2015/05/27 追加 from
+        Dim companyWorkDoc = Me.WorkOfficeDocument.Properties.Company
+        If String.IsNullOrEmpty(companyWorkDoc) = False Then
             Return False
         End If
         '2.17 2015/05/27 追加 to
