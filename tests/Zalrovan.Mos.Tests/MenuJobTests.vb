@@ -65,7 +65,7 @@ Public Class MenuJobTests
         For Each shipped As String In {"ResultImages.xslt", "ReportDocument.xslt", "AnswerMethod.xslt", Path.Combine("Attention", "Attention.html")}
             Dim target As String = Path.Combine(FilesFolder, shipped)
             Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.Copy(RepositoryPath("003_ZalrovanMosExcel2013", "src", "Files", shipped), target, True)
+            File.Copy(RepositoryPath("src", "Zalrovan.Mos.Excel2013", "Files", shipped), target, True)
         Next
         Dim workbookFolder As String = Path.Combine(FilesFolder, "Workbook", "Test" & Sort)
         Dim imageFolder As String = Path.Combine(FilesFolder, "ResultImages", "Test" & Sort)

@@ -12,7 +12,7 @@ Public Class SampleDataTests
         Dim testOutput As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Dim testProject As DirectoryInfo = testOutput.Parent.Parent.Parent
         Dim outputPath As String = testOutput.FullName.Substring(testProject.FullName.Length).TrimStart(Path.DirectorySeparatorChar)
-        Return Path.Combine(testProject.Parent.Parent.FullName, projectFolder, "src", outputPath)
+        Return Path.Combine(testProject.Parent.Parent.FullName, "src", projectFolder, outputPath)
     End Function
 
     ''' <summary>Copies the program's .dat and Files beside the executable, replacing the Test{Sort} folders there.</summary>
@@ -47,9 +47,9 @@ Public Class SampleDataTests
     End Function
 
     <Theory>
-    <InlineData("003_ZalrovanMosExcel2013", GetType(Zalrovan.Mos.Excel2013.Verifier3_01_01))>
-    <InlineData("001_ZalrovanMosWord2013", GetType(Zalrovan.Mos.Word2013.Verifier2_01_01))>
-    <InlineData("004_ZalrovanMosWord2013Ex", GetType(Zalrovan.Mos.Word2013Ex.Verifier6_01_01))>
+    <InlineData("Zalrovan.Mos.Excel2013", GetType(Zalrovan.Mos.Excel2013.Verifier3_01_01))>
+    <InlineData("Zalrovan.Mos.Word2013", GetType(Zalrovan.Mos.Word2013.Verifier2_01_01))>
+    <InlineData("Zalrovan.Mos.Word2013Ex", GetType(Zalrovan.Mos.Word2013Ex.Verifier6_01_01))>
     Public Sub TheSampleMarksItsAnswersRightAndItsStartingDocumentsWrong(projectFolder As String, programType As Type)
         ProgramThread.Run(
             Sub()
