@@ -336,9 +336,8 @@ Public Class MenuForm
                 officeManager.Open(resultFileInfo.FullName)
                 officeManager.Visible = True
 
-                ' An insert-after handle of 0 is HWND_TOP. Flags of 0 mean the window is moved,
-                ' sized and activated.
-                User32APIUtility.SetWindowPos(officeManager.HWnd, CType(0, IntPtr), right, 0, width, height, CType(0, User32APIUtility.SetWindowPosFlags))
+                ' Flags of 0 mean the window is moved, sized and activated.
+                User32APIUtility.SetWindowPos(officeManager.HWnd, User32APIUtility.HWND_TOP, right, 0, width, height, CType(0, User32APIUtility.SetWindowPosFlags))
 
                 If startupWorker IsNot Nothing Then
                     startupWorker.InitializeStartup()

@@ -252,7 +252,7 @@ Public MustInherit Class AbstractWordStartupWorker
                 Else
                     ' ターゲットsubdoc.DocuemntWindowにWM_CLOSEをあげるとなぜかEnterを答えたときと同じ動作が起こるので
                     ' ダイアログを検知したら親のWordをクローズすることでメッセージボックスそのものを消す。
-                    User32APIUtility.SendMessage(dialogHandle, 16UI, New IntPtr(0), New IntPtr(0))
+                    User32APIUtility.SendMessage(dialogHandle, CUInt(User32APIUtility.WindowsMessageCodes.WM_CLOSE), New IntPtr(0), New IntPtr(0))
                 End If
 
                 System.Windows.Forms.Application.DoEvents()
