@@ -106,34 +106,34 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
                         End If
 
                         'http://msdn.microsoft.com/ja-jp/library/ff540316.aspx
-                        Dim mCondFmtRuleNegativeFillColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeFillColor)().FirstOrDefault()
-                        Dim CondFmtRuleNegativeFillColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeFillColor)().FirstOrDefault()
-                        If Not (mCondFmtRuleNegativeFillColor Is Nothing) OrElse Not (CondFmtRuleNegativeFillColor Is Nothing) Then
-                            If mCondFmtRuleNegativeFillColor Is Nothing Then Return False
-                            If CondFmtRuleNegativeFillColor Is Nothing Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeFillColor.Rgb, CondFmtRuleNegativeFillColor.Rgb) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeFillColor.Theme, CondFmtRuleNegativeFillColor.Theme) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeFillColor.Tint, CondFmtRuleNegativeFillColor.Tint) Then Return False
+                        Dim myNegativeFillColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeFillColor)().FirstOrDefault()
+                        Dim mNegativeFillColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeFillColor)().FirstOrDefault()
+                        If Not (myNegativeFillColor Is Nothing) OrElse Not (mNegativeFillColor Is Nothing) Then
+                            If myNegativeFillColor Is Nothing Then Return False
+                            If mNegativeFillColor Is Nothing Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeFillColor.Rgb, mNegativeFillColor.Rgb) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeFillColor.Theme, mNegativeFillColor.Theme) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeFillColor.Tint, mNegativeFillColor.Tint) Then Return False
                         End If
 
-                        Dim mCondFmtRuleNegativeBorderColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeBorderColor)().FirstOrDefault()
-                        Dim CondFmtRuleNegativeBorderColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeBorderColor)().FirstOrDefault()
-                        If Not (mCondFmtRuleNegativeBorderColor Is Nothing) OrElse Not (CondFmtRuleNegativeBorderColor Is Nothing) Then
-                            If mCondFmtRuleNegativeBorderColor Is Nothing Then Return False
-                            If CondFmtRuleNegativeBorderColor Is Nothing Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeBorderColor.Rgb, CondFmtRuleNegativeBorderColor.Rgb) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeBorderColor.Theme, CondFmtRuleNegativeBorderColor.Theme) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleNegativeBorderColor.Tint, CondFmtRuleNegativeBorderColor.Tint) Then Return False
+                        Dim myNegativeBorderColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeBorderColor)().FirstOrDefault()
+                        Dim mNegativeBorderColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.NegativeBorderColor)().FirstOrDefault()
+                        If Not (myNegativeBorderColor Is Nothing) OrElse Not (mNegativeBorderColor Is Nothing) Then
+                            If myNegativeBorderColor Is Nothing Then Return False
+                            If mNegativeBorderColor Is Nothing Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeBorderColor.Rgb, mNegativeBorderColor.Rgb) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeBorderColor.Theme, mNegativeBorderColor.Theme) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myNegativeBorderColor.Tint, mNegativeBorderColor.Tint) Then Return False
                         End If
 
-                        Dim mCondFmtRuleAxisColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.AxisColor)().FirstOrDefault()
-                        Dim CondFmtRuleAxisColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.AxisColor)().FirstOrDefault()
-                        If Not (mCondFmtRuleAxisColor Is Nothing) OrElse Not (CondFmtRuleAxisColor Is Nothing) Then
-                            If mCondFmtRuleAxisColor Is Nothing Then Return False
-                            If CondFmtRuleAxisColor Is Nothing Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleAxisColor.Rgb, CondFmtRuleAxisColor.Rgb) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleAxisColor.Theme, CondFmtRuleAxisColor.Theme) Then Return False
-                            If Not IsSameVal_OpenXmlSimpleType(mCondFmtRuleAxisColor.Tint, CondFmtRuleAxisColor.Tint) Then Return False
+                        Dim myAxisColor = myd.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.AxisColor)().FirstOrDefault()
+                        Dim mAxisColor = md.Elements(Of DocumentFormat.OpenXml.Office2010.Excel.AxisColor)().FirstOrDefault()
+                        If Not (myAxisColor Is Nothing) OrElse Not (mAxisColor Is Nothing) Then
+                            If myAxisColor Is Nothing Then Return False
+                            If mAxisColor Is Nothing Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myAxisColor.Rgb, mAxisColor.Rgb) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myAxisColor.Theme, mAxisColor.Theme) Then Return False
+                            If Not IsSameVal_OpenXmlSimpleType(myAxisColor.Tint, mAxisColor.Tint) Then Return False
                         End If
 
                     Case ConditionalFormatValues.IconSet

@@ -739,17 +739,17 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         ' TableColumn:val(該当列名)―FilterColumn:hiddenButton/showButtonを結び付け。
         '   この時点で解答ファイルと模範解答のtableColumn数が異なっていれば不一致
         ' FilterColumn配下のFilters/CustomFiltersで条件値が設定されているか。
-        Dim workFilterColumns As IEnumerable(Of TableColumn) = workTable.TableColumns.Elements(Of TableColumn)()
-        Dim answerFilterColumns As IEnumerable(Of TableColumn) = answerTable.TableColumns.Elements(Of TableColumn)()
+        Dim workTableColumns As IEnumerable(Of TableColumn) = workTable.TableColumns.Elements(Of TableColumn)()
+        Dim answerTableColumns As IEnumerable(Of TableColumn) = answerTable.TableColumns.Elements(Of TableColumn)()
 
         ' テーブル列設定（workTableとanserTable）が同一であることを前提のチェックロジック
         If checkColumnNames Is Nothing Then
-            If workFilterColumns.Count <> answerFilterColumns.Count Then
+            If workTableColumns.Count <> answerTableColumns.Count Then
                 Return False
             Else
-                For Each workTableColumn As TableColumn In workFilterColumns
+                For Each workTableColumn As TableColumn In workTableColumns
                     ' Column names are matched by exact, case-sensitive text.
-                    Dim answerTableColumn As TableColumn = answerFilterColumns.FirstOrDefault(Function(ac As TableColumn) ac.Name.Value.Equals(workTableColumn.Name.Value))
+                    Dim answerTableColumn As TableColumn = answerTableColumns.FirstOrDefault(Function(ac As TableColumn) ac.Name.Value.Equals(workTableColumn.Name.Value))
                     If answerTableColumn Is Nothing Then
                         Return False
                     End If
@@ -759,12 +759,12 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             ' With a column-name list, each listed name must exist in both tables. Columns not
             ' in the list are not checked.
             For Each checkColumnName As String In checkColumnNames
-                Dim workTableColumn As TableColumn = workFilterColumns.FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
+                Dim workTableColumn As TableColumn = workTableColumns.FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
                 If workTableColumn Is Nothing Then
                     Return False
                 End If
 
-                Dim answerTableColumn As TableColumn = answerFilterColumns.FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
+                Dim answerTableColumn As TableColumn = answerTableColumns.FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
                 If answerTableColumn Is Nothing Then
                     Return False
                 End If
@@ -775,7 +775,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         If checkColumnNames Is Nothing Then
             ' The default list is built only after every work column name has been found in
             ' the answer table, so each name below exists on both sides.
-            checkColumnNames = workFilterColumns.Select(Function(c As TableColumn) c.Name.Value).ToList()
+            checkColumnNames = workTableColumns.Select(Function(c As TableColumn) c.Name.Value).ToList()
         End If
 
         ' FilterColumn取得
@@ -789,8 +789,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             Dim workTableColumn As TableColumn = workTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             Dim answerTableColumn As TableColumn = answerTable.TableColumns.Elements(Of TableColumn)().FirstOrDefault(Function(c As TableColumn) c.Name IsNot Nothing AndAlso c.Name.Value.Equals(checkColumnName))
             ' Tableオブジェクト内に該当列名が存在するか比較。両方のTableに存在すれば比較続行。
-            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Value = workFilterColumns.IndexOf(workTableColumn))
-            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Value = answerFilterColumns.IndexOf(answerTableColumn))
+            Dim workFilterColumn As FilterColumn = workFilterColumnsEnumerable.FirstOrDefault(Function(fc As FilterColumn) fc.ColumnId.Value = workTableColumns.IndexOf(workTableColumn))
+            Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.FirstOrDefault(Function(afc As FilterColumn) afc.ColumnId.Value = answerTableColumns.IndexOf(answerTableColumn))
 
             ' 比較結果がエラーなら形式誤り。
             ' 比較結果が正なら値比較。

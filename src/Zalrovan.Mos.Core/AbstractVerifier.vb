@@ -444,18 +444,18 @@ Public MustInherit Class AbstractVerifier
 
         Dim isSameStr As Boolean = arg0.InnerText = arg1.InnerText
 
-        Dim arg0Int As Double
-        Dim arg1Int As Double
+        Dim arg0Double As Double
+        Dim arg1Double As Double
         ' Double.TryParse here uses the current culture. Non-numeric text falls back to the exact
         ' text match. With arg1 = 1.5 and a range of 0.1, arg0 from 1.4 to 1.6 passes.
-        If Not Double.TryParse(arg0.InnerText, arg0Int) Then
+        If Not Double.TryParse(arg0.InnerText, arg0Double) Then
             Return isSameStr
         End If
-        If Not Double.TryParse(arg1.InnerText, arg1Int) Then
+        If Not Double.TryParse(arg1.InnerText, arg1Double) Then
             Return isSameStr
         End If
 
-        Return (arg1Int - permissibleRange <= arg0Int AndAlso arg0Int <= arg1Int + permissibleRange)
+        Return (arg1Double - permissibleRange <= arg0Double AndAlso arg0Double <= arg1Double + permissibleRange)
     End Function
 
     Protected Function IsSameVal_OpenXmlSimpleType(Of T As OpenXmlSimpleType)(ByVal arg0 As T, ByVal arg1 As T, ByVal permissibleRange As UInt32) As Boolean

@@ -353,8 +353,8 @@ Public MustInherit Class AbstractWordprocessingDocumentVerifier
                 Return True
             Next
 
-            For Each paragraphStyleId As RunStyle In document.Body.Descendants(Of RunStyle).Where(Function(rprs) workStyle.StyleId.Value.Equals(rprs.Val.Value))
-                Dim paragraph As Paragraph = paragraphStyleId.Ancestors(Of Paragraph).FirstOrDefault
+            For Each runStyle As RunStyle In document.Body.Descendants(Of RunStyle).Where(Function(rprs) workStyle.StyleId.Value.Equals(rprs.Val.Value))
+                Dim paragraph As Paragraph = runStyle.Ancestors(Of Paragraph).FirstOrDefault
                 If paragraph IsNot Nothing AndAlso exclusionParagraphs.Contains(paragraph) Then
                     Continue For
                 End If

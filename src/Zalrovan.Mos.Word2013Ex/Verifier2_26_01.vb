@@ -32,10 +32,10 @@ Public Class Verifier2_26_01
         Dim ansSettings As Settings = MyBase.AnswerDocument.Document.MainDocumentPart.DocumentSettingsPart.Settings
 
         ' Only the first DoNotTrackFormatting child on each side is compared.
-        Dim wPrinterntTrack As DoNotTrackFormatting = workSettings.Elements(Of DoNotTrackFormatting).FirstOrDefault
-        Dim aPrinterntTrack As DoNotTrackFormatting = ansSettings.Elements(Of DoNotTrackFormatting).FirstOrDefault
+        Dim wDoNotTrackFormatting As DoNotTrackFormatting = workSettings.Elements(Of DoNotTrackFormatting).FirstOrDefault
+        Dim aDoNotTrackFormatting As DoNotTrackFormatting = ansSettings.Elements(Of DoNotTrackFormatting).FirstOrDefault
         '■すべての変更履歴を受け入れ
-        If Me.IsSameVal_OpenXmlLeafElement(Of DoNotTrackFormatting)(wPrinterntTrack, aPrinterntTrack) = False Then
+        If Me.IsSameVal_OpenXmlLeafElement(Of DoNotTrackFormatting)(wDoNotTrackFormatting, aDoNotTrackFormatting) = False Then
             Return False
         End If
 
