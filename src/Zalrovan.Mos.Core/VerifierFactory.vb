@@ -45,8 +45,6 @@ Public Class VerifierFactory
         If Not _verifiers(sort).ContainsKey(number) Then
             _verifiers(sort).Add(number, New Dictionary(Of MosDataSet.QuestionTaskRow, AbstractVerifier))
 
-            Dim verifiers As New List(Of AbstractVerifier)
-
             ' Only tasks with ContentsLevel 1 receive a verifier.
             For Each questionTask As MosDataSet.QuestionTaskRow In questionRow.GetQuestionTaskRows().Where(Function(qt) qt.ContentsLevel = 1)
 
