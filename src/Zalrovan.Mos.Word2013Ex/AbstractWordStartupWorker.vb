@@ -258,11 +258,11 @@ Public MustInherit Class AbstractWordStartupWorker
                 System.Windows.Forms.Application.DoEvents()
 
                 'ダイアログが消えたか確認
-                Dim nextDocHandle As IntPtr = New IntPtr()
-                nextDocHandle = User32APIUtility.GetWindow(dialogHandle, User32APIUtility.GetWindow_Cmd.GW_CHILD)
+                Dim childHandle As IntPtr = New IntPtr()
+                childHandle = User32APIUtility.GetWindow(dialogHandle, User32APIUtility.GetWindow_Cmd.GW_CHILD)
                 ' If the handle still has a child window, the dialog counts as not closed. It
                 ' is dropped from dialogHandles so a later pass can find it and try again.
-                If Not nextDocHandle.Equals(IntPtr.Zero) Then
+                If Not childHandle.Equals(IntPtr.Zero) Then
                     LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod(), String.Format("Not Closed {0}", dialogHandle.ToInt32.ToString()), TraceEventType.Information)
 
                     ' ClosedでないDialogHandleを保持リストから除外

@@ -70,8 +70,7 @@ Public MustInherit Class SettingsWorkerBase
 		End If
 
 		Dim roamingDirInfo = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-		Dim returnDirInfo = New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, tempPath))
-		Return returnDirInfo
+		Return New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, tempPath))
 	End Function
 
 	Private Sub BackupNormaldotm()
@@ -100,8 +99,7 @@ Public MustInherit Class SettingsWorkerBase
 	End Sub
 
 	Friend Shared Function GetNormalDotmInfo() As FileInfo
-		Dim fileInfo = New FileInfo(Path.Combine(GetTemplatePath.FullName, NOMAL_DOT_FILE_NAME))
-		Return fileInfo
+		Return New FileInfo(Path.Combine(GetTemplatePath.FullName, NOMAL_DOT_FILE_NAME))
 	End Function
 
 	Private Sub BackupThemeColors()
@@ -117,8 +115,7 @@ Public MustInherit Class SettingsWorkerBase
 
 	Private Shared Function GetRoamingThemeColorsPath() As DirectoryInfo
 		Dim roamingDirInfo = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-		Dim returnDirInfo = New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates\Document Themes\Theme Colors"))
-		Return returnDirInfo
+		Return New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates\Document Themes\Theme Colors"))
 	End Function
 
 	Private Sub BackupThemeFonts()
@@ -134,8 +131,7 @@ Public MustInherit Class SettingsWorkerBase
 
 	Private Shared Function GetRoamingThemeFontsPath() As DirectoryInfo
 		Dim roamingDirInfo = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-		Dim returnDirInfo = New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates\Document Themes\Theme Fonts"))
-		Return returnDirInfo
+		Return New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates\Document Themes\Theme Fonts"))
 	End Function
 
 	Private Sub BackupQuickStyles()
@@ -151,8 +147,7 @@ Public MustInherit Class SettingsWorkerBase
 
 	Friend Shared Function GetRoamingQuickStylesPath() As DirectoryInfo
 		Dim roamingDirInfo = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-		Dim returnDirInfo = New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\QuickStyles"))
-		Return returnDirInfo
+		Return New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\QuickStyles"))
 	End Function
 
 	''' <summary>
@@ -211,8 +206,7 @@ Public MustInherit Class SettingsWorkerBase
 
 	Private Shared Function GetTemplatePath() As DirectoryInfo
 		Dim roamingDirInfo = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-		Dim returnDirInfo = New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates"))
-		Return returnDirInfo
+		Return New DirectoryInfo(Path.Combine(roamingDirInfo.FullName, "Microsoft\Templates"))
 	End Function
 
 End Class

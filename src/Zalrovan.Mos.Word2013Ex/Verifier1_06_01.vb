@@ -24,10 +24,10 @@ Public Class Verifier1_06_01
     Protected Overrides Function VerifyInner() As Boolean
 
         'ユーザー設定のクイックスタイル保存フォルダー
-        Dim official As DirectoryInfo = SettingsWorkerBase.GetRoamingQuickStylesPath()
+        Dim quickStylesDir As DirectoryInfo = SettingsWorkerBase.GetRoamingQuickStylesPath()
 
         'フォルダーの中に、目的のファイルがあるか
-        Dim file As New FileInfo(Path.Combine(official.FullName, FileName))
+        Dim file As New FileInfo(Path.Combine(quickStylesDir.FullName, FileName))
 
         Return file.Exists
 

@@ -88,8 +88,8 @@ Public Class Verifier1_08_01
         End If
 
         '段落書式の配置が一致するか確認
-        Dim targetJustification = GetJustification(WorkDocument, 0)
-        Dim answerJustification = GetJustification(AnswerDocument, 0)
+        Dim targetJustification = GetJustification(WorkDocument, TargetIndex)
+        Dim answerJustification = GetJustification(AnswerDocument, TargetIndex)
 
         If Not MyBase.IsSameVal_OpenXmlLeafElement(targetJustification, answerJustification) Then
             Return False

@@ -83,9 +83,9 @@ Public Class Verifier1_09_01
             Dim savedInstrText As String = GetCombinedInstrText(parentDocPart.DocPartBody)
             ' The whole field code text is compared because one field instruction can be split
             ' across several field code elements. Concatenating them keeps the original order.
-            Dim workInstrText As String = GetCombinedInstrText(AnswerDocument.Paragraphs.FirstOrDefault.Source)
+            Dim answerInstrText As String = GetCombinedInstrText(AnswerDocument.Paragraphs.FirstOrDefault.Source)
 
-            If Not savedInstrText.Equals(workInstrText) Then
+            If Not savedInstrText.Equals(answerInstrText) Then
                 Return False
             End If
 
@@ -97,9 +97,9 @@ Public Class Verifier1_09_01
     ''' Joins the text of every field code under the node in document order.
     ''' </summary>
     Private Function GetCombinedInstrText(ByVal rootNode As OpenXmlElement) As String
-        Dim daomElements As IEnumerable(Of FieldCode) = rootNode.Descendants(Of FieldCode)
+        Dim fieldCodes As IEnumerable(Of FieldCode) = rootNode.Descendants(Of FieldCode)
         Dim sb As New StringBuilder
-        For Each Element As FieldCode In daomElements
+        For Each Element As FieldCode In fieldCodes
             sb.Append(Element.InnerText)
         Next
         Return sb.ToString

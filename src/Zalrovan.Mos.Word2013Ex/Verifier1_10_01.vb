@@ -32,12 +32,12 @@ Public Class Verifier1_10_01
             Return False
         End If
 
-        Dim MMIndex As Integer = 0
+        Dim shapeIndex As Integer = 0
 
         ' Runs exactly twice: index 0 is the first shape and index 1 the second.
-        While MMIndex <= 1
-            Dim workAlternateContentChoice As AlternateContentChoice = workRuns(MMIndex).Descendants(Of AlternateContentChoice).FirstOrDefault
-            Dim ansAlternateContentChoice As AlternateContentChoice = ansRuns(MMIndex).Descendants(Of AlternateContentChoice).FirstOrDefault
+        While shapeIndex <= 1
+            Dim workAlternateContentChoice As AlternateContentChoice = workRuns(shapeIndex).Descendants(Of AlternateContentChoice).FirstOrDefault
+            Dim ansAlternateContentChoice As AlternateContentChoice = ansRuns(shapeIndex).Descendants(Of AlternateContentChoice).FirstOrDefault
 
             If workAlternateContentChoice Is Nothing AndAlso ansAlternateContentChoice Is Nothing Then
                 'bothともにAlternateContent配下にWordprocessingShapeが無かった場合は、点は発生しない
@@ -83,7 +83,7 @@ Public Class Verifier1_10_01
                 ' The first shape must hold all the text itself. Paragraphs with no child elements
                 ' are skipped on both sides, so blank paragraphs don't affect the count or the
                 ' order of the pairwise text comparison.
-                If MMIndex = 0 Then
+                If shapeIndex = 0 Then
                     If workTextboxInfo2 Is Nothing Then
                         Return False
                     End If
@@ -103,7 +103,7 @@ Public Class Verifier1_10_01
                             Return False
                         End If
                     Next
-                ElseIf MMIndex = 1 Then
+                ElseIf shapeIndex = 1 Then
                     ' The second shape passes if it is linked as a continuation box with no
                     ' content of its own. If it has its own content, every non-blank paragraph
                     ' must have empty text.
@@ -128,7 +128,7 @@ Public Class Verifier1_10_01
                 End If
             End If
 
-            MMIndex += 1
+            shapeIndex += 1
         End While
 
         'point3

@@ -36,11 +36,11 @@ Public Class Verifier1_11_01
         ' Takes the id after "#" up to the next ";". For example,
         ' "mso-next-textbox:#s2;v-text-anchor:top" yields "s2".
         Dim gm As Match = Regex.Match(styleText, "mso-next-textbox:#(?<msonexttextbox>[^;]*)[;]?")
-        Dim textBoxText As String = gm.Groups("msonexttextbox").Value
+        Dim nextTextBoxId As String = gm.Groups("msonexttextbox").Value
 
         Dim shapeId As String = workShape.Id.Value
         ' Must equal the second shape's id exactly, including case.
-        If Not textBoxText.Equals(shapeId) Then
+        If Not nextTextBoxId.Equals(shapeId) Then
             Return False
         End If
 

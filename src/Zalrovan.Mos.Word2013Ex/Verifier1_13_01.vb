@@ -27,12 +27,12 @@ Public Class Verifier1_13_01
 
 			' When the heading is among the first paragraphs, the index minus i goes negative.
 			' ElementAtOrDefault then yields Nothing and that candidate is skipped.
-			Dim parent As Paragraph = Me.WorkDocument.GetParagraphs().ElementAtOrDefault(Me.WorkDocument.GetParagraphs().IndexOf(ajParagraph) - i)
-			If parent Is Nothing Then
+			Dim candidateParagraph As Paragraph = Me.WorkDocument.GetParagraphs().ElementAtOrDefault(Me.WorkDocument.GetParagraphs().IndexOf(ajParagraph) - i)
+			If candidateParagraph Is Nothing Then
 				Continue For
 			End If
 
-			Dim lastRun As Run = parent.Elements(Of Run)().LastOrDefault()
+			Dim lastRun As Run = candidateParagraph.Elements(Of Run)().LastOrDefault()
 			If lastRun Is Nothing Then
 				Continue For
 			End If
@@ -53,8 +53,8 @@ Public Class Verifier1_13_01
 		' 解答
 		Dim ajParagraph2 As Paragraph = Me.AnswerDocument.GetParagraph(AfterParagraphText, False, True, True)
 		' The answer's picture is always taken from two paragraphs before its heading.
-		Dim parent2 As Paragraph = Me.AnswerDocument.GetParagraphs().ElementAtOrDefault(Me.AnswerDocument.GetParagraphs().IndexOf(ajParagraph2) - 2)
-		Dim run2 As Run = parent2.Elements(Of Run)().LastOrDefault()
+		Dim answerPictureParagraph As Paragraph = Me.AnswerDocument.GetParagraphs().ElementAtOrDefault(Me.AnswerDocument.GetParagraphs().IndexOf(ajParagraph2) - 2)
+		Dim run2 As Run = answerPictureParagraph.Elements(Of Run)().LastOrDefault()
 		Dim drawing2 As DocumentFormat.OpenXml.Wordprocessing.Drawing = run2.Elements(Of DocumentFormat.OpenXml.Wordprocessing.Drawing)().FirstOrDefault()
 
 		Dim cnvPr As NonVisualDrawingProperties = targetDrawing.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()

@@ -14,7 +14,7 @@ Public Class Verifier1_14_01
 		Dim bfParagragh As Paragraph = Me.WorkDocument.GetParagraph(BeforeParagraphText, False, True, True)
 		Dim ajParagraph As Paragraph = Me.AnswerDocument.GetParagraph(BeforeParagraphText, False, True, True)
 		' The graded paragraph is the one directly after the heading, in both documents.
-		Dim parent As Paragraph = bfParagragh.NextSibling(Of Paragraph)()
+		Dim workParagraph As Paragraph = bfParagragh.NextSibling(Of Paragraph)()
 		Dim aj As Paragraph = ajParagraph.NextSibling(Of Paragraph)()
 
 		' The expected style comes from the first character style in the answer's paragraph.
@@ -27,7 +27,7 @@ Public Class Verifier1_14_01
 		Dim index As Integer = 0
 		' Every run must carry a character style. A run without one fails, so a style applied
 		' to only part of the paragraph is rejected.
-		For Each runItem As Run In parent.Elements(Of Run)()
+		For Each runItem As Run In workParagraph.Elements(Of Run)()
 
 			If runItem.Descendants(Of RunStyle).Count() = 0 Then
 				Return False
@@ -60,7 +60,7 @@ Public Class Verifier1_14_01
 
 
 		' 要素の位置(前の段落)
-		Dim rsStyleId As RunStyle = parent.Elements(Of Run).FirstOrDefault().Descendants(Of RunStyle)().FirstOrDefault()
+		Dim rsStyleId As RunStyle = workParagraph.Elements(Of Run).FirstOrDefault().Descendants(Of RunStyle)().FirstOrDefault()
 		' The style must stay within the paragraph. The heading and the paragraph after must
 		' not use the first run's style id.
 		If bfParagragh.Descendants(Of RunStyle).Where(Function(rs) rs.Val.Value = rsStyleId.Val.Value).Count() <> 0 Then
@@ -69,7 +69,7 @@ Public Class Verifier1_14_01
 
 		' 要素の位置(次の段落)
 
-		If parent.NextSibling(Of Paragraph)().Descendants(Of RunStyle).Where(Function(rs) rs.Val.Value = rsStyleId.Val.Value).Count() <> 0 Then
+		If workParagraph.NextSibling(Of Paragraph)().Descendants(Of RunStyle).Where(Function(rs) rs.Val.Value = rsStyleId.Val.Value).Count() <> 0 Then
 			Return False
 		End If
 		Return True

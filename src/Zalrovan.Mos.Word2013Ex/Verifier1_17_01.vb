@@ -54,11 +54,11 @@ Public Class Verifier1_17_01
 
 		' テキストの比較
 		'  フォントサイズの比較				        
-		Dim WorkSriFontSize As RunProperties = WorkTextBoxInfo.TextBoxContent.GetFirstChild(Of Paragraph).GetFirstChild(Of Run).RunProperties
-		Dim AnsSriFontSize As RunProperties = AnsTextBoxInfo.TextBoxContent.GetFirstChild(Of Paragraph).GetFirstChild(Of Run).RunProperties
+		Dim WorkRunProperties As RunProperties = WorkTextBoxInfo.TextBoxContent.GetFirstChild(Of Paragraph).GetFirstChild(Of Run).RunProperties
+		Dim AnsRunProperties As RunProperties = AnsTextBoxInfo.TextBoxContent.GetFirstChild(Of Paragraph).GetFirstChild(Of Run).RunProperties
 
-		If Not (IsSameVal_OpenXmlLeafElement(WorkSriFontSize.GetFirstChild(Of FontSize), AnsSriFontSize.GetFirstChild(Of FontSize)) _
-			AndAlso IsSameVal_OpenXmlLeafElement(WorkSriFontSize.GetFirstChild(Of FontSizeComplexScript), AnsSriFontSize.GetFirstChild(Of FontSizeComplexScript))) Then
+		If Not (IsSameVal_OpenXmlLeafElement(WorkRunProperties.GetFirstChild(Of FontSize), AnsRunProperties.GetFirstChild(Of FontSize)) _
+			AndAlso IsSameVal_OpenXmlLeafElement(WorkRunProperties.GetFirstChild(Of FontSizeComplexScript), AnsRunProperties.GetFirstChild(Of FontSizeComplexScript))) Then
 			Return False
 		End If
 

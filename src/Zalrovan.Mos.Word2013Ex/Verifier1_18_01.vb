@@ -128,11 +128,11 @@ Public Class Verifier1_18_01
 		' Returns the first drawing, in document order, that contains any rectangle preset
 		' geometry. Other drawings in the paragraph are ignored, and Nothing is returned if
 		' none matches.
-		Dim answerDrawings = paragraph.Descendants(Of Drawing)()
-		For Each currentDrawing In answerDrawings
-			Dim answerGeometries = currentDrawing.Descendants(Of PresetGeometry)()
-			Dim answerGeometry = answerGeometries.Where(Function(p) p.Preset.Value = ShapeTypeValues.Rectangle).FirstOrDefault()
-			If answerGeometry Is Nothing Then
+		Dim drawings = paragraph.Descendants(Of Drawing)()
+		For Each currentDrawing In drawings
+			Dim geometries = currentDrawing.Descendants(Of PresetGeometry)()
+			Dim rectangleGeometry = geometries.Where(Function(p) p.Preset.Value = ShapeTypeValues.Rectangle).FirstOrDefault()
+			If rectangleGeometry Is Nothing Then
 				Continue For
 			End If
 			Return currentDrawing

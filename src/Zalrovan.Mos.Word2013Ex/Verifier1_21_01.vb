@@ -21,12 +21,12 @@ Public Class Verifier1_21_01
 
         ' If the anchor is the first paragraph, the index becomes -1, ElementAtOrDefault
         ' returns Nothing and the check fails.
-        Dim re As Paragraph = Me.WorkDocument.GetParagraphs.ElementAtOrDefault(CInt(Me.WorkDocument.GetParagraphs.IndexOf(afterParagraph)) - 1)
+        Dim re As Paragraph = Me.WorkDocument.GetParagraphs.ElementAtOrDefault(Me.WorkDocument.GetParagraphs.IndexOf(afterParagraph) - 1)
         If re Is Nothing Then Return False
 
         Dim answerParagraph As Paragraph = Me.AnswerDocument.GetParagraph(AfterParagraphText, False, True, True)
         ' The answer lookup mirrors the work lookup; only its presence is checked.
-        Dim ans As Paragraph = Me.AnswerDocument.GetParagraphs.ElementAtOrDefault(CInt(Me.AnswerDocument.GetParagraphs.IndexOf(answerParagraph)) - 1)
+        Dim ans As Paragraph = Me.AnswerDocument.GetParagraphs.ElementAtOrDefault(Me.AnswerDocument.GetParagraphs.IndexOf(answerParagraph) - 1)
 
         If ans Is Nothing Then Return False
 
@@ -36,14 +36,14 @@ Public Class Verifier1_21_01
         ' Each FieldCode must equal InstrText as a whole, with the three spaces included; a
         ' code that only contains it does not match here.
         Dim fldCodes = re.Descendants(Of FieldCode)().Where(Function(f) InstrText.Equals(f.InnerText))
-        If fldCodes.Count <= CInt(0) Then Return False
+        If fldCodes.Count <= 0 Then Return False
 
         ' The wrapper is taken from the work document for the same paragraph, not from the
         ' answer.
-        Dim answerParagraphWrapper As WordprocessingDocument.ParagraphWrapper = Me.WorkDocument.Paragraphs.Where(Function(p) p.Source.Equals(re)).FirstOrDefault()
+        Dim workParagraphWrapper As WordprocessingDocument.ParagraphWrapper = Me.WorkDocument.Paragraphs.Where(Function(p) p.Source.Equals(re)).FirstOrDefault()
 
-        If answerParagraphWrapper Is Nothing Then Return False
-        If Not AnswerText.Equals(answerParagraphWrapper.Text) Then Return False
+        If workParagraphWrapper Is Nothing Then Return False
+        If Not AnswerText.Equals(workParagraphWrapper.Text) Then Return False
 
         Return True
 
@@ -57,17 +57,17 @@ Public Class Verifier1_21_01
         Dim afterParagraph As Paragraph = Me.WorkDocument.GetParagraph(AfterParagraphText, False, True, True)
         If afterParagraph Is Nothing Then Return False
 
-        Dim re As Paragraph = Me.WorkDocument.GetParagraphs.ElementAtOrDefault(CInt(Me.WorkDocument.GetParagraphs.IndexOf(afterParagraph)) - 3)
+        Dim re As Paragraph = Me.WorkDocument.GetParagraphs.ElementAtOrDefault(Me.WorkDocument.GetParagraphs.IndexOf(afterParagraph) - 3)
         If re Is Nothing Then Return False
 
         Dim answerParagraph As Paragraph = Me.AnswerDocument.GetParagraph(AfterParagraphText, False, True, True)
-        Dim ans As Paragraph = Me.AnswerDocument.GetParagraphs.ElementAtOrDefault(CInt(Me.AnswerDocument.GetParagraphs.IndexOf(answerParagraph)) - 3)
+        Dim ans As Paragraph = Me.AnswerDocument.GetParagraphs.ElementAtOrDefault(Me.AnswerDocument.GetParagraphs.IndexOf(answerParagraph) - 3)
 
         Dim fldChars = re.Descendants(Of FieldChar)()
         If Not 0 < fldChars.Count Then Return False
 
         Dim fldCodes = re.Descendants(Of FieldCode)().Where(Function(f) InstrText.Equals(f.InnerText))
-        If fldCodes.Count <= CInt(0) Then Return False
+        If fldCodes.Count <= 0 Then Return False
 
         Return True
 

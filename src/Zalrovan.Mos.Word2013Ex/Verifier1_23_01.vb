@@ -22,10 +22,10 @@ Public Class Verifier1_23_01
         Next
         If fldCodeParagraph Is Nothing Then Return False
 
-        Dim answerParagraph As WordprocessingDocument.ParagraphWrapper
-        answerParagraph = Me.WorkDocument.Paragraphs.Where(Function(pw) fldCodeParagraph.Equals(pw.Source)).FirstOrDefault()
+        Dim workParagraphWrapper As WordprocessingDocument.ParagraphWrapper
+        workParagraphWrapper = Me.WorkDocument.Paragraphs.Where(Function(pw) fldCodeParagraph.Equals(pw.Source)).FirstOrDefault()
         ' The whole paragraph text must equal AnswerText.
-        If Not AnswerText.Equals(answerParagraph.Text) Then Return False
+        If Not AnswerText.Equals(workParagraphWrapper.Text) Then Return False
 
         Return True
 

@@ -23,9 +23,9 @@ Public Class Verifier1_24_01
     Private Const Control2DateFormat As String = "ggge年M月"
 
     Protected Overrides Function VerifyInner() As Boolean
-        Dim answerParagraph As Paragraph = Me.WorkDocument.Paragraphs.LastOrDefault().Source
-        If answerParagraph Is Nothing Then Return False
-        Dim answerParagraph2 As Paragraph = Me.AnswerDocument.Paragraphs.LastOrDefault().Source
+        Dim workLastParagraph As Paragraph = Me.WorkDocument.Paragraphs.LastOrDefault().Source
+        If workLastParagraph Is Nothing Then Return False
+        Dim answerLastParagraph As Paragraph = Me.AnswerDocument.Paragraphs.LastOrDefault().Source
 
         Dim contentControls As IEnumerable(Of SdtRun) = Me.WorkDocument.Document.MainDocumentPart.Document.Descendants(Of SdtRun)()
         Dim answerContentControls As IEnumerable(Of SdtRun) = Me.AnswerDocument.Document.MainDocumentPart.Document.Descendants(Of SdtRun)()
@@ -35,7 +35,7 @@ Public Class Verifier1_24_01
         For Each cc As SdtRun In contentControls
             ' LastOrDefault on Ancestors gives the outermost paragraph, and every control must
             ' lie in the document's last paragraph.
-            If Not answerParagraph.Equals(cc.Ancestors(Of Paragraph).LastOrDefault()) Then
+            If Not workLastParagraph.Equals(cc.Ancestors(Of Paragraph).LastOrDefault()) Then
                 Return False
             End If
         Next

@@ -26,12 +26,12 @@ Public Class Verifier1_25_01
         '<w:doNotTrackFormatting/>が存在せず、転記されないため、検証方法を変更
         'readWorkDocument and compare answerDocument
 
-        Dim trackFormatting = workSettings.Elements(Of DocumentFormat.OpenXml.Wordprocessing.DoNotTrackFormatting)().FirstOrDefault()
-        Dim answerTrackFormatting = answerSettingsRoot.Elements(Of DocumentFormat.OpenXml.Wordprocessing.DoNotTrackFormatting)().FirstOrDefault()
+        Dim workDoNotTrackFormatting = workSettings.Elements(Of DocumentFormat.OpenXml.Wordprocessing.DoNotTrackFormatting)().FirstOrDefault()
+        Dim answerDoNotTrackFormatting = answerSettingsRoot.Elements(Of DocumentFormat.OpenXml.Wordprocessing.DoNotTrackFormatting)().FirstOrDefault()
 
         ' DoNotTrackFormatting is compared with the answer file instead of a fixed value, as
         ' the note above explains.
-        If Not MyBase.IsSameVal_OpenXmlLeafElement(trackFormatting, answerTrackFormatting) Then Return False
+        If Not MyBase.IsSameVal_OpenXmlLeafElement(workDoNotTrackFormatting, answerDoNotTrackFormatting) Then Return False
 
         Return True
     End Function

@@ -42,11 +42,11 @@ Public Class Verifier2_11_01 : Inherits AbstractWordprocessingDocumentVerifier
         If instrTextRunProperties.Underline.Val.Value <> UnderlineValues.Single Then
             Return False
         End If
-        Dim answerRunProperties As Zalrovan.Mos.Core.WordprocessingDocument.ParagraphWrapper = WorkDocument.Paragraphs.Where(Function(p) p.Source.Equals(workParagraph)).FirstOrDefault()
-        If answerRunProperties Is Nothing Then Return False
+        Dim workParagraphWrapper As Zalrovan.Mos.Core.WordprocessingDocument.ParagraphWrapper = WorkDocument.Paragraphs.Where(Function(p) p.Source.Equals(workParagraph)).FirstOrDefault()
+        If workParagraphWrapper Is Nothing Then Return False
         ' Contains is used because the paragraph text starts with the month the field shows,
         ' which varies.
-        If Not answerRunProperties.Text.Contains(AnswerText) Then Return False
+        If Not workParagraphWrapper.Text.Contains(AnswerText) Then Return False
         Return True
     End Function
 End Class

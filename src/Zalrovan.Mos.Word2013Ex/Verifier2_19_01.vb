@@ -23,16 +23,16 @@ Public Class Verifier2_19_01
     ' Only the first paragraph must carry the style; later header or footer paragraphs are not
     ' checked.
     Dim headerp = headero.Elements(Of Paragraph).FirstOrDefault()
-    Dim headers = WorkDocument.GetStyleByParagraph(headerp)
+    Dim headerStyle = WorkDocument.GetStyleByParagraph(headerp)
     ' Equals is ordinal and case-sensitive and compares the style's display name, not its id.
-    If (Not StyleName.Equals(headers.StyleName.Val.Value)) Then
+    If (Not StyleName.Equals(headerStyle.StyleName.Val.Value)) Then
       Return False
     End If
 
     Dim footero = GetFooter(WorkDocument, footerref.Id.Value)
     Dim footerp = footero.Elements(Of Paragraph).FirstOrDefault()
-    Dim footers = WorkDocument.GetStyleByParagraph(footerp)
-    If (Not StyleName.Equals(footers.StyleName.Val.Value)) Then
+    Dim footerStyle = WorkDocument.GetStyleByParagraph(footerp)
+    If (Not StyleName.Equals(footerStyle.StyleName.Val.Value)) Then
       Return False
     End If
 

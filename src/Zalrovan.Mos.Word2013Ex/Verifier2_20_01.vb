@@ -64,7 +64,7 @@ Public Class Verifier2_20_01
         If (part.DocPartBody.Elements(Of Paragraph)().Count <> 2) Then
           Return False
         Else
-          'Bug MGH-60 Hidden formatting from bottom paragraph from documentation building block 
+          'Hidden formatting from bottom paragraph from documentation building block 
           'omit error if there is no mark on empty bottom paragraph
           If (part.DocPartBody.Elements(Of Paragraph)().LastOrDefault().ChildElements.Count <> 0) Then
             Return False
@@ -101,7 +101,6 @@ Public Class Verifier2_20_01
 #End Region
 
   Friend Shared Function GetBuildingBlocksInfo() As FileInfo
-    Dim buildinBlocksInfo As New FileInfo(Path.Combine(SettingsWorkerBase.GetRoamingBuildingBlocksPath().FullName, Verifier2_20_01.BuildingBlocksFileName))
-    Return buildinBlocksInfo
+    Return New FileInfo(Path.Combine(SettingsWorkerBase.GetRoamingBuildingBlocksPath().FullName, Verifier2_20_01.BuildingBlocksFileName))
   End Function
 End Class

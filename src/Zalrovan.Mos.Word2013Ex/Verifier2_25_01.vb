@@ -67,7 +67,6 @@ Public Class Verifier2_25_01
         ' ビルディングブロックの保存場所
         Dim documetpath As DirectoryInfo = SettingsWorkerBase.GetRoamingBuildingBlocksPath
 
-        Dim FileInfo As New System.IO.FileInfo(Path.Combine(documetpath.FullName, BuildingBlocksFileName))
-        Return FileInfo
+        Return New System.IO.FileInfo(Path.Combine(documetpath.FullName, BuildingBlocksFileName))
     End Function
 End Class

@@ -40,26 +40,26 @@ Public Class Verifier3_04_01
         '指定されていた確認項目の確認開始
 
         ' 段落の網掛け
-        Dim nShading As Shading = wParagraph.Shading
-        Dim sShading As Shading = aParagraph.Shading
+        Dim wShading As Shading = wParagraph.Shading
+        Dim aShading As Shading = aParagraph.Shading
         ' Shading must exist on both styles. All five of its attributes must match.
-        If Me.IsSameVal_OpenXmlSimpleType(nShading.Color, sShading.Color) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wShading.Color, aShading.Color) = False Then
             Return False
         End If
 
-        If Me.IsSameVal_OpenXmlSimpleType(nShading.Fill, sShading.Fill) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wShading.Fill, aShading.Fill) = False Then
             Return False
         End If
         'テーマの塗りつぶし色
-        If Me.IsSameVal_OpenXmlSimpleType(nShading.ThemeFill, sShading.ThemeFill) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wShading.ThemeFill, aShading.ThemeFill) = False Then
             Return False
         End If
 
-        If Me.IsSameVal_OpenXmlSimpleType(nShading.ThemeFillTint, sShading.ThemeFillTint) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wShading.ThemeFillTint, aShading.ThemeFillTint) = False Then
             Return False
         End If
 
-        If Me.IsSameVal_OpenXmlSimpleType(nShading.Val, sShading.Val) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wShading.Val, aShading.Val) = False Then
             Return False
         End If
 
@@ -73,13 +73,13 @@ Public Class Verifier3_04_01
         aRun = aStyle.StyleRunProperties
 
         ' Character spacing is in twentieths of a point, so a value of 20 means 1 pt.
-        Dim wSize As Spacing = rProper.Spacing
-        If wSize Is Nothing Then
+        Dim wSpacing As Spacing = rProper.Spacing
+        If wSpacing Is Nothing Then
             Return False
         End If
 
         ' The answer Spacing is read without a null check.
-        If Me.IsSameVal_OpenXmlSimpleType(wSize.Val, aRun.Spacing.Val) = False Then
+        If Me.IsSameVal_OpenXmlSimpleType(wSpacing.Val, aRun.Spacing.Val) = False Then
             Return False
         End If
 

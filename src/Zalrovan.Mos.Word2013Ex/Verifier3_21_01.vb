@@ -35,24 +35,24 @@ Public Class Verifier3_21_01
 	End Property
 
 	Protected Overrides Function VerifyInner() As Boolean
-		'Content of OnlineVideo
-		Dim OnlineVideo As AlternateContent = Nothing
+		'Content of the campaign box
+		Dim campaignContent As AlternateContent = Nothing
 		' The first AlternateContent in document order whose text contains TargetText is the
 		' one checked. Later matches are ignored.
 		For Each alt As AlternateContent In WorkDocument.Body.Descendants(Of AlternateContent)()
 			If alt.InnerText.Contains(TargetText) Then
-				OnlineVideo = alt
+				campaignContent = alt
 				Exit For
 			End If
 		Next
-		If OnlineVideo Is Nothing Then Return False
+		If campaignContent Is Nothing Then Return False
 
 		'Contains "○○○"
-		If OnlineVideo.InnerText.Contains(InvalidText) Then Return False
+		If campaignContent.InnerText.Contains(InvalidText) Then Return False
 
 		' Validate #2 Add DropdownList
-		Dim sdtDropDownListFors01 As SdtRun = OnlineVideo.Descendants(Of SdtRun)().FirstOrDefault
-		Dim sdtRunShippingPrice As SdtContentDropDownList = sdtDropDownListFors01.Descendants(Of SdtContentDropDownList)().FirstOrDefault
+		Dim sdtDropDownList As SdtRun = campaignContent.Descendants(Of SdtRun)().FirstOrDefault
+		Dim sdtRunShippingPrice As SdtContentDropDownList = sdtDropDownList.Descendants(Of SdtContentDropDownList)().FirstOrDefault
 		If sdtRunShippingPrice Is Nothing Then Return False
 
 		Dim sel = 0
@@ -75,7 +75,7 @@ Public Class Verifier3_21_01
 		' this to pass.
 		If sdtRunShippingPrice.Count <> sel OrElse sel <> Me.DropDownListItems.Count Then Return False
 
-		Dim sdtContentRunShippingPrice As SdtContentRun = sdtDropDownListFors01.Elements(Of SdtContentRun).FirstOrDefault
+		Dim sdtContentRunShippingPrice As SdtContentRun = sdtDropDownList.Elements(Of SdtContentRun).FirstOrDefault
 		Dim runShippingPrice As Run = sdtContentRunShippingPrice.Elements(Of Run).FirstOrDefault
 		Dim textShippingPrice As Text = runShippingPrice.Elements(Of Text).FirstOrDefault
 		' Only the first Text of the first Run in the control is compared, so the shown value
@@ -83,10 +83,10 @@ Public Class Verifier3_21_01
 		If Not SelectedItem.Equals(textShippingPrice.Text) Then Return False
 
 		' Validate DatePicker Start and End
-		Dim sdtDatePickerStart As SdtRun = OnlineVideo.Descendants(Of SdtRun)().ElementAtOrDefault(1)
+		Dim sdtDatePickerStart As SdtRun = campaignContent.Descendants(Of SdtRun)().ElementAtOrDefault(1)
 		' The date pickers are found by position. The first SdtRun is the drop-down, the
 		' second must be the start date and the third the end date.
-		Dim sdtDatePickerEnd As SdtRun = OnlineVideo.Descendants(Of SdtRun)().ElementAtOrDefault(2)
+		Dim sdtDatePickerEnd As SdtRun = campaignContent.Descendants(Of SdtRun)().ElementAtOrDefault(2)
 
 		Dim sdtContentRunDatePickerStart As SdtContentRun = sdtDatePickerStart.Elements(Of SdtContentRun).FirstOrDefault
 		Dim runDatePickerStart As Run = sdtContentRunDatePickerStart.Elements(Of Run).FirstOrDefault
@@ -94,8 +94,8 @@ Public Class Verifier3_21_01
 		If Not StartDateText.Equals(textDatePickerStart.Text) Then Return False
 
 		' The text check alone is not enough: each control must also be a real date picker.
-		Dim sdtContentDateEndStart As SdtContentDate = sdtDatePickerStart.Descendants(Of SdtContentDate).FirstOrDefault
-		If sdtContentDateEndStart Is Nothing Then Return False
+		Dim sdtContentDateDatePickerStart As SdtContentDate = sdtDatePickerStart.Descendants(Of SdtContentDate).FirstOrDefault
+		If sdtContentDateDatePickerStart Is Nothing Then Return False
 
 		Dim sdtContentRunDatePickerEnd As SdtContentRun = sdtDatePickerEnd.Elements(Of SdtContentRun).FirstOrDefault
 		Dim runDatePickerEnd As Run = sdtContentRunDatePickerEnd.Elements(Of Run).FirstOrDefault

@@ -13,20 +13,20 @@ Public Class Verifier3_22_01
 	Private Const Style As String = "v-text-anchor:middle"
 
 	Protected Overrides Function VerifyInner() As Boolean
-		'Content of OnlineVideo
-		Dim OnlineVideo As DocumentFormat.OpenXml.AlternateContent = Nothing
+		'Content of the campaign box
+		Dim campaignContent As DocumentFormat.OpenXml.AlternateContent = Nothing
 		For Each alt As DocumentFormat.OpenXml.AlternateContent In WorkDocument.Body.Descendants(Of DocumentFormat.OpenXml.AlternateContent)()
 			If alt.InnerText.Contains(TargetText) Then
-				OnlineVideo = alt
+				campaignContent = alt
 				Exit For
 			End If
 		Next
 
-		If OnlineVideo Is Nothing Then Return False
+		If campaignContent Is Nothing Then Return False
 
 		' Takes the first Drawing, which lies in the Choice branch. The Fallback is checked
 		' separately below.
-		Dim draw As DocumentFormat.OpenXml.Wordprocessing.Drawing = OnlineVideo.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Drawing).FirstOrDefault
+		Dim draw As DocumentFormat.OpenXml.Wordprocessing.Drawing = campaignContent.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Drawing).FirstOrDefault
 		Dim anchor As DocumentFormat.OpenXml.Drawing.Wordprocessing.Anchor = draw.Anchor
 		Dim horizontalPosition As DocumentFormat.OpenXml.Drawing.Wordprocessing.HorizontalPosition = anchor.HorizontalPosition
 		' The shape must be centred horizontally relative to the margin, and offset vertically
@@ -51,7 +51,7 @@ Public Class Verifier3_22_01
 		If spStyle.FontReference.SchemeColor.Val.Value <> DocumentFormat.OpenXml.Drawing.SchemeColorValues.Light1 Then Return False
 		' The VML fallback must agree as well. Its style string only needs to contain the
 		' anchor setting.
-		Dim alternatefallback As DocumentFormat.OpenXml.AlternateContentFallback = OnlineVideo.Elements(Of DocumentFormat.OpenXml.AlternateContentFallback).FirstOrDefault
+		Dim alternatefallback As DocumentFormat.OpenXml.AlternateContentFallback = campaignContent.Elements(Of DocumentFormat.OpenXml.AlternateContentFallback).FirstOrDefault
 		Dim rect As DocumentFormat.OpenXml.Vml.Rectangle = alternatefallback.Descendants(Of DocumentFormat.OpenXml.Vml.Rectangle).FirstOrDefault
 		If Not rect.Style.Value.Contains(Style) Then Return False
 		Return True

@@ -45,7 +45,6 @@ Public Class Verifier3_23_01
 	''' Friend Shared, so other code can locate the template without an instance.
 	''' </summary>
 	Friend Shared Function GetBuildingBlocksInfo() As IO.FileInfo
-		Dim info As IO.FileInfo = New IO.FileInfo(IO.Path.Combine(SettingsWorkerBase.GetRoamingBuildingBlocksPath.FullName, BuildingBlocksFileName))
-		Return info
+		Return New IO.FileInfo(IO.Path.Combine(SettingsWorkerBase.GetRoamingBuildingBlocksPath.FullName, BuildingBlocksFileName))
 	End Function
 End Class

@@ -27,7 +27,7 @@ Public Class Verifier3_24_01
 		Dim rp = pp2.ParagraphMarkRunProperties
 		' The scale is read from the paragraph mark's run properties. 80 means 80%.
 		Dim sc2 = rp.Elements(Of CharacterScale).FirstOrDefault
-		If sc2.Val.Value <> CInt(80) Then Return False
+		If sc2.Val.Value <> 80 Then Return False
 
 		Return True
 	End Function

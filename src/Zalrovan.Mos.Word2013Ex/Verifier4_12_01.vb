@@ -41,12 +41,12 @@ Public Class Verifier4_12_01
         End If
 
         ' Only the first "_Ref" plus digits in the field code is used as the bookmark name.
-        Dim hyperLinkId As String = Regex.Match(fieldCode.InnerText, "_Ref[0-9]*").Value
+        Dim bookmarkName As String = Regex.Match(fieldCode.InnerText, "_Ref[0-9]*").Value
 
         'ブックマークの場所にある段落を取得する
         Dim bookmarkTargetParagraph As Paragraph = WorkDocument.GetParagraphs().FirstOrDefault( _
                                             Function(p) p.Elements(Of BookmarkStart).FirstOrDefault( _
-                                                            Function(b) b.Name.Value.Equals(hyperLinkId)) IsNot Nothing)
+                                                            Function(b) b.Name.Value.Equals(bookmarkName)) IsNot Nothing)
         Dim bookmarkTargetParagraphText As String = Me.GetText(bookmarkTargetParagraph)
 
 

@@ -94,9 +94,9 @@ Public Class Verifier5_04_01
             End Using
 
             'サブドキュメントの親パラグラフ（以下を含んでいるパラグラフ）の直前にセクション区切りがないこと
-            Dim subParagraph As Wordprocessing.SubDocumentReference = Me.WorkDocument.Body.Descendants(Of Wordprocessing.SubDocumentReference)().FirstOrDefault
+            Dim subDocumentRef As Wordprocessing.SubDocumentReference = Me.WorkDocument.Body.Descendants(Of Wordprocessing.SubDocumentReference)().FirstOrDefault
             ' Only the first subdocument reference in the body is inspected.
-            Dim subParent As Wordprocessing.Paragraph = subParagraph.Ancestors(Of Wordprocessing.Paragraph).FirstOrDefault
+            Dim subParent As Wordprocessing.Paragraph = subDocumentRef.Ancestors(Of Wordprocessing.Paragraph).FirstOrDefault
             Dim beforeBaseParagraph As Wordprocessing.Paragraph = subParent.PreviousSibling(Of Wordprocessing.Paragraph)
 
             ' A section break inside the paragraph just before the subdocument's paragraph

@@ -15,16 +15,16 @@ Public Class Verifier5_13_01
     Protected Overrides Function VerifyInner() As Boolean
         ' Collection begins one paragraph further on. With the heading at position h, the first
         ' collected entry is at h+2.
-        Dim subParagraph As Paragraph = Me.WorkDocument.GetParagraph(Verifier5_13_01.SakuinText, False, False, True).NextSibling(Of Paragraph)
+        Dim workParagraph As Paragraph = Me.WorkDocument.GetParagraph(Verifier5_13_01.SakuinText, False, False, True).NextSibling(Of Paragraph)
         Dim answerParagraph As Paragraph = Me.AnswerDocument.GetParagraph(Verifier5_13_01.SakuinText, False, False, True).NextSibling(Of Paragraph)
 
         ' Only the work side is checked here. The answer document must have the heading and a
         ' following paragraph.
-        If subParagraph Is Nothing Then
+        If workParagraph Is Nothing Then
             Return False
         End If
 
-        Dim workDoccollection As IEnumerable(Of Paragraph) = Me.GetSakuinParagraphs(subParagraph)
+        Dim workDoccollection As IEnumerable(Of Paragraph) = Me.GetSakuinParagraphs(workParagraph)
         Dim ansCollection As IEnumerable(Of Paragraph) = Me.GetSakuinParagraphs(answerParagraph)
 
         ' An empty index fails even before counts are compared.

@@ -9,14 +9,14 @@ Public Class Verifier5_16_01
     Protected Overrides Function VerifyInner() As Boolean
         ' The paragraph right after the Contents heading is the first one examined. A heading with
         ' no following paragraph fails.
-        Dim subParagraph As Paragraph = Me.WorkDocument.GetParagraph(Verifier5_16_01.MokujiText, False, False, True).NextSibling(Of Paragraph)
+        Dim workParagraph As Paragraph = Me.WorkDocument.GetParagraph(Verifier5_16_01.MokujiText, False, False, True).NextSibling(Of Paragraph)
         Dim answerParagraph As Paragraph = Me.AnswerDocument.GetParagraph(Verifier5_16_01.MokujiText, False, False, True).NextSibling(Of Paragraph)
 
-        If subParagraph Is Nothing Then
+        If workParagraph Is Nothing Then
             Return False
         End If
 
-        Dim workDoccollection As IEnumerable(Of Paragraph) = Me.GetMokujiParagraphs(subParagraph)
+        Dim workDoccollection As IEnumerable(Of Paragraph) = Me.GetMokujiParagraphs(workParagraph)
         Dim ansCollection As IEnumerable(Of Paragraph) = Me.GetMokujiParagraphs(answerParagraph)
 
         ' Equal counts of zero pass, since the loop below then never runs.

@@ -16,11 +16,11 @@ Public Class Verifier6_09_01
                 Descendants(Of SectionProperties)().LastOrDefault()
 
         ' セクション内に既定のフッターがひとつのみ設定されていない場合は不適切
-        Dim firstHeaders = lastSectionProperties.
+        Dim defaultFooterReferences = lastSectionProperties.
                 Elements(Of FooterReference)().Where(Function(hr) hr.Type.Value = HeaderFooterValues.Default)
         ' Exactly one default footer reference is required. Even-page and first-page
         ' references are not counted.
-        If firstHeaders.Count <> 1 Then
+        If defaultFooterReferences.Count <> 1 Then
             Return False
         End If
 

@@ -108,12 +108,10 @@ Public Class Verifier6_14_01
     ' 段落一覧
     Dim paragraphs As New List(Of Wordprocessing.Paragraph)
 
-    ' 目次の先頭段落から取得する
-    Dim tempPargraph = startParagraph
-
     ' The start paragraph itself counts as the first entry, unlike the index search, which skips
     ' it.
-    Dim currentParagraph = tempPargraph
+    ' 目次の先頭段落から取得する
+    Dim currentParagraph = startParagraph
 
     ' 目次は意味のない文字列であるため、段落内にテキストがあるかどうか(ハイパーリンクが存在するかどうか)でループを抜ける
     While Not currentParagraph.GetFirstChild(Of Wordprocessing.Hyperlink) Is Nothing

@@ -116,11 +116,8 @@ Public Class Verifier6_15_01
     ' 段落一覧
     Dim paragraphs As New List(Of Wordprocessing.Paragraph)
 
-    ' 索引の直前の段落
-    Dim tempPargraph = startParagraph
-
     ' 段落を索引の直前の段落の次から探す
-    Dim currentParagraph = tempPargraph.NextSibling(Of Wordprocessing.Paragraph)
+    Dim currentParagraph = startParagraph.NextSibling(Of Wordprocessing.Paragraph)
 
     ' 索引は意味のない文字列であるため、段落内にテキストがあるかどうかでループを抜ける
     ' [NOTE] 行末に手動改行が挿入されているケースを考慮
