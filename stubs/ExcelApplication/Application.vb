@@ -62,15 +62,6 @@ Namespace ExcelApplication
             Return workbook
         End Function
 
-        Default Public Overloads ReadOnly Property Item(index As Object) As Workbook
-            Get
-                If TypeOf index Is String Then
-                    Return Me.First(Function(w) String.Equals(w.Name, CStr(index), StringComparison.OrdinalIgnoreCase))
-                End If
-                Return MyBase.Item(CInt(index) - 1)
-            End Get
-        End Property
-
         ''' <summary>Closes every workbook without saving.</summary>
         Public Sub Close()
             Clear()
@@ -93,16 +84,8 @@ Namespace ExcelApplication
 
         Public Property FullName As String
 
-        Public ReadOnly Property Name As String
-            Get
-                Return Path.GetFileName(FullName)
-            End Get
-        End Property
-
-        Public Property Saved As Boolean = True
-
+        ''' <summary>Saves in place: the file on disk already holds the workbook.</summary>
         Public Sub Save()
-            Saved = True
         End Sub
 
         Public Sub SaveAs(Filename As String, Optional FileFormat As Object = Nothing)
@@ -111,7 +94,6 @@ Namespace ExcelApplication
                 File.Copy(FullName, target, True)
                 FullName = target
             End If
-            Saved = True
         End Sub
 
         Public Sub Close(Optional SaveChanges As Object = Nothing, Optional Filename As Object = Nothing)

@@ -20,7 +20,7 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly _documents As Documents
 
         Public Sub New()
-            _documents = New Documents(Me)
+            _documents = New Documents()
         End Sub
 
         Public Property Visible As Boolean
@@ -29,7 +29,6 @@ Namespace Microsoft.Office.Interop.Word
         Public Property Left As Integer
         Public Property Width As Integer = 800
         Public Property Height As Integer = 600
-        Public Property DisplayAlerts As Integer
 
         ''' <summary>The open documents.</summary>
         Public ReadOnly Property Documents As Documents
@@ -104,11 +103,9 @@ Namespace Microsoft.Office.Interop.Word
     Public Class Documents
         Implements IEnumerable(Of Document)
 
-        Private ReadOnly _application As Application
         Private ReadOnly _items As New List(Of Document)
 
-        Friend Sub New(application As Application)
-            _application = application
+        Friend Sub New()
         End Sub
 
         Public ReadOnly Property Count As Integer
@@ -119,9 +116,6 @@ Namespace Microsoft.Office.Interop.Word
 
         Default Public ReadOnly Property Item(index As Object) As Document
             Get
-                If TypeOf index Is String Then
-                    Return _items.First(Function(d) String.Equals(d.Name, CStr(index), StringComparison.OrdinalIgnoreCase) OrElse String.Equals(d.FullName, CStr(index), StringComparison.OrdinalIgnoreCase))
-                End If
                 Return _items(CInt(index) - 1)
             End Get
         End Property
@@ -136,14 +130,14 @@ Namespace Microsoft.Office.Interop.Word
             If Not file.Exists Then
                 Throw New COMException("Sorry, we couldn't find your file. " & file.FullName)
             End If
-            Dim document As New Document(_application, Me, file.FullName)
+            Dim document As New Document(Me, file.FullName)
             _items.Add(document)
             Return document
         End Function
 
         ''' <summary>Adds a new, unsaved document.</summary>
         Public Function Add(Optional Template As Object = Nothing, Optional NewTemplate As Object = Nothing, Optional DocumentType As Object = Nothing, Optional Visible As Object = Nothing) As Document
-            Dim document As New Document(_application, Me, Nothing)
+            Dim document As New Document(Me, Nothing)
             _items.Add(document)
             Return document
         End Function
@@ -170,7 +164,6 @@ Namespace Microsoft.Office.Interop.Word
     ''' </summary>
     Public Class Document
 
-        Private ReadOnly _application As Application
         Private ReadOnly _documents As Documents
         Private _fullName As String
         Private ReadOnly _state As New DocumentState()
@@ -178,29 +171,16 @@ Namespace Microsoft.Office.Interop.Word
         Private _fileState As DocumentState
         Private _fileTime As DateTime
 
-        Friend Sub New(application As Application, documents As Documents, fullName As String)
-            _application = application
+        Friend Sub New(documents As Documents, fullName As String)
             _documents = documents
             _fullName = fullName
             ActiveWindow = New Window(Me)
             MailMerge = New MailMerge()
         End Sub
 
-        Public ReadOnly Property Application As Application
-            Get
-                Return _application
-            End Get
-        End Property
-
         Public ReadOnly Property FullName As String
             Get
                 Return _fullName
-            End Get
-        End Property
-
-        Public ReadOnly Property Name As String
-            Get
-                Return If(_fullName Is Nothing, "Document1", IO.Path.GetFileName(_fullName))
             End Get
         End Property
 
@@ -234,8 +214,6 @@ Namespace Microsoft.Office.Interop.Word
             End Set
         End Property
 
-        Public Property Saved As Boolean = True
-
         ''' <summary>
         ''' The state Word holds for the document, after taking what the file changed since it was
         ''' last read: a value the program set stays as set unless the file changed it.
@@ -255,15 +233,11 @@ Namespace Microsoft.Office.Interop.Word
             End Get
         End Property
 
-        Public Sub Activate()
-        End Sub
-
         ''' <summary>Saves in place. A new document has no file to save to.</summary>
         Public Sub Save()
             If _fullName Is Nothing Then
                 Throw New COMException("The document has no file name; use SaveAs2.")
             End If
-            Saved = True
         End Sub
 
         ''' <summary>Saves the document under another name; it then stands for that file.</summary>
@@ -280,7 +254,6 @@ Namespace Microsoft.Office.Interop.Word
                 IO.File.Copy(_fullName, target, True)
                 _fullName = target
             End If
-            Saved = True
         End Sub
 
         ''' <summary>Closes the document, saving it first when SaveChanges is wdSaveChanges.</summary>
@@ -297,19 +270,13 @@ Namespace Microsoft.Office.Interop.Word
     Public Class Window
 
         Friend Sub New(document As Document)
-            Me.Document = document
             View = New View(document)
         End Sub
 
-        Public ReadOnly Property Document As Document
         Public ReadOnly Property View As View
         Public Property DisplayRulers As Boolean = True
-        Public Property WindowState As WdWindowState = WdWindowState.wdWindowStateNormal
         ''' <summary>No native window exists here.</summary>
         Public ReadOnly Property Hwnd As Integer = 0
-
-        Public Sub Activate()
-        End Sub
 
     End Class
 
@@ -322,7 +289,6 @@ Namespace Microsoft.Office.Interop.Word
             Zoom = New Zoom(document)
         End Sub
 
-        Public Property Type As WdViewType = WdViewType.wdPrintView
         Public ReadOnly Property Zoom As Zoom
         Public ReadOnly Property RevisionsFilter As New RevisionsFilter()
 
@@ -427,18 +393,16 @@ Namespace Microsoft.Office.Interop.Word
             If Not File.Exists(Name) Then
                 Throw New COMException("The data source could not be opened: " & Name)
             End If
-            DataSource = New MailMergeDataSource(Name)
+            DataSource = New MailMergeDataSource()
         End Sub
     End Class
 
     Public Class MailMergeDataSource
         Private ReadOnly _fields As New Dictionary(Of WdMappedDataFields, MappedDataField)
 
-        Friend Sub New(name As String)
-            Me.Name = name
+        Friend Sub New()
         End Sub
 
-        Public ReadOnly Property Name As String
         Public Property ActiveRecord As WdMailMergeActiveRecord = WdMailMergeActiveRecord.wdFirstRecord
         Public Property QueryString As String
 
@@ -489,14 +453,8 @@ Namespace Microsoft.Office.Interop.Word
         wdWindowStateMinimize = 2
     End Enum
 
-    Public Enum WdViewType
-        wdNormalView = 1
-        wdPrintView = 3
-    End Enum
-
     Public Enum WdSaveOptions
         wdDoNotSaveChanges = 0
-        wdPromptToSaveChanges = -2
         wdSaveChanges = -1
     End Enum
 

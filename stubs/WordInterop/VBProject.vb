@@ -52,17 +52,17 @@ Namespace Microsoft.Vbe.Interop
                 ' Record: Id (2), Size (4), then Size bytes; PROJECTVERSION gives 4 and has 6
                 Dim id As Integer = BitConverter.ToUInt16(dir, position)
                 Dim size As Integer = If(id = &H9, 6, BitConverter.ToInt32(dir, position + 2))
-                Dim data As Integer = position + 6
+                Dim dataStart As Integer = position + 6
                 Select Case id
                     Case &H3 ' PROJECTCODEPAGE
-                        codePage = Encoding.GetEncoding(BitConverter.ToUInt16(dir, data))
+                        codePage = Encoding.GetEncoding(BitConverter.ToUInt16(dir, dataStart))
                     Case &H32 ' MODULESTREAMNAME, Unicode
-                        streamName = Encoding.Unicode.GetString(dir, data, size)
+                        streamName = Encoding.Unicode.GetString(dir, dataStart, size)
                     Case &H31 ' MODULEOFFSET
-                        Dim source As Byte() = Decompress(ReadAll(vba.OpenStream(streamName)).ToArray(), BitConverter.ToInt32(dir, data))
+                        Dim source As Byte() = Decompress(ReadAll(vba.OpenStream(streamName)).ToArray(), BitConverter.ToInt32(dir, dataStart))
                         components.Add(New VBComponent(New CodeModule(codePage.GetString(source))))
                 End Select
-                position = data + size
+                position = dataStart + size
             End While
         End Sub
 

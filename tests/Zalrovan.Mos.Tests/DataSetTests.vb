@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class DataSetTests
 
-    Private Shared Function PrepareWorkbook() As String
+    Private Shared Sub PrepareWorkbook()
         AssemblyUtility.ProgramAssembly = GetType(DataSetTests).Assembly
         Dim workbook As New MosDataSet()
         Dim test As MosDataSet.TestRow = workbook.Test.AddTestRow("模擬テスト 1", 1, False, 1, "Real.xlsx", "件名", "内容")
@@ -13,8 +13,7 @@ Public Class DataSetTests
         Dim resultFolder As String = Path.Combine(Path.GetTempPath(), "mos-results-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(resultFolder)
         SettingUtility.Instance.ResultDatSavePath = resultFolder
-        Return resultFolder
-    End Function
+    End Sub
 
     <Fact>
     Public Sub SavedResultsAreMergedIntoTheWorkbookAndAnUnreadableFileIsDiscarded()

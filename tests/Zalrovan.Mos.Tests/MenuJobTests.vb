@@ -166,11 +166,6 @@ Public Class MenuJobTests
         End While
     End Sub
 
-    Private Shared Sub Pump(seconds As Double)
-        Dim watch As Stopwatch = Stopwatch.StartNew()
-        Pump(Function() watch.Elapsed.TotalSeconds >= seconds)
-    End Sub
-
     ''' <summary>
     ''' Does act while a timer hands each modal form the program shows (dialog, message box) to
     ''' answer, which closes it as the user would.
@@ -291,7 +286,7 @@ Public Class MenuJobTests
 
                     Assert.Equal(FileUtility.GetResultImagesFileInfo().FullName, imagesPage)
                     Assert.Contains("ResultImages/Test1/01.png", File.ReadAllText(imagesPage))
-                    Assert.True(File.Exists(Path.Combine(FileUtility.WorkPath.FullName, "ResultImages", "Test1", "01.png")))
+                    Assert.True(File.Exists(Path.Combine(FileUtility.WorkPath.FullName, "ResultImages", "Test" & Sort, "01.png")))
                     Assert.True(officeVisible)
                     Assert.Equal(FileUtility.WorkPath.FullName, Path.GetDirectoryName(opened))
                     Assert.StartsWith("Result_20260111_", Path.GetFileName(opened))

@@ -58,7 +58,7 @@ Public Class ResultPanelTests
                     Dim panel As New TestResultDetailPanel()
                     form.Controls.Add(panel)
                     ' Bound before the form is shown: under Mono a grid rebound after its handle exists
-                    ' loses its column bindings (see the report).
+                    ' loses its column bindings.
                     panel.DataSource = dataSet
                     panel.TestResultId = testResultId
                     form.Show()
@@ -69,7 +69,7 @@ Public Class ResultPanelTests
                     ' A group row before each group, then one numbered row per question.
                     Assert.Equal(5, rows.Count)
                     Assert.Equal("プロジェクト 1", rows(0)("QuestionTargetName"))
-                    Assert.Equal(DBNull.Value, rows(0)(5))
+                    Assert.Equal(DBNull.Value, rows(0)("TestResultDetailId"))
                     Assert.Equal(1, rows(1)("Number"))
                     Assert.Equal(True, rows(1)("Result"))
                     Assert.Equal("太字にする", rows(1)("QuestionContent"))
