@@ -71,8 +71,8 @@ Public Class Verifier1_02_01
         For Each column In CheckColumnList
             If column.Equals("A") Then
                 '何故かWidthを取得すると小数点が表示される為、整数のみ比較
-                Dim workColumn As IXLColumn = WorkOfficeDocument.Worksheet(1).Column(column)
-                Dim answerColumn As IXLColumn = AnswerOfficeDocument.Worksheet(1).Column(column)
+                Dim workColumn As IXLColumn = WorkOfficeDocument.Worksheet(SheetIndex).Column(column)
+                Dim answerColumn As IXLColumn = AnswerOfficeDocument.Worksheet(SheetIndex).Column(column)
                 Dim workWidth = workColumn.Width
                 ' Widths are rounded half away from zero before comparing, so only
                 ' whole-number differences count. For example, 8.43 and 7.71 both become 8 and
@@ -146,10 +146,10 @@ Public Class Verifier1_02_01
             If column.Equals("A") Then
                 '何故かWidthを取得すると小数点が表示される為、整数のみ比較
                 Dim workColumn = WorkDocument.GetColumn(0, column)
-                Dim workDate = WorkOfficeDocument.Worksheet(1).Column(column)
-                Dim widthDate = workDate.Width
-                widthDate = Math.Round(widthDate, 0, MidpointRounding.AwayFromZero)
-                If Not widthDate = 6 Then ''行幅
+                Dim workXlColumn = WorkOfficeDocument.Worksheet(SheetIndex).Column(column)
+                Dim workWidth = workXlColumn.Width
+                workWidth = Math.Round(workWidth, 0, MidpointRounding.AwayFromZero)
+                If Not workWidth = 6 Then ''行幅
                     Return False
                 End If
             Else

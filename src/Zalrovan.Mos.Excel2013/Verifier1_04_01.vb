@@ -67,12 +67,12 @@ Public Class Verifier1_04_01
     Protected Overrides Function VerifyRealInner() As Boolean
 
         'F3のテキストが用意通りに変わっていないか
-        If Not IsSameString(1, 3, "F", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
+        If Not IsSameString(SheetIndex, 3, "F", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 
         'I3のテキストが用意通りに変わっていないか
-        If Not IsSameString(1, 3, "I", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
+        If Not IsSameString(SheetIndex, 3, "I", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

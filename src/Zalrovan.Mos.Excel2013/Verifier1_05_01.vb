@@ -44,7 +44,7 @@ Public Class Verifier1_05_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
         'D3のテキストが用意通りにDから移動していないか
-        If Not IsSameString(1, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
+        If Not IsSameString(SheetIndex, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 
@@ -52,8 +52,8 @@ Public Class Verifier1_05_01
     End Function
 
     Private Function IsSameFormula(row As Integer, columnLetter As String) As Boolean
-        Dim workerString = WorkOfficeDocument.Worksheet(1).Cell(row, columnLetter).FormulaA1
-        Dim answerString = AnswerOfficeDocument.Worksheet(1).Cell(row, columnLetter).FormulaA1
+        Dim workerString = WorkOfficeDocument.Worksheet(SheetIndex).Cell(row, columnLetter).FormulaA1
+        Dim answerString = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(row, columnLetter).FormulaA1
 
         Return workerString.Equals(answerString)
     End Function

@@ -13,13 +13,13 @@ Public Class Verifier1_06_01
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         For r As Integer = 4 To 17
-            Dim wr = WorkOfficeDocument.Worksheet(1).Cell(r, Column).GetText()
-            Dim ar = AnswerOfficeDocument.Worksheet(1).Cell(r, Column).GetText()
+            Dim wr = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).GetText()
+            Dim ar = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).GetText()
             If Not wr.Equals(ar) Then
                 Return False
             End If
-            Dim wf = WorkOfficeDocument.Worksheet(1).Cell(r, Column).FormulaA1
-            Dim af = AnswerOfficeDocument.Worksheet(1).Cell(r, Column).FormulaA1
+            Dim wf = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).FormulaA1
+            Dim af = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).FormulaA1
             If Not wf.Equals(af) Then
                 Return False
             End If
@@ -28,7 +28,6 @@ Public Class Verifier1_06_01
         Return True
     End Function
 
-    '改善
     Protected Overrides Function VerifyInnerMistake() As Boolean
         ' Both mistake checks must pass, and the first failure stops the check.
         If Not ValidCheckMistake_1() Then
@@ -45,13 +44,13 @@ Public Class Verifier1_06_01
     ''' </summary>
     Private Function ValidCheckMistake_1() As Boolean
         Dim r As Integer = 3
-        Dim wr = WorkOfficeDocument.Worksheet(1).Cell(r, Column).GetText()
-        Dim ar = AnswerOfficeDocument.Worksheet(1).Cell(r, Column).GetText()
+        Dim wr = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).GetText()
+        Dim ar = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).GetText()
         If Not wr.Equals(ar) Then
             Return False
         End If
-        Dim wf = WorkOfficeDocument.Worksheet(1).Cell(r, Column).FormulaA1
-        Dim af = AnswerOfficeDocument.Worksheet(1).Cell(r, Column).FormulaA1
+        Dim wf = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).FormulaA1
+        Dim af = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, Column).FormulaA1
         If Not wf.Equals(af) Then
             Return False
         End If
@@ -61,10 +60,10 @@ Public Class Verifier1_06_01
 
     Private Function ValidCheckMistake_2() As Boolean
         ' Column E must match the answer in text for rows 3 to 17.
-        Dim h As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("E")
+        Dim columnE As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("E")
         For r As Integer = 3 To 17
-            Dim wh = WorkOfficeDocument.Worksheet(1).Cell(r, h).GetText()
-            Dim ah = AnswerOfficeDocument.Worksheet(1).Cell(r, h).GetText()
+            Dim wh = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, columnE).GetText()
+            Dim ah = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, columnE).GetText()
             If Not wh.Equals(ah) Then
                 Return False
             End If
@@ -75,7 +74,7 @@ Public Class Verifier1_06_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
         'D3のテキストが用意通りにDから移動していないか
-        If Not IsSameString(1, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
+        If Not IsSameString(SheetIndex, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

@@ -12,8 +12,8 @@ Public Class Verifier1_07_01
         For r As Integer = 4 To 17
             ' Only displayed text is compared, not formulas. Any entry that shows the same
             ' text passes.
-            Dim workerValue = WorkOfficeDocument.Worksheet(1).Cell(r, "E").GetText()
-            Dim answerValue = AnswerOfficeDocument.Worksheet(1).Cell(r, "E").GetText()
+            Dim workerValue = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, "E").GetText()
+            Dim answerValue = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, "E").GetText()
 
             If Not workerValue.Equals(answerValue) Then
                 Return False
@@ -28,8 +28,8 @@ Public Class Verifier1_07_01
         Dim column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("E")
         ' E50 lies far below data rows 4 to 17, and it must still match the answer file.
         Dim r1 = 50
-        Dim workerValue_noData = WorkOfficeDocument.Worksheet(1).Cell(r1, column).GetText()
-        Dim answerValue_noData = AnswerOfficeDocument.Worksheet(1).Cell(r1, column).GetText()
+        Dim workerValue_noData = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r1, column).GetText()
+        Dim answerValue_noData = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r1, column).GetText()
 
 
         If Not workerValue_noData.Equals(answerValue_noData) Then
@@ -39,8 +39,8 @@ Public Class Verifier1_07_01
         Dim r2 = 3
         ' A3:D3, four cells in row 3, must match the answer in text.
         For c As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("D")
-            Dim workerValue_NG = WorkOfficeDocument.Worksheet(1).Cell(r2, c).GetText()
-            Dim answerValue_NG = AnswerOfficeDocument.Worksheet(1).Cell(r2, c).GetText()
+            Dim workerValue_NG = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r2, c).GetText()
+            Dim answerValue_NG = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r2, c).GetText()
 
             If Not workerValue_NG.Equals(answerValue_NG) Then
                 Return False
@@ -52,7 +52,7 @@ Public Class Verifier1_07_01
 
     Protected Overrides Function VerifyRealInner() As Boolean
         'D3のテキストが用意通りにDから移動していないか
-        If Not IsSameString(1, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
+        If Not IsSameString(SheetIndex, 4, "D", 17, "D", AbstractSpreadsheetVerifier.SheetIndexType.OfficeDocument) Then
             Return False
         End If
 

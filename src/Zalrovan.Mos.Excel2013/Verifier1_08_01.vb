@@ -15,8 +15,8 @@ Public Class Verifier1_08_01
             ' Spaces are removed from both formulas before comparing, so "=SUM(A1, B1)"
             ' matches "=SUM(A1,B1)". Only the space character is removed, so tabs or line
             ' breaks still cause a mismatch.
-            Dim workerValue = WorkOfficeDocument.Worksheet(1).Cell(r, workColumn).FormulaA1.Replace(Space(1), String.Empty)
-            Dim answerValue = AnswerOfficeDocument.Worksheet(1).Cell(r, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+            Dim workerValue = WorkOfficeDocument.Worksheet(SheetIndex).Cell(r, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+            Dim answerValue = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(r, workColumn).FormulaA1.Replace(Space(1), String.Empty)
 
             If Not workerValue.Equals(answerValue) Then
                 Return False
@@ -34,8 +34,8 @@ Public Class Verifier1_08_01
         ' spaces removed.
         Dim workRow = 3
 
-        Dim workerValue = WorkOfficeDocument.Worksheet(1).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
-        Dim answerValue = AnswerOfficeDocument.Worksheet(1).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+        Dim workerValue = WorkOfficeDocument.Worksheet(SheetIndex).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+        Dim answerValue = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
 
         If Not workerValue.Equals(answerValue) Then
             Return False
@@ -43,8 +43,8 @@ Public Class Verifier1_08_01
 
         workRow = 18
 
-        workerValue = WorkOfficeDocument.Worksheet(1).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
-        answerValue = AnswerOfficeDocument.Worksheet(1).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+        workerValue = WorkOfficeDocument.Worksheet(SheetIndex).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
+        answerValue = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(workRow, workColumn).FormulaA1.Replace(Space(1), String.Empty)
 
         If Not workerValue.Equals(answerValue) Then
             Return False

@@ -39,20 +39,20 @@ Public Class Verifier1_13_01
     ''' </summary>
     Protected Overrides Function VerifyInnerMistake() As Boolean
         'イメージデータと夏
-        Dim iColumnA As Integer = GetColumnNumberFromLetter("A")
-        Dim iColumnI As Integer = GetColumnNumberFromLetter("I")
-        If Not (IsSameAs(2, 2, iColumnA, iColumnI)) Then
+        Dim fromColumn As Integer = GetColumnNumberFromLetter("A")
+        Dim toColumn As Integer = GetColumnNumberFromLetter("I")
+        If Not (IsSameAs(2, 2, fromColumn, toColumn)) Then
             Return False
         End If
-        If Not (IsSameAs(4, 4, iColumnA, iColumnI)) Then
+        If Not (IsSameAs(4, 4, fromColumn, toColumn)) Then
             Return False
         End If
 
         '冬
-        iColumnA = GetColumnNumberFromLetter("J")
+        fromColumn = GetColumnNumberFromLetter("J")
         ' Both bounds are J, so only J3 is checked.
-        iColumnI = GetColumnNumberFromLetter("J")
-        If Not (IsSameAs(3, 3, iColumnA, iColumnI)) Then
+        toColumn = GetColumnNumberFromLetter("J")
+        If Not (IsSameAs(3, 3, fromColumn, toColumn)) Then
             Return False
         End If
 

@@ -38,30 +38,30 @@ Public Class Verifier1_14_01
     ''' </summary>
     Protected Overrides Function VerifyInnerMistake() As Boolean
         ' イメージと夏
-        Dim iColumnA As Integer = GetColumnNumberFromLetter("A")
-        Dim iColumnI As Integer = GetColumnNumberFromLetter("I")
+        Dim fromColumn As Integer = GetColumnNumberFromLetter("A")
+        Dim toColumn As Integer = GetColumnNumberFromLetter("I")
 
         ' 行：2
         Dim fromRow As Integer = 2
         Dim toRow As Integer = 2
-        If IsSameBorders(fromRow, toRow, iColumnA, iColumnI) = False Then
+        If IsSameBorders(fromRow, toRow, fromColumn, toColumn) = False Then
             Return False
         End If
 
         ' 行：18
         fromRow = 18
         toRow = 18
-        If IsSameBorders(fromRow, toRow, iColumnA, iColumnI) = False Then
+        If IsSameBorders(fromRow, toRow, fromColumn, toColumn) = False Then
             Return False
         End If
 
         '冬
         ' 行：3～17
-        iColumnA = GetColumnNumberFromLetter("J")
-        iColumnI = GetColumnNumberFromLetter("J")
+        fromColumn = GetColumnNumberFromLetter("J")
+        toColumn = GetColumnNumberFromLetter("J")
         fromRow = 3
         toRow = 17
-        If IsSameBorders(fromRow, toRow, iColumnA, iColumnI) = False Then
+        If IsSameBorders(fromRow, toRow, fromColumn, toColumn) = False Then
             Return False
         End If
 

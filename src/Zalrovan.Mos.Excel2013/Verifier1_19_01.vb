@@ -10,11 +10,11 @@ Public Class Verifier1_19_01
     Private Const SheetIndex As Integer = 1
 
     Protected Overrides Function VerifyInner() As Boolean
-        Dim answerSheetIndex As Integer = 1
-        Dim workSheetIndex As Integer = 1
+        Dim answerSheetIndex As Integer = SheetIndex
+        Dim workSheetIndex As Integer = SheetIndex
         For row As Integer = 1 To 3
             For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("D")
-                If Not IsSameString(answerSheetIndex, workSheetIndex, row, column, SheetIndexType.OfficeDocument) Then
+                If Not IsSameString(workSheetIndex, answerSheetIndex, row, column, SheetIndexType.OfficeDocument) Then
                     Return False
                 End If
             Next

@@ -31,7 +31,7 @@ Public Class Verifier1_23_01
         End If
 
         Dim workCol As IXLColumn
-        workCol = WorkOfficeDocument.Worksheet(2).Column("B")
+        workCol = WorkOfficeDocument.Worksheet(SheetIndex).Column("B")
 
         Dim workColumnWidth As Double
         workColumnWidth = workCol.Width
@@ -50,7 +50,7 @@ Public Class Verifier1_23_01
         End If
 
         Dim workCol As IXLColumn
-        workCol = WorkOfficeDocument.Worksheet(2).Column("A")
+        workCol = WorkOfficeDocument.Worksheet(SheetIndex).Column("A")
 
         Dim workColumnWidth As Double
         workColumnWidth = workCol.Width
@@ -73,8 +73,8 @@ Public Class Verifier1_23_01
             Return False
         End If
 
-        Dim workCol As IXLColumn : workCol = WorkOfficeDocument.Worksheet(2).Column(columnLetter)
-        Dim answerCol As IXLColumn : answerCol = AnswerOfficeDocument.Worksheet(2).Column(columnLetter)
+        Dim workCol As IXLColumn : workCol = WorkOfficeDocument.Worksheet(SheetIndex).Column(columnLetter)
+        Dim answerCol As IXLColumn : answerCol = AnswerOfficeDocument.Worksheet(SheetIndex).Column(columnLetter)
 
         Dim workColumnWidth As Double : workColumnWidth = workCol.Width
         Dim answerColumnWidth As Double : answerColumnWidth = answerCol.Width

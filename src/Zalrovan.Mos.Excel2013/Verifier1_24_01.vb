@@ -7,7 +7,7 @@ Public Class Verifier1_24_01
 
 
     Protected Overrides Function VerifyInner() As Boolean
-        Return IsSameString(2, 3, "A", 10, "B", SheetIndexType.OfficeDocument)
+        Return IsSameString(SheetIndex, 3, "A", 10, "B", SheetIndexType.OfficeDocument)
 
     End Function
 

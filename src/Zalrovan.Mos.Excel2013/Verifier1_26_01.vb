@@ -19,8 +19,8 @@ Public Class Verifier1_26_01
         Dim answerVal As String
 
         ' Cell E3 on sheet 2 must hold the answer's formula, ignoring ASCII spaces.
-        workVal = WorkOfficeDocument.Worksheet(2).Cell(3, "E").FormulaA1.Replace(Space(1), String.Empty)
-        answerVal = AnswerOfficeDocument.Worksheet(2).Cell(3, "E").FormulaA1.Replace(Space(1), String.Empty)
+        workVal = WorkOfficeDocument.Worksheet(SheetIndex).Cell(Row, ColumnLetter).FormulaA1.Replace(Space(1), String.Empty)
+        answerVal = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(Row, ColumnLetter).FormulaA1.Replace(Space(1), String.Empty)
 
         If Not workVal.Equals(answerVal) Then
             Return False
@@ -36,7 +36,7 @@ Public Class Verifier1_26_01
     ''' </summary>
     Protected Overrides Function VerifyRealInner() As Boolean
         Dim workVal As String
-        workVal = WorkOfficeDocument.Worksheet(2).Cell(3, "E").FormulaA1
+        workVal = WorkOfficeDocument.Worksheet(SheetIndex).Cell(Row, ColumnLetter).FormulaA1
         workVal = workVal.Replace(Space(1), String.Empty)
         workVal = workVal.Trim()
         workVal = workVal.ToUpper()

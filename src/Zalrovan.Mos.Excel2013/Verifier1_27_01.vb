@@ -33,8 +33,8 @@ Public Class Verifier1_27_01
         For row As Integer = 2 To 3
             ' If the style name matches the answer, the cell passes without further checks.
             ' Otherwise its own number format must carry NumberFormatCode.
-            Dim workStyleName As String = WorkOfficeDocument.Worksheet(2).Cell(row, columnIndex).Style.Name
-            Dim answerStyleName As String = AnswerOfficeDocument.Worksheet(2).Cell(row, columnIndex).Style.Name
+            Dim workStyleName As String = WorkOfficeDocument.Worksheet(SheetIndex).Cell(row, columnIndex).Style.Name
+            Dim answerStyleName As String = AnswerOfficeDocument.Worksheet(SheetIndex).Cell(row, columnIndex).Style.Name
 
             If Not workStyleName.Equals(answerStyleName) Then
                 Dim workFormat As CellFormat = WorkDocument.GetCellFormat(1, row, columnIndex)

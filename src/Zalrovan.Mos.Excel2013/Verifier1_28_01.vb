@@ -177,9 +177,7 @@ Public Class Verifier1_28_01
             Return Nothing
         End If
 
-        Dim stringRefelence As StringReference = categoryAxisData.StringReference
-
-        Return stringRefelence
+        Return categoryAxisData.StringReference
     End Function
 
     Private Function GetStringReferenceFormula(ByVal stringRefelence As StringReference) As Formula
@@ -187,8 +185,6 @@ Public Class Verifier1_28_01
             Return Nothing
         End If
 
-        Dim formula As Formula = stringRefelence.Elements(Of Formula)().FirstOrDefault()
-
-        Return formula
+        Return stringRefelence.Elements(Of Formula)().FirstOrDefault()
     End Function
 End Class

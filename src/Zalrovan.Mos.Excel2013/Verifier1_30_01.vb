@@ -121,9 +121,7 @@ Public Class Verifier1_30_01
             Return Nothing
         End If
 
-        Dim stringRefelence As StringReference = categoryAxisData.StringReference
-
-        Return stringRefelence
+        Return categoryAxisData.StringReference
     End Function
 
     Private Function GetStringReferenceFormula(ByVal stringRefelence As StringReference) As Formula
@@ -131,8 +129,6 @@ Public Class Verifier1_30_01
             Return Nothing
         End If
 
-        Dim formula As Formula = stringRefelence.Elements(Of Formula)().FirstOrDefault()
-
-        Return formula
+        Return stringRefelence.Elements(Of Formula)().FirstOrDefault()
     End Function
 End Class

@@ -116,10 +116,8 @@ Public Class Verifier1_31_01
     ''' settings are never compared.
     ''' </summary>
     Private Function GetAlpha(barchart As BarChart) As Alpha
-        Dim alpha As Alpha = (From item As Alpha In barchart.Descendants(Of Alpha)()
-                              Select item).FirstOrDefault()
-
-        Return alpha
+        Return (From item As Alpha In barchart.Descendants(Of Alpha)()
+                Select item).FirstOrDefault()
     End Function
 
     ''' <summary>

@@ -32,10 +32,10 @@ Public Class Verifier2_17_01
 
         ' 拡大率
         If worksheetPageSetup1.Scale Is Nothing OrElse worksheetPageSetup1.Scale.HasValue = False Then Return False
-        Dim expectedPageScale As UInt32 = 2
+        Dim permissibleScaleRange As UInt32 = 2
         ' The trainee scale must be set explicitly. An unset scale has already failed above, even
         ' where the answer leaves it unset.
-        If IsSameVal_OpenXmlSimpleType(worksheetPageSetup2.Scale, worksheetPageSetup1.Scale, expectedPageScale) = False Then Return False
+        If IsSameVal_OpenXmlSimpleType(worksheetPageSetup2.Scale, worksheetPageSetup1.Scale, permissibleScaleRange) = False Then Return False
 
         '  remove print area
         Dim allDefinedNames As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.DefinedName) = WorkDocument.GetDefinedNames(worksheetIndex1)
@@ -66,8 +66,8 @@ Public Class Verifier2_17_01
 
         ' 拡大率
         If worksheetPageSetup1.Scale Is Nothing OrElse worksheetPageSetup1.Scale.HasValue = False Then Return False
-        Dim expectedPageScale As UInt32 = 2
-        If IsSameVal_OpenXmlSimpleType(worksheetPageSetup2.Scale, worksheetPageSetup1.Scale, expectedPageScale) = False Then Return False
+        Dim permissibleScaleRange As UInt32 = 2
+        If IsSameVal_OpenXmlSimpleType(worksheetPageSetup2.Scale, worksheetPageSetup1.Scale, permissibleScaleRange) = False Then Return False
 
         '  remove print area
         Dim allDefinedNames As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.DefinedName) = WorkDocument.GetDefinedNames(worksheetIndex1)

@@ -59,13 +59,13 @@ Public Class Verifier2_31_01
 
         ' The sheet index is looked up by name in the work file only and reused for the answer
         ' file, so both workbooks must keep this sheet at the same position.
-        Dim workDrawingsPart As PlotArea = WorkDocument.GetPlotAreas(sheetIndex).FirstOrDefault
+        Dim workPlotArea As PlotArea = WorkDocument.GetPlotAreas(sheetIndex).FirstOrDefault
         Dim answerPlotArea As PlotArea = AnswerDocument.GetPlotAreas(sheetIndex).FirstOrDefault
-        If workDrawingsPart Is Nothing OrElse answerPlotArea Is Nothing Then Return False
+        If workPlotArea Is Nothing OrElse answerPlotArea Is Nothing Then Return False
 
         ' Only the first Bar3DChart in the first plot area is compared; other chart groups in the
         ' same plot area are not examined.
-        Dim workBar3DChart = workDrawingsPart.Elements(Of Bar3DChart).FirstOrDefault
+        Dim workBar3DChart = workPlotArea.Elements(Of Bar3DChart).FirstOrDefault
         Dim answerBar3DChart = answerPlotArea.Elements(Of Bar3DChart).FirstOrDefault
         If workBar3DChart Is Nothing OrElse answerBar3DChart Is Nothing Then Return False
 

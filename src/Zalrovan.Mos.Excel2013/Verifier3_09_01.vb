@@ -74,11 +74,11 @@ Public Class Verifier3_09_01
         ' Row numbers are the digits of each end of the table reference, e.g. "A4:I45" gives
         ' rows 4 to 45, header row included.
         Dim beginRowNumberm As Integer = Regex.Match(ranges(0), "\d+").Value
-        Dim endRegionNumberm As Integer = Regex.Match(ranges(1), "\d+").Value
+        Dim endRowNumber As Integer = Regex.Match(ranges(1), "\d+").Value
 
         '要件1-2、要件1-3、要件1-4が1行にすべて存在することをチェック対象とする
         Dim success As Boolean = False
-        For rowNumber As Integer = beginRowNumberm To endRegionNumberm
+        For rowNumber As Integer = beginRowNumberm To endRowNumber
             ' Values are compared as exact strings, so the size must read "03", not "3", and
             ' the price "3800".
             Dim checkCode As String = Me.WorkDocument.GetCellValue(workSheetIndex, rowNumber, "A")

@@ -35,10 +35,10 @@ Public Class Verifier3_13_01
         Dim workOver10000SheetIndex As Integer = Me.WorkDocument.GetSheetIndex(一万円以上の商品SheetName)
 
         'シートがコピーされていない
-        Dim workItemsSheetName As String = Me.WorkDocument.GetCellValue(workItemsSheetIndex, 1, "A")
-        Dim workOver10000SheetName As String = Me.WorkDocument.GetCellValue(workOver10000SheetIndex, 1, "A")
+        Dim workItemsA1Value As String = Me.WorkDocument.GetCellValue(workItemsSheetIndex, 1, "A")
+        Dim workOver10000A1Value As String = Me.WorkDocument.GetCellValue(workOver10000SheetIndex, 1, "A")
         ' A1 on 商品一覧 must hold a value here, since Equals is called on it.
-        If Not workItemsSheetName.Equals(workOver10000SheetName) Then Return False
+        If Not workItemsA1Value.Equals(workOver10000A1Value) Then Return False
 
         Return True
     End Function

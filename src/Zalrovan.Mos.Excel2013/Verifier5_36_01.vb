@@ -52,7 +52,7 @@ Public Class Verifier5_36_01
         End If
 
         '2-1：3-D円グラフに対し、凡例が「右」に表示されていること。
-        If IsSameBarChart(sheetIndex, answerSheetIndex) = False Then
+        If IsSamePieChart(sheetIndex, answerSheetIndex) = False Then
             Return False
         End If
 
@@ -67,7 +67,7 @@ Public Class Verifier5_36_01
     ''' <param name="answerSheetIndex">解答シート番号</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function IsSameBarChart(sheetIndex As Integer, answerSheetIndex As Integer) As Boolean
+    Private Function IsSamePieChart(sheetIndex As Integer, answerSheetIndex As Integer) As Boolean
 
         '凡例の表示位置が解答と一致するか
         If Not IsSameLegend(sheetIndex, answerSheetIndex) Then Return False

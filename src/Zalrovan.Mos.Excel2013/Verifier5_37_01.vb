@@ -28,7 +28,7 @@ Public Class Verifier5_37_01
         '---------------------------------
         '棒グラフが1つあるか
 
-        If Not IsSameBarChart(sheetIndex, answerSheetIndex) Then
+        If Not IsSamePieChart(sheetIndex, answerSheetIndex) Then
             Return False
         End If
 
@@ -38,7 +38,7 @@ Public Class Verifier5_37_01
     ''' <summary>
     ''' Legend first, then plot area; a legend mismatch skips the plot-area checks.
     ''' </summary>
-    Private Function IsSameBarChart(ByVal sheetIndex As Integer, ByVal answerSheetIndex As Integer) As Boolean
+    Private Function IsSamePieChart(ByVal sheetIndex As Integer, ByVal answerSheetIndex As Integer) As Boolean
 
         '「凡例」設定の検査
         If Not IsSameLegend(sheetIndex, answerSheetIndex) Then

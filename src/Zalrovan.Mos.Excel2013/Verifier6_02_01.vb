@@ -37,11 +37,10 @@ Public Class Verifier6_02_01
         ' sheet6
         ' 「優勝記録」シートのA4:A34、B4:B34の範囲に、解答用ファイルに入力されている全てのデータが含まれていること。
         Dim rowIndex As Integer = RowStart
-        Dim lastRow As Integer = RowEnd
         ' Walks rows 4 to 34 inclusive, and in each row every column from ColumnStartLetter to
         ' ColumnEndLetter; the first cell whose text differs from the answer ends the check
         ' with False.
-        While rowIndex <= lastRow
+        While rowIndex <= RowEnd
             Dim columnStart As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(ColumnStartLetter)
             Dim columnEnd As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(ColumnEndLetter)
             While columnStart <= columnEnd
@@ -68,8 +67,7 @@ Public Class Verifier6_02_01
         ' sheet6
         ' 「優勝記録」シートのA4:A34、B4:B34の範囲に、解答用ファイルに入力されている全てのデータが含まれていること。
         Dim rowIndex As Integer = RowStart
-        Dim lastRow As Integer = RowEnd
-        While rowIndex <= lastRow
+        While rowIndex <= RowEnd
             Dim columnStart As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(ColumnStartLetter)
             Dim columnEnd As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(ColumnEndLetter)
             While columnStart <= columnEnd

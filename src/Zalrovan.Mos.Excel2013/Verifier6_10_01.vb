@@ -55,17 +55,17 @@ Public Class Verifier6_10_01
         '   効果の各オプション : 解答ファイルと同じ図形の効果が設定されている
 
         ' 設定された効果を取得する
-        Dim awEffecttList As EffectList = wPic.ShapeProperties.Elements(Of EffectList)().FirstOrDefault()
-        Dim aaEffecttList As EffectList = aPic.ShapeProperties.Elements(Of EffectList)().FirstOrDefault()
+        Dim wEffectList As EffectList = wPic.ShapeProperties.Elements(Of EffectList)().FirstOrDefault()
+        Dim aEffectList As EffectList = aPic.ShapeProperties.Elements(Of EffectList)().FirstOrDefault()
 
         ' 設定された効果を確認する
         ' 設定されていない場合は不正解とする
-        If awEffecttList Is Nothing OrElse aaEffecttList Is Nothing Then
+        If wEffectList Is Nothing OrElse aEffectList Is Nothing Then
             Return False
         End If
 
         ' 反射の効果を比較する
-        If awEffecttList.Reflection.OuterXml <> aaEffecttList.Reflection.OuterXml Then
+        If wEffectList.Reflection.OuterXml <> aEffectList.Reflection.OuterXml Then
             ' Only the reflection entry of the two effect lists is compared, as serialized
             ' XML, so every attribute must match exactly; other effects in the lists are not
             ' looked at.

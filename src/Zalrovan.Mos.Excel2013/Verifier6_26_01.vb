@@ -70,21 +70,21 @@ Public Class Verifier6_26_01
             Return False
         End If
 
-        Dim pairChart As PieChart = plotArea.Elements(Of PieChart).FirstOrDefault()
-        Dim pairAnswerChart As PieChart = plotAreaAnswer.Elements(Of PieChart).FirstOrDefault()
+        Dim pieChart As PieChart = plotArea.Elements(Of PieChart).FirstOrDefault()
+        Dim pieChartAnswer As PieChart = plotAreaAnswer.Elements(Of PieChart).FirstOrDefault()
 
 
-        If pairChart Is Nothing OrElse pairAnswerChart Is Nothing Then
+        If pieChart Is Nothing OrElse pieChartAnswer Is Nothing Then
             Return False
         End If
 
-        Dim dataLabels As DataLabels = pairChart.Elements(Of DataLabels).FirstOrDefault
-        Dim dataLabelsAnswer As DataLabels = pairAnswerChart.Elements(Of DataLabels).FirstOrDefault
+        Dim dataLabels As DataLabels = pieChart.Elements(Of DataLabels).FirstOrDefault
+        Dim dataLabelsAnswer As DataLabels = pieChartAnswer.Elements(Of DataLabels).FirstOrDefault
 
-        Dim firstSliceAngle As FirstSliceAngle = pairChart.Elements(Of FirstSliceAngle).FirstOrDefault()
-        Dim firstSliceAngleAnswer As FirstSliceAngle = pairAnswerChart.Elements(Of FirstSliceAngle).FirstOrDefault()
+        Dim firstSliceAngle As FirstSliceAngle = pieChart.Elements(Of FirstSliceAngle).FirstOrDefault()
+        Dim firstSliceAngleAnswer As FirstSliceAngle = pieChartAnswer.Elements(Of FirstSliceAngle).FirstOrDefault()
 
-        If Not IsSameVal_OpenXmlSimpleType(pairChart.VaryColors.Val, pairAnswerChart.VaryColors.Val) Then
+        If Not IsSameVal_OpenXmlSimpleType(pieChart.VaryColors.Val, pieChartAnswer.VaryColors.Val) Then
             Return False
         ElseIf Not IsSameDataLables(dataLabels, dataLabelsAnswer) Then
             Return False
@@ -93,8 +93,8 @@ Public Class Verifier6_26_01
         ElseIf firstSliceAngleAnswer IsNot Nothing AndAlso Not IsSameVal_OpenXmlSimpleType(firstSliceAngle.Val, firstSliceAngleAnswer.Val) Then
             Return False
         Else
-            Dim pieChartSeries As PieChartSeries = pairChart.Elements(Of PieChartSeries).FirstOrDefault
-            Dim pieChartSeriesAnswer As PieChartSeries = pairAnswerChart.Elements(Of PieChartSeries).FirstOrDefault
+            Dim pieChartSeries As PieChartSeries = pieChart.Elements(Of PieChartSeries).FirstOrDefault
+            Dim pieChartSeriesAnswer As PieChartSeries = pieChartAnswer.Elements(Of PieChartSeries).FirstOrDefault
 
             If Not IsSameValues(pieChartSeries, pieChartSeriesAnswer) Then
                 Return False

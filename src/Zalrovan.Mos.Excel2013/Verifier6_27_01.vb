@@ -42,17 +42,17 @@ Public Class Verifier6_27_01
 
         If workPlotArea Is Nothing OrElse answerPlotArea Is Nothing Then Return False
 
-        Dim workBarChart As PieChart = workPlotArea.Elements(Of PieChart).FirstOrDefault
-        Dim answerBarChart As PieChart = answerPlotArea.Elements(Of PieChart).FirstOrDefault
-        If workBarChart Is Nothing OrElse answerBarChart Is Nothing Then Return False
+        Dim workPieChart As PieChart = workPlotArea.Elements(Of PieChart).FirstOrDefault
+        Dim answerPieChart As PieChart = answerPlotArea.Elements(Of PieChart).FirstOrDefault
+        If workPieChart Is Nothing OrElse answerPieChart Is Nothing Then Return False
 
-        Dim workDataLables As DataLabels = workBarChart.Elements(Of DataLabels).FirstOrDefault
-        Dim answerDataLables As DataLabels = answerBarChart.Elements(Of DataLabels).FirstOrDefault
+        Dim workDataLables As DataLabels = workPieChart.Elements(Of DataLabels).FirstOrDefault
+        Dim answerDataLables As DataLabels = answerPieChart.Elements(Of DataLabels).FirstOrDefault
 
-        Dim workStartAngle = workBarChart.Elements(Of FirstSliceAngle).FirstOrDefault
-        Dim answerStartAngle = answerBarChart.Elements(Of FirstSliceAngle).FirstOrDefault
+        Dim workStartAngle = workPieChart.Elements(Of FirstSliceAngle).FirstOrDefault
+        Dim answerStartAngle = answerPieChart.Elements(Of FirstSliceAngle).FirstOrDefault
 
-        If Not MyBase.IsSameVal_OpenXmlSimpleType(workBarChart.VaryColors.Val, answerBarChart.VaryColors.Val) Then Return False
+        If Not MyBase.IsSameVal_OpenXmlSimpleType(workPieChart.VaryColors.Val, answerPieChart.VaryColors.Val) Then Return False
         ' These are the chart-level labels. The series-level labels are compared separately
         ' further down.
         If Not Me.IsSameDataLables(workDataLables, answerDataLables) Then Return False
@@ -68,8 +68,8 @@ Public Class Verifier6_27_01
 
         ' Only the first series of each chart is compared. Any further series in the work
         ' chart go unchecked.
-        Dim workSerise As PieChartSeries = workBarChart.Elements(Of PieChartSeries).FirstOrDefault
-        Dim answerSerise As PieChartSeries = answerBarChart.Elements(Of PieChartSeries).FirstOrDefault
+        Dim workSerise As PieChartSeries = workPieChart.Elements(Of PieChartSeries).FirstOrDefault
+        Dim answerSerise As PieChartSeries = answerPieChart.Elements(Of PieChartSeries).FirstOrDefault
 
         ' The range formulas must be equal as exact, case-sensitive strings. For example,
         ' "Sheet1!$B$2:$B$6" against "Sheet1!$B$2:$B$7" fails, and so does a relative

@@ -83,11 +83,11 @@ Public Class Verifier7_26_01
       Return False
     End If
     '【比較】系列名が同一であること
-    If Not IsSameSeriesText(CType(workSeiries, BarChartSeries), CType(answerSeiries, BarChartSeries)) Then
+    If Not IsSameSeriesText(workSeiries, answerSeiries) Then
       Return False
     End If
     '【比較】項目ラベル範囲が同一であること
-    If Not IsSameCategoryAxisData(CType(workSeiries, BarChartSeries), CType(answerSeiries, BarChartSeries)) Then
+    If Not IsSameCategoryAxisData(workSeiries, answerSeiries) Then
       Return False
     End If
     'データラベル設定が同じであること
@@ -95,7 +95,7 @@ Public Class Verifier7_26_01
       Return False
     End If
     'グラフ要素の書式設定が同一であること
-    If Not IsSameChartShapeProperties(DirectCast(workSeiries, BarChartSeries), DirectCast(answerSeiries, BarChartSeries)) Then
+    If Not IsSameChartShapeProperties(workSeiries, answerSeiries) Then
       Return False
     End If
     Return True
@@ -282,19 +282,19 @@ Public Class Verifier7_26_01
 
     If workStringReference IsNot Nothing Then
       '参照範囲
-      Dim workFormula = CType(workStringReference, StringReference).Formula.InnerText
-      Dim answerFormula = CType(answerStringReference, StringReference).Formula.InnerText
+      Dim workFormula = workStringReference.Formula.InnerText
+      Dim answerFormula = answerStringReference.Formula.InnerText
       If Not workFormula.Equals(answerFormula) Then
         Return False
       End If
       '文字列データのポイント数
-      If CType(workStringReference, StringReference).StringCache.PointCount.Val.Value <> CType(answerStringReference, StringReference).StringCache.PointCount.Val.Value Then
+      If workStringReference.StringCache.PointCount.Val.Value <> answerStringReference.StringCache.PointCount.Val.Value Then
         Return False
       End If
 
       '文字列データ
-      Dim workStringCache As List(Of StringPoint) = CType(workStringReference, StringReference).StringCache.Elements(Of StringPoint).ToList
-      Dim answerStringCache As List(Of StringPoint) = CType(answerStringReference, StringReference).StringCache.Elements(Of StringPoint).ToList
+      Dim workStringCache As List(Of StringPoint) = workStringReference.StringCache.Elements(Of StringPoint).ToList
+      Dim answerStringCache As List(Of StringPoint) = answerStringReference.StringCache.Elements(Of StringPoint).ToList
       ' The loop runs over the work points, so each work label must equal the answer label at
       ' the same position.
       For index As Integer = 0 To workStringCache.Count - 1
