@@ -343,72 +343,71 @@ Public Class Verifier5_13_01
         Dim diagramAnswerGraphicData = AnswerDocument.Body.Descendants(Of DocumentFormat.OpenXml.Drawing.GraphicData)().
             FirstOrDefault(Function(g) TargetObjectUri.Equals(g.Uri.Value))
 
-        ' Here aAnchorObject comes from the work document and wAnchorObject from the answer. An
-        ' inline diagram has no Anchor and fails.
-        Dim aAnchorObject = diagramGraphicData.Ancestors(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Anchor).FirstOrDefault()
+        ' An inline diagram has no Anchor and fails.
+        Dim wAnchorObject = diagramGraphicData.Ancestors(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Anchor).FirstOrDefault()
 
-        If aAnchorObject Is Nothing Then
+        If wAnchorObject Is Nothing Then
             Return False
         End If
 
-        Dim wAnchorObject = diagramAnswerGraphicData.Ancestors(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Anchor).FirstOrDefault()
-
-        Dim aSimplePosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.SimplePosition).FirstOrDefault
-
-        If aSimplePosition Is Nothing Then
-            Return False
-        End If
+        Dim aAnchorObject = diagramAnswerGraphicData.Ancestors(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Anchor).FirstOrDefault()
 
         Dim wSimplePosition = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.SimplePosition).FirstOrDefault
 
+        If wSimplePosition Is Nothing Then
+            Return False
+        End If
+
+        Dim aSimplePosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.SimplePosition).FirstOrDefault
+
         '位置を合わせるオプションが無効であること（SimplePosition.X,SimplePosition.Y)の値が同じことを確認する
         'SimplePosition.X
-        If Not IsSameVal_OpenXmlSimpleType(aSimplePosition.X, wSimplePosition.X) Then
+        If Not IsSameVal_OpenXmlSimpleType(wSimplePosition.X, aSimplePosition.X) Then
             Return False
         End If
         'SimplePosition.Y
-        If Not IsSameVal_OpenXmlSimpleType(aSimplePosition.Y, wSimplePosition.Y) Then
+        If Not IsSameVal_OpenXmlSimpleType(wSimplePosition.Y, aSimplePosition.Y) Then
             Return False
         End If
 
         'オブジェクトの配置をしていること(HorizontalPosition.RelativeFrom)が同じことを確認する
-        Dim aHorizontalPosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.HorizontalPosition).FirstOrDefault()
+        Dim wHorizontalPosition = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.HorizontalPosition).FirstOrDefault()
 
-        If aHorizontalPosition Is Nothing Then
+        If wHorizontalPosition Is Nothing Then
             Return False
         End If
 
-        Dim wHorizontalPosition = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.HorizontalPosition).FirstOrDefault()
+        Dim aHorizontalPosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.HorizontalPosition).FirstOrDefault()
 
         ' Only the reference frame (page, column, margin and so on) is compared, not the offset,
         ' so dragging the diagram within the same frame still passes.
-        If Not IsSameVal_OpenXmlSimpleType(aHorizontalPosition.RelativeFrom, wHorizontalPosition.RelativeFrom) Then
+        If Not IsSameVal_OpenXmlSimpleType(wHorizontalPosition.RelativeFrom, aHorizontalPosition.RelativeFrom) Then
             Return False
         End If
 
         'オブジェクトの配置をしていること(VerticalPosition.RelativeFrom)が同じことを確認する
-        Dim aVerticalPosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition).FirstOrDefault()
+        Dim wVerticalPosition = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition).FirstOrDefault()
 
-        If aVerticalPosition Is Nothing Then
+        If wVerticalPosition Is Nothing Then
             Return False
         End If
 
-        Dim wVerticalPosition = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition).FirstOrDefault()
+        Dim aVerticalPosition = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.VerticalPosition).FirstOrDefault()
 
-        If Not IsSameVal_OpenXmlSimpleType(aVerticalPosition.RelativeFrom, wVerticalPosition.RelativeFrom) Then
+        If Not IsSameVal_OpenXmlSimpleType(wVerticalPosition.RelativeFrom, aVerticalPosition.RelativeFrom) Then
             Return False
         End If
 
         '文字列の後ろ(WrapNone, Anchor.BehindDoc)が同じことを確認する
-        Dim aWrapNone = aAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.WrapNone).FirstOrDefault()
+        Dim wWrapNone = wAnchorObject.Elements(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.WrapNone).FirstOrDefault()
 
         ' A work anchor that carries another wrap element instead of wrapNone fails here.
-        If aWrapNone Is Nothing Then
+        If wWrapNone Is Nothing Then
             Return False
         End If
 
         ' BehindDoc tells behind-text apart from in-front-of-text, both saved with wrapNone.
-        If Not IsSameVal_OpenXmlSimpleType(aAnchorObject.BehindDoc, wAnchorObject.BehindDoc) Then
+        If Not IsSameVal_OpenXmlSimpleType(wAnchorObject.BehindDoc, aAnchorObject.BehindDoc) Then
             Return False
         End If
 

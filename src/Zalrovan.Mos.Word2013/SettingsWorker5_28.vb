@@ -40,13 +40,13 @@ Public Class SettingsWorker5_28
 
 
 	Friend Shared Function GetSourceFileInfo() As FileInfo
-		Return New FileInfo(Path.Combine(GetTemplatePath().FullName, SourceFileName))
+		Return New FileInfo(Path.Combine(GetBibliographyPath().FullName, SourceFileName))
 	End Function
 
 	''' <summary>
-	''' Returns the Bibliography folder, not Templates.
+	''' Returns the Bibliography folder.
 	''' </summary>
-	Private Shared Function GetTemplatePath() As DirectoryInfo
+	Private Shared Function GetBibliographyPath() As DirectoryInfo
 		Dim RoamingPath As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
 		Return New DirectoryInfo(Path.Combine(RoamingPath.FullName, "Microsoft\Bibliography"))
 	End Function

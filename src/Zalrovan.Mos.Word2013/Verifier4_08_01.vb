@@ -37,12 +37,12 @@ Public Class Verifier4_08_01
         Dim answerDrawing = lastAnswerRun.Elements(Of Drawing)().FirstOrDefault()
 
         ' プロパティ検証
-        Dim textBoxName = workDrawing.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
-        If textBoxName Is Nothing Then
+        Dim workPictureProp = workDrawing.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault()
+        If workPictureProp Is Nothing Then
             Return False
         End If
 
-        If Not IsSameVal_OpenXmlSimpleType(textBoxName.Name, answerDrawing.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault().Name) Then
+        If Not IsSameVal_OpenXmlSimpleType(workPictureProp.Name, answerDrawing.Descendants(Of NonVisualDrawingProperties)().FirstOrDefault().Name) Then
             Return False
         End If
 

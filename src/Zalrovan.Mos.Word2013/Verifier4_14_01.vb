@@ -36,13 +36,13 @@ Public Class Verifier4_14_01
         If sectionProperties Is Nothing Then Return False
         Dim sectionProperties1 = paragraphProperties.SectionProperties
         If sectionProperties1 Is Nothing Then Return False
-        Dim sections = sectionProperties.Elements(Of Columns)().FirstOrDefault()
+        Dim columns = sectionProperties.Elements(Of Columns)().FirstOrDefault()
 
-        If sections Is Nothing Then Return False
+        If columns Is Nothing Then Return False
 
         ' Exactly two columns, and a separator line between them, are required.
-        If 2 <> sections.ColumnCount.Value Then Return False
-        If Not sections.Separator.Value Then Return False
+        If 2 <> columns.ColumnCount.Value Then Return False
+        If Not columns.Separator.Value Then Return False
 
         Return True
     End Function

@@ -36,18 +36,18 @@ Public Class Verifier4_16_01
         If workTextBoxParagraph Is Nothing Then Return False
         Dim answerTextBoxParagraph = answerTexBox.Descendants(Of OpenXml.Wordprocessing.Paragraph)().FirstOrDefault()
 
-        Dim workParagraphMarkRunProperties = workTextBoxParagraph.ParagraphProperties
-        If workParagraphMarkRunProperties Is Nothing Then Return False
+        Dim workParagraphProperties = workTextBoxParagraph.ParagraphProperties
+        If workParagraphProperties Is Nothing Then Return False
 
-        Dim answerParagraphMarkRunProperties = answerTextBoxParagraph.ParagraphProperties
+        Dim answerParagraphProperties = answerTextBoxParagraph.ParagraphProperties
 
         ' Size is read from the paragraph mark's run properties, not from the text runs. FontSize
         ' is in half-points, e.g. 24 = 12 pt.
-        Dim workParagraphMarkRunPropertie = workParagraphMarkRunProperties.ParagraphMarkRunProperties
-        If workParagraphMarkRunPropertie Is Nothing Then Return False
-        Dim answerParagraphMarkRunPropertie = answerParagraphMarkRunProperties.ParagraphMarkRunProperties
+        Dim workParagraphMarkRunProperties = workParagraphProperties.ParagraphMarkRunProperties
+        If workParagraphMarkRunProperties Is Nothing Then Return False
+        Dim answerParagraphMarkRunProperties = answerParagraphProperties.ParagraphMarkRunProperties
 
-        If Not Me.IsSameVal_OpenXmlLeafElement(workParagraphMarkRunPropertie.Elements(Of OpenXml.Wordprocessing.FontSize)().FirstOrDefault(), answerParagraphMarkRunPropertie.Elements(Of OpenXml.Wordprocessing.FontSize)().FirstOrDefault()) Then Return False
+        If Not Me.IsSameVal_OpenXmlLeafElement(workParagraphMarkRunProperties.Elements(Of OpenXml.Wordprocessing.FontSize)().FirstOrDefault(), answerParagraphMarkRunProperties.Elements(Of OpenXml.Wordprocessing.FontSize)().FirstOrDefault()) Then Return False
 
         Return True
     End Function

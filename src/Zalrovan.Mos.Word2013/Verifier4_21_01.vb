@@ -64,19 +64,19 @@ Public Class Verifier4_21_01
 
             ' A work paragraph without paragraph properties or paragraph mark run properties
             ' fails at once. The answer paragraphs are expected to carry both.
-            Dim workRunProperties As ParagraphProperties = workPara.ParagraphProperties
-            If workRunProperties Is Nothing Then
+            Dim workParagraphProperties As ParagraphProperties = workPara.ParagraphProperties
+            If workParagraphProperties Is Nothing Then
                 Return False
             End If
 
-            Dim answerRunProperties As ParagraphProperties = answerPara.ParagraphProperties
+            Dim answerParagraphProperties As ParagraphProperties = answerPara.ParagraphProperties
 
-            Dim workRunMarkProperties As ParagraphMarkRunProperties = workRunProperties.ParagraphMarkRunProperties
+            Dim workRunMarkProperties As ParagraphMarkRunProperties = workParagraphProperties.ParagraphMarkRunProperties
             If workRunMarkProperties Is Nothing Then
                 Return False
             End If
 
-            Dim answerRunMarkProperties As ParagraphMarkRunProperties = answerRunProperties.ParagraphMarkRunProperties
+            Dim answerRunMarkProperties As ParagraphMarkRunProperties = answerParagraphProperties.ParagraphMarkRunProperties
             ' These checks read the paragraph mark's run properties, the formatting stored on
             ' the paragraph mark, not the formatting of the runs that hold the text.
             If Not IsSameVal_OpenXmlLeafElement(workRunMarkProperties.Elements(Of RunStyle)().FirstOrDefault(), answerRunMarkProperties.Elements(Of RunStyle)().FirstOrDefault()) Then

@@ -32,24 +32,24 @@ Public Class Verifier4_32_01
 
         ' Text boxes holding only blank text are skipped, so the first one with visible text is
         ' the one checked.
-        Dim asTxtbox = _
+        Dim workTxtbox = _
             hDrawing.Descendants(Of Wp.TextBoxContent)() _
             .Where(Function(t) _
             Not String.IsNullOrWhiteSpace(t.InnerText)).FirstOrDefault()
-        If asTxtbox Is Nothing Then
+        If workTxtbox Is Nothing Then
             Return False
         End If
 
-        Dim asTxtbox2 = _
+        Dim asTxtbox = _
             asDraw.Descendants(Of Wp.TextBoxContent)() _
             .Where(Function(t) _
             Not String.IsNullOrWhiteSpace(t.InnerText)).FirstOrDefault()
         ' Only the first hyperlink inside that text box is compared.
-        hyperlink = asTxtbox.Descendants(Of Wp.Hyperlink)().FirstOrDefault()
+        hyperlink = workTxtbox.Descendants(Of Wp.Hyperlink)().FirstOrDefault()
         If hyperlink Is Nothing Then
             Return False
         End If
-        hyperlink2 = asTxtbox2.Descendants(Of Wp.Hyperlink)().FirstOrDefault()
+        hyperlink2 = asTxtbox.Descendants(Of Wp.Hyperlink)().FirstOrDefault()
         'ハイパーリンクの内容が同じであることを確認
         If Not hyperlink.InnerText.Equals(hyperlink2.InnerText) Then
             Return False

@@ -33,34 +33,34 @@ Public Class Verifier5_06_01
         ' The answer document must contain the title paragraph. Both sides are compared by
         ' what GetStyleName returns.
         Dim ansTitleP As Wordprocessing.Paragraph = AnswerDocument.GetParagraph(TargetText, False, True, True)
-        Dim ansTitleStyleId As String = AnswerDocument.GetStyleName(ansTitleP)
+        Dim ansTitleStyleName As String = AnswerDocument.GetStyleName(ansTitleP)
 
 
         ''' ------------------------------------------------------
         ''' 1行目以外の段落スタイルが「表題」となってないか
         ''' ------------------------------------------------------
         For Each workP As Wordprocessing.Paragraph In WorkDocument.GetParagraphs
-            Dim workStyleId As String = WorkDocument.GetStyleName(workP)
+            Dim workStyleName As String = WorkDocument.GetStyleName(workP)
 
             ' The title text is found by content, but its style is checked by position.
             ' Paragraph 0 must carry the answer's title style whatever its text.
             If WorkDocument.GetParagraphs.IndexOf(workP) = 0 Then
                 ' １行目の段落である場合
-                If ansTitleStyleId.Equals(workStyleId) = False Then
+                If ansTitleStyleName.Equals(workStyleName) = False Then
                     Return False
                 End If
 
             Else
                 ' １行目以外の段落の場合
-                If ansTitleStyleId.Equals(workStyleId) Then
+                If ansTitleStyleName.Equals(workStyleName) Then
                     Return False
                 End If
 
                 ' 段落内の文字列に「表題」のスタイルが設定されていないか
                 For Each workR As Wordprocessing.Run In workP.Elements(Of Wordprocessing.Run)()
-                    Dim runStyleId As String = WorkDocument.GetStyleName(workR)
-                    If ansTitleStyleId.Equals(runStyleId) Then Return False
-                    If SubStyleName.Equals(runStyleId) Then Return False
+                    Dim runStyleName As String = WorkDocument.GetStyleName(workR)
+                    If ansTitleStyleName.Equals(runStyleName) Then Return False
+                    If SubStyleName.Equals(runStyleName) Then Return False
 
                 Next
 

@@ -10,16 +10,14 @@ Public Class Verifier5_15_01
 
 
     Protected Overrides Function VerifyInner() As Boolean
-        Dim workDoc = Me.WorkDocument
-        Dim answerDoc = Me.AnswerDocument
 
         ' Zero tables fails here, so workTable below is never Nothing.
-        If workDoc.GetTables().Count = 0 Then
+        If Me.WorkDocument.GetTables().Count = 0 Then
             Return False
         End If
 
-        Dim workTable = workDoc.GetTables().FirstOrDefault()
-        Dim answerTable = answerDoc.GetTables.FirstOrDefault
+        Dim workTable = Me.WorkDocument.GetTables().FirstOrDefault()
+        Dim answerTable = Me.AnswerDocument.GetTables.FirstOrDefault
         Dim workGrid = workTable.Elements(Of TableGrid).FirstOrDefault
         Dim answerGrid = answerTable.Elements(Of TableGrid).FirstOrDefault
 

@@ -85,7 +85,7 @@ Public Class Verifier5_16_01
             Return Nothing
         End If
 
-        Return CType(just.Val.Value, JustificationValues)
+        Return just.Val.Value
 
     End Function
 
@@ -109,7 +109,7 @@ Public Class Verifier5_16_01
             Return Nothing
         End If
 
-        Return CType(verticalAlignment.Val.Value, TableVerticalAlignmentValues)
+        Return verticalAlignment.Val.Value
 
     End Function
 

@@ -161,9 +161,9 @@ Public Class Verifier5_17_01
         End If
 
         ' リストID（abstractNumId）とレベルindexを取得
-        Dim workNumbering = CType(document.NumberingDefinitionsPart.RootElement, Numbering)
+        Dim numbering = CType(document.NumberingDefinitionsPart.RootElement, Numbering)
         ' If numbering IDs repeat, the first match is used.
-        Dim instance = workNumbering.Elements(Of NumberingInstance).FirstOrDefault(Function(ni) Me.IsSameVal_OpenXmlSimpleType(Of Int32Value)(ni.NumberID, numProp.NumberingId.Val))
+        Dim instance = numbering.Elements(Of NumberingInstance).FirstOrDefault(Function(ni) Me.IsSameVal_OpenXmlSimpleType(Of Int32Value)(ni.NumberID, numProp.NumberingId.Val))
         If instance Is Nothing Then
             Return Nothing
         End If
@@ -171,7 +171,7 @@ Public Class Verifier5_17_01
         If abstactNumId Is Nothing Then
             Return Nothing
         End If
-        Dim abstractNum = workNumbering.Elements(Of AbstractNum).FirstOrDefault(Function(an) Me.IsSameVal_OpenXmlSimpleType(Of Int32Value)(an.AbstractNumberId, abstactNumId.Val))
+        Dim abstractNum = numbering.Elements(Of AbstractNum).FirstOrDefault(Function(an) Me.IsSameVal_OpenXmlSimpleType(Of Int32Value)(an.AbstractNumberId, abstactNumId.Val))
         If abstractNum Is Nothing Then
             Return Nothing
         End If

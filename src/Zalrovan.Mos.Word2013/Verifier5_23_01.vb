@@ -17,10 +17,10 @@ Public Class Verifier5_23_01
 
         Dim pars = WorkDocument.GetParagraphs()
         Dim index = pars.IndexOf(targetPar)
-        Dim targetPar2 = pars(index + 1)
+        Dim nextPar = pars(index + 1)
 
         'ハイフンで始まる段落に「改ページと行間を保持する」が設定されていないこと
-        Dim parPrp1 = targetPar2.ParagraphProperties
+        Dim parPrp1 = nextPar.ParagraphProperties
         If parPrp1 Is Nothing Then
             Return False
         End If

@@ -49,7 +49,7 @@ Public Class Verifier5_32_01
         Dim targetEndnoteP As Paragraph = targetEndnote.Elements(Of Paragraph).FirstOrDefault()
         ' Runs holding only whitespace, such as that space, need not be italic, and only the
         ' endnote's first paragraph is checked.
-        For Each r In targetEndnoteP.Elements(Of Run).Where(Function(shape) Not String.IsNullOrWhiteSpace(shape.InnerText))
+        For Each r In targetEndnoteP.Elements(Of Run).Where(Function(endnoteRun) Not String.IsNullOrWhiteSpace(endnoteRun.InnerText))
             If IsNothing(r.RunProperties) OrElse r.RunProperties.Elements(Of Italic)().Count() = 0 Then
                 Return False
             End If
@@ -57,13 +57,13 @@ Public Class Verifier5_32_01
 
         ' Step2 書式
         ' 文末脚注記号位置属性取得
-        Dim targetNumFormat = WorkDocument.Body.Descendants(Of EndnoteProperties).LastOrDefault()
-        If IsNothing(targetNumFormat) Then
+        Dim targetEndnoteProperties = WorkDocument.Body.Descendants(Of EndnoteProperties).LastOrDefault()
+        If IsNothing(targetEndnoteProperties) Then
             Return False
         End If
 
         ' 番号書式
-        Dim numFormat = targetNumFormat.NumberingFormat
+        Dim numFormat = targetEndnoteProperties.NumberingFormat
         If IsNothing(numFormat) OrElse IsNothing(numFormat.Val) Then
             Return False
         End If

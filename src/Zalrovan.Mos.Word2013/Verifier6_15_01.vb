@@ -35,88 +35,88 @@ Public Class Verifier6_15_01
     Protected Overrides Function VerifyInner() As Boolean
 
         '解答・正答データから図形描画オブジェクトを取得する
-        Dim drawingAnswer As Wordprocessing.Drawing = GetRectangleDrawing(WorkDocument)
+        Dim drawingWork As Wordprocessing.Drawing = GetRectangleDrawing(WorkDocument)
         ' Only the learner's document is checked for a missing rectangle; the model answer is
         ' taken to contain one, with a text box inside it.
-        If (drawingAnswer Is Nothing) Then
+        If (drawingWork Is Nothing) Then
             Return False
         End If
         Dim drawingTrue As Wordprocessing.Drawing = GetRectangleDrawing(AnswerDocument)
 
         ' Only the first text box inside the rectangle is compared.
-        Dim textboxAnswer As TextBoxContent = drawingAnswer.Descendants(Of TextBoxContent)(
+        Dim textboxWork As TextBoxContent = drawingWork.Descendants(Of TextBoxContent)(
                         ).FirstOrDefault()
-        If (textboxAnswer Is Nothing) Then
+        If (textboxWork Is Nothing) Then
             Return False
         End If
         Dim textboxTrue As TextBoxContent = drawingTrue.Descendants(Of TextBoxContent)(
                         ).FirstOrDefault()
 
         '段落数が同じかどうかを検証する
-        Dim paragraphAnswerNum As Integer = textboxAnswer.Elements(Of Paragraph)().Count()
+        Dim paragraphWorkNum As Integer = textboxWork.Elements(Of Paragraph)().Count()
         Dim paragraphTrueNum As Integer = textboxTrue.Elements(Of Paragraph)().Count()
-        If (paragraphAnswerNum <> paragraphTrueNum) Then
+        If (paragraphWorkNum <> paragraphTrueNum) Then
             Return False
         End If
 
         '各段落のテキストと段落記号に対する書式に設定に違いがないことを検証する
-        For i As Integer = 0 To paragraphAnswerNum - 1
+        For i As Integer = 0 To paragraphWorkNum - 1
             ' Indexing an IEnumerable enumerates again from the start on each pass. The cost grows
             ' with the square of the paragraph count, which is small for a short text box.
-            Dim pAnswer As Paragraph = textboxAnswer.Elements(Of Paragraph)()(i)
+            Dim pWork As Paragraph = textboxWork.Elements(Of Paragraph)()(i)
             Dim pTrue As Paragraph = textboxTrue.Elements(Of Paragraph)()(i)
 
             '正答データと解答データの段落のテキストが同じことを検証する
-            If (Not pTrue.InnerText.Equals(pAnswer.InnerText)) Then
+            If (Not pTrue.InnerText.Equals(pWork.InnerText)) Then
                 Return False
             End If
 
             '正答データ/解答データの段落に設定されている段落書式を取得する
-            Dim pPrAnswer As ParagraphProperties = pAnswer.ParagraphProperties
+            Dim pPrWork As ParagraphProperties = pWork.ParagraphProperties
             ' A paragraph with no paragraph properties fails, because all formatting below is read
             ' from the paragraph mark.
-            If (pPrAnswer Is Nothing) Then
+            If (pPrWork Is Nothing) Then
                 Return False
             End If
             Dim pPrTrue As ParagraphProperties = pTrue.ParagraphProperties
 
             '正答データ/解答データの段落に設定されている段落書式(フォント設定)を取得する
-            Dim rPrAnswer As ParagraphMarkRunProperties = pPrAnswer.ParagraphMarkRunProperties
+            Dim rPrWork As ParagraphMarkRunProperties = pPrWork.ParagraphMarkRunProperties
             ' Formatting is read only from the run properties of the paragraph mark, not from the
             ' runs in the paragraph.
-            If (rPrAnswer Is Nothing) Then
+            If (rPrWork Is Nothing) Then
                 Return False
             End If
             Dim rPrTrue As ParagraphMarkRunProperties = pPrTrue.ParagraphMarkRunProperties
 
             '正答データと解答データのテキストに対する書式のスタイル・斜体・文字列の色が同じことを検証する
-            If (Not IsSameVal_OpenXmlLeafElement(Of RunStyle)(rPrAnswer.Elements(Of RunStyle)().FirstOrDefault(), rPrTrue.Elements(Of RunStyle)().FirstOrDefault())) Then
+            If (Not IsSameVal_OpenXmlLeafElement(Of RunStyle)(rPrWork.Elements(Of RunStyle)().FirstOrDefault(), rPrTrue.Elements(Of RunStyle)().FirstOrDefault())) Then
                 Return False
             End If
-            If (Not IsSameVal_OpenXmlLeafElement(Of Italic)(rPrAnswer.Elements(Of Italic)(
+            If (Not IsSameVal_OpenXmlLeafElement(Of Italic)(rPrWork.Elements(Of Italic)(
             ).FirstOrDefault(), rPrTrue.Elements(Of Italic)().FirstOrDefault())) Then
                 Return False
             End If
             ' Italic and complex-script italic are checked separately, so both settings must
             ' match.
-            If (Not IsSameVal_OpenXmlLeafElement(Of ItalicComplexScript)(rPrAnswer.Elements(Of ItalicComplexScript)(
+            If (Not IsSameVal_OpenXmlLeafElement(Of ItalicComplexScript)(rPrWork.Elements(Of ItalicComplexScript)(
             ).FirstOrDefault(), rPrTrue.Elements(Of ItalicComplexScript)().FirstOrDefault())) Then
                 Return False
             End If
             'Colorの比較
-            If (Not IsSameVal_OpenXmlLeafElement(Of Color)(rPrAnswer.Elements(Of Color)(
+            If (Not IsSameVal_OpenXmlLeafElement(Of Color)(rPrWork.Elements(Of Color)(
             ).FirstOrDefault(), rPrTrue.Elements(Of Color)().FirstOrDefault())) Then
                 Return False
             End If
 
             '正答データと解答データの段落に設定されている'段落記号'に対する書式のフォントサイズの設定値が一致するかを検証する
-            If (Not IsSameVal_OpenXmlLeafElement(Of FontSize)(rPrAnswer.Elements(Of FontSize)(
+            If (Not IsSameVal_OpenXmlLeafElement(Of FontSize)(rPrWork.Elements(Of FontSize)(
             ).FirstOrDefault(), rPrTrue.Elements(Of FontSize)().FirstOrDefault())) Then
                 Return False
             End If
             ' Font size is also checked twice, for Latin and complex-script text. Both values are
             ' in half-points, so 24 means 12 pt.
-            If (Not IsSameVal_OpenXmlLeafElement(Of FontSizeComplexScript)(rPrAnswer.Elements(Of FontSizeComplexScript)(
+            If (Not IsSameVal_OpenXmlLeafElement(Of FontSizeComplexScript)(rPrWork.Elements(Of FontSizeComplexScript)(
             ).FirstOrDefault(), rPrTrue.Elements(Of FontSizeComplexScript)().FirstOrDefault())) Then
                 Return False
             End If

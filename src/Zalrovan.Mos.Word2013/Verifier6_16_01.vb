@@ -31,10 +31,10 @@ Public Class Verifier6_16_01
             '次のオブジェクトが存在しないときは、注釈番号が設定されていないため、不正解とする
             Return False
         End If
-        Dim idNum As FootnoteReference = runList(idxTextAccepted + 1).Elements(Of FootnoteReference)(
+        Dim footnoteRef As FootnoteReference = runList(idxTextAccepted + 1).Elements(Of FootnoteReference)(
         ).FirstOrDefault()
         '注釈番号を取得する
-        Dim footnoteIdNum As Long = idNum.Id.Value
+        Dim footnoteIdNum As Long = footnoteRef.Id.Value
         '注釈データを取得する
         Dim fn As Footnote = GetFootnote(WorkDocument, CInt(footnoteIdNum))
         If (fn Is Nothing) Then
@@ -76,8 +76,7 @@ Public Class Verifier6_16_01
             Return Nothing
         End If
         ' The first footnote whose id matches is returned, or Nothing if no footnote has that id.
-        Dim footnote As Footnote = footnotes.Elements(Of Footnote)().Where(Function(e) e.Id.Value = id).FirstOrDefault()
-        Return footnote
+        Return footnotes.Elements(Of Footnote)().Where(Function(e) e.Id.Value = id).FirstOrDefault()
     End Function
 
 

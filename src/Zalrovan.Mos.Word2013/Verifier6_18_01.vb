@@ -16,42 +16,42 @@ Public Class Verifier6_18_01
         '
         '改ページ区切りまで取得する
         '
-        Dim breakAnswer As Break = WorkDocument.Body.Descendants(Of Break)(
+        Dim workBreak As Break = WorkDocument.Body.Descendants(Of Break)(
                     ).Where(Function(br) br.Type IsNot Nothing AndAlso br.Type.Value = BreakValues.Page).FirstOrDefault()
-        Dim paraAnswer As Paragraph = breakAnswer.Ancestors(Of Paragraph)().
+        Dim workBreakPara As Paragraph = workBreak.Ancestors(Of Paragraph)().
                         FirstOrDefault()
         ' Descendants also includes paragraphs nested in text boxes and tables, so the index
         ' counts those too.
-        Dim paraAnswerIndex As Integer = WorkDocument.Body.Descendants(Of Paragraph)(
-                        ).IndexOf(paraAnswer)
+        Dim workBreakParaIndex As Integer = WorkDocument.Body.Descendants(Of Paragraph)(
+                        ).IndexOf(workBreakPara)
 
-        ' This paragraph and runTrue come from the learner's document. The model-answer side
+        ' This paragraph and workRun come from the learner's document. The model-answer side
         ' starts at breakAnswer1.
-        Dim paraTrue As Paragraph = WorkDocument.Body.Descendants(Of Paragraph)(
-                        ).ElementAt(paraAnswerIndex + 1)
-        Dim wordprocessingShapesTrue As IEnumerable(Of WordprocessingShape) = paraTrue.Descendants(Of WordprocessingShape)(
+        Dim workShapePara As Paragraph = WorkDocument.Body.Descendants(Of Paragraph)(
+                        ).ElementAt(workBreakParaIndex + 1)
+        Dim workShapes As IEnumerable(Of WordprocessingShape) = workShapePara.Descendants(Of WordprocessingShape)(
                         )
-        Dim wordprocessingShapeTrue As WordprocessingShape
-        Dim runTrue As Run
+        Dim workShape As WordprocessingShape
+        Dim workRun As Run
 
         ' If the paragraph after the break has no shape, the second paragraph of the body (index
         ' 1) is tried instead.
-        If wordprocessingShapesTrue Is Nothing OrElse wordprocessingShapesTrue.Count = 0 Then
+        If workShapes Is Nothing OrElse workShapes.Count = 0 Then
             If WorkDocument.Body.Descendants(Of Paragraph)().Count() < 2 Then
                 Return False
             End If
             Dim nextPara = WorkDocument.Body.Descendants(Of Paragraph)().ElementAtOrDefault(1)
-            wordprocessingShapesTrue = nextPara.Descendants(Of WordprocessingShape)()
-            If wordprocessingShapesTrue Is Nothing OrElse wordprocessingShapesTrue.Count = 0 Then
+            workShapes = nextPara.Descendants(Of WordprocessingShape)()
+            If workShapes Is Nothing OrElse workShapes.Count = 0 Then
                 Return False
             End If
         End If
 
         '文字を対象とした図形描画オブジェクトを取得する
-        wordprocessingShapeTrue = wordprocessingShapesTrue.ElementAtOrDefault(0)
+        workShape = workShapes.ElementAtOrDefault(0)
         '文字を対象とした図形描画オブジェクト内にある文字を取得する
-        runTrue = (wordprocessingShapeTrue.Descendants(Of Run)().FirstOrDefault())
-        If (runTrue Is Nothing) Then
+        workRun = (workShape.Descendants(Of Run)().FirstOrDefault())
+        If (workRun Is Nothing) Then
             Return False
         End If
 
@@ -68,15 +68,15 @@ Public Class Verifier6_18_01
             ).ElementAt(paraAnswerIndex1 + 1)
         Dim shapes As IEnumerable(Of WordprocessingShape) = paraAnswer2.Descendants(Of WordprocessingShape)()
         Dim shape As WordprocessingShape = shapes.ElementAtOrDefault(0)
-        Dim run As Run = DirectCast(shapes.ElementAtOrDefault(0).Descendants(Of Run)(
-            ).FirstOrDefault(), Run)
+        Dim run As Run = shapes.ElementAtOrDefault(0).Descendants(Of Run)(
+            ).FirstOrDefault()
         '100%と言う前提で考える
         '図形内に含まれている文字列が正答と解答が同一であることを条件とする
-        If Not wordprocessingShapeTrue.InnerText.Equals(shape.InnerText) Then
+        If Not workShape.InnerText.Equals(shape.InnerText) Then
             Return False
         End If
         '正答データと解答データの図形描画オブジェクト内にある文字”（危機遺産）”の書式設定が同じであることを検証する
-        If Not Compare(runTrue, run) Then
+        If Not Compare(workRun, run) Then
             Return False
         End If
 

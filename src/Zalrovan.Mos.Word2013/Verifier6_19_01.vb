@@ -70,13 +70,13 @@ Public Class Verifier6_19_01
         Dim answerParagraphProperties As ParagraphProperties = answerParagraph.ParagraphProperties
 
         ' Font size comes from the paragraph mark's run properties, not from the text runs.
-        Dim workFontSize As ParagraphMarkRunProperties = workParagraphProperties.ParagraphMarkRunProperties
-        If workFontSize Is Nothing Then
+        Dim workMarkRunProperties As ParagraphMarkRunProperties = workParagraphProperties.ParagraphMarkRunProperties
+        If workMarkRunProperties Is Nothing Then
             Return False
         End If
-        Dim answerFontSize As ParagraphMarkRunProperties = answerParagraphProperties.ParagraphMarkRunProperties
+        Dim answerMarkRunProperties As ParagraphMarkRunProperties = answerParagraphProperties.ParagraphMarkRunProperties
 
-        If Not IsSameVal_OpenXmlLeafElement(workFontSize.Elements(Of FontSize).FirstOrDefault(), answerFontSize.Elements(Of FontSize).FirstOrDefault()) Then
+        If Not IsSameVal_OpenXmlLeafElement(workMarkRunProperties.Elements(Of FontSize).FirstOrDefault(), answerMarkRunProperties.Elements(Of FontSize).FirstOrDefault()) Then
             Return False
         End If
 

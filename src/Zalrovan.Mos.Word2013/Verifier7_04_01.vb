@@ -42,8 +42,7 @@ Public Class Verifier7_04_01
         Dim sectPropWork As OxW.SectionProperties = prev.Descendants(Of OxW.SectionProperties)().FirstOrDefault()
         If sectPropWork Is Nothing Then Return False
 
-        Dim sectPropTarget As OxW.SectionProperties = If(sectPropWork, WorkDocument.Body.Descendants(Of OxW.SectionProperties)().LastOrDefault())
-        Dim sectionTypeWork As OxW.SectionType = sectPropTarget.Elements(Of OxW.SectionType)().FirstOrDefault()
+        Dim sectionTypeWork As OxW.SectionType = sectPropWork.Elements(Of OxW.SectionType)().FirstOrDefault()
         ' 区切り であることを確認する
         ' (要素が存在しない場合も false を返す)
         If sectionTypeWork Is Nothing Then Return False

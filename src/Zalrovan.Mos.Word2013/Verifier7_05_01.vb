@@ -12,7 +12,6 @@ Imports OxW = DocumentFormat.OpenXml.Wordprocessing
 ''' <para>任意のスタイル（「タイトル」）</para>
 ''' ・「既定のスタイルとして設定」実行時の効果を確認
 ''' <br>
-''' ＊仮決定
 ''' </remarks>
 Public Class Verifier7_05_01
     Inherits AbstractWordprocessingDocumentVerifier
@@ -64,11 +63,11 @@ Public Class Verifier7_05_01
         ' style is not seen here.
         If titlePPropWork Is Nothing Then Return False
 
-        Dim titlePProp As OxW.StyleParagraphProperties = ansStyle.StyleParagraphProperties
+        Dim titlePPropAns As OxW.StyleParagraphProperties = ansStyle.StyleParagraphProperties
         Dim titleShadingWork As OxW.Shading = titlePPropWork.Shading
         If titleShadingWork Is Nothing Then Return False
 
-        Dim titleShadingAns = titlePProp.Shading
+        Dim titleShadingAns = titlePPropAns.Shading
         If Not IsSameVal_OpenXmlSimpleType(titleShadingWork.Color, titleShadingAns.Color) Then Return False
         If Not IsSameVal_OpenXmlSimpleType(titleShadingWork.Fill, titleShadingAns.Fill) Then Return False
         ' ThemeFillを確認

@@ -18,11 +18,11 @@ Public Class Verifier7_06_01
     Inherits AbstractWordprocessingDocumentVerifier
 
     ''' <summary>
-    ''' 【決定】目的のスタイル
+    ''' 目的のスタイル
     ''' </summary>
     Private Const TargetStyleName As String = "heading 1"
     ''' <summary>
-    ''' 【決定】目的のスタイル
+    ''' 目的のスタイル
     ''' </summary>
     Private Const TargetStyleNameJa As String = "見出し 1*"
 
@@ -67,7 +67,7 @@ Public Class Verifier7_06_01
         Dim targetStyle As OxW.Style = WorkDocument.GetStyleByName(TargetStyleName)
 
         ' ★段落の設定が、目的のスタイルになっていること
-        Dim difference = Function(p As OxW.ParagraphProperties)
+        Dim usesTargetStyle = Function(p As OxW.ParagraphProperties)
                              ' ★直接、または間接に "目的のスタイル*" が設定されていること
                              Return p.ParagraphStyleId IsNot Nothing AndAlso _
                                     p.ParagraphStyleId.Val IsNot Nothing AndAlso _
@@ -75,11 +75,11 @@ Public Class Verifier7_06_01
                          End Function
         ' Only a direct pStyle reference counts. Paragraphs in tables are included, but styles
         ' based on heading 1 are not.
-        Dim distinctions = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of OxW.ParagraphProperties)().Where(difference)
+        Dim targetStyledProps = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of OxW.ParagraphProperties)().Where(usesTargetStyle)
         ' ターゲットの段落プロパティ要素（もしくは、その子要素）より、スタイル文字列を取得する
         ' 取得したスタイル文字列がターゲットのテキスト に含まれていること
-        For Each distinction As OxW.ParagraphProperties In distinctions
-            Dim targetParagraph = distinction.Parent
+        For Each styledProps As OxW.ParagraphProperties In targetStyledProps
+            Dim targetParagraph = styledProps.Parent
             ' ★段落のスタイルが 4つのユースケースで指定されたうちのいずれでもない
             If Not TargetTexts.Contains(targetParagraph.InnerText) Then
                 Return False
@@ -92,16 +92,16 @@ Public Class Verifier7_06_01
         ' ★タイトルスタイルのランタイム要素がない
         For Each titleStyle As OxW.Style In titleStyles
             ' ★タイトルスタイル要素を含む ランタイム要素の集合を取得する
-            Dim runDifference = Function(r As OxW.RunProperties)
+            Dim usesTitleStyle = Function(r As OxW.RunProperties)
                                     ' ★run prop要素の階層より直接指定されている
                                     '   <w:RPr><w:rStyle w:val="Strong"/></w:RPr>
                                     Return r.RunStyle IsNot Nothing AndAlso r.RunStyle.Val IsNot Nothing AndAlso r.RunStyle.Val.Value = titleStyle.StyleId.Value
                                 End Function
             ' Like treats * as any trailing characters, so every style whose name starts with
             ' 見出し 1 is checked. Only runs whose rStyle points at its id are collected.
-            Dim distortions = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of OxW.RunProperties)().Where(runDifference)
+            Dim titleStyledRunProps = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of OxW.RunProperties)().Where(usesTitleStyle)
             ' A single run using such a style fails mistake mode.
-            If 0 < distortions.Count Then
+            If 0 < titleStyledRunProps.Count Then
                 Return False
             End If
         Next

@@ -7,7 +7,7 @@ Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
 
 Imports Zalrovan.Mos.Core
 
-''' <summary scheme="4.模範解答Web.txt">
+''' <summary>
 ''' 新しい位置に解答の文字列が含まれている
 ''' </summary>
 Public Class Verifier7_08_01

@@ -6,7 +6,7 @@ Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
 
 Imports Zalrovan.Mos.Core
 
-''' <summary scheme="4.模範解答Web.txt">
+''' <summary>
 ''' 見出しに対して字下げを設定している
 ''' </summary>
 Public Class Verifier7_09_01
@@ -141,7 +141,7 @@ Public Class Verifier7_09_01
         Return False
     End Function
 
-    ''' <summary scheme="4.模範解答Web.txt">
+    ''' <summary>
     ''' 指定見出しの段落を分類する
     ''' </summary>
     Private Function GetCandidacyParagraphs(

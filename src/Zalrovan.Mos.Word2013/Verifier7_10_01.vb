@@ -6,7 +6,7 @@ Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
 
 Imports Zalrovan.Mos.Core
 
-''' <summary scheme="4.模範解答Web.txt">
+''' <summary>
 '''  列を設定している段落に対して、空白の段落を追加している
 ''' </summary>
 Public Class Verifier7_10_01

@@ -6,7 +6,7 @@ Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
 
 Imports Zalrovan.Mos.Core
 
-''' <summary scheme="4.模範解答Web.txt">
+''' <summary>
 '''  箇条書き/段落番号リストの各段落のインデントがそろっている
 ''' </summary>
 Public Class Verifier7_11_01
@@ -56,7 +56,7 @@ Public Class Verifier7_11_01
         Return True
     End Function
 
-    ''' <summary scheme="4.模範解答Web.txt">
+    ''' <summary>
     '''  ミストークを検証します。
     '''  箇条書きのレベルが統一されていない
     ''' </summary>
@@ -361,20 +361,20 @@ Public Class Verifier7_11_01
         End If
 
         ' 段落に設定されている箇条書きIDを取得
-        Dim numberingProperties_Work As NumberingProperties =
+        Dim numberingProperties As NumberingProperties =
             paragraph.ParagraphProperties.Elements(Of NumberingProperties).FirstOrDefault
-        If numberingProperties_Work Is Nothing OrElse numberingProperties_Work.NumberingId Is Nothing Then
+        If numberingProperties Is Nothing OrElse numberingProperties.NumberingId Is Nothing Then
             Return Nothing
         End If
 
         ' Resolution goes from the numPr numId to w:num, then its abstractNumId to w:abstractNum,
         ' then ilvl to w:lvl. Nothing is returned as soon as any link is missing.
-        Dim numbering_work As Numbering =
+        Dim numbering As Numbering =
             CType(document.NumberingDefinitionsPart.RootElement, Numbering)
 
-        Dim numberingInstance As NumberingInstance = numbering_work.Elements(Of NumberingInstance).FirstOrDefault(
+        Dim numberingInstance As NumberingInstance = numbering.Elements(Of NumberingInstance).FirstOrDefault(
                 Function(ni) IsSameVal_OpenXmlSimpleType(Of Int32Value)(
-                    ni.NumberID, numberingProperties_Work.NumberingId.Val
+                    ni.NumberID, numberingProperties.NumberingId.Val
                 ))
 
         If numberingInstance Is Nothing Then
@@ -390,7 +390,7 @@ Public Class Verifier7_11_01
 
         ' 抽象箇条書きを取得
         Dim abstractNum As AbstractNum =
-                numbering_work.Elements(Of AbstractNum).FirstOrDefault(
+                numbering.Elements(Of AbstractNum).FirstOrDefault(
                 Function(an) IsSameVal_OpenXmlSimpleType(Of Int32Value)(
                     an.AbstractNumberId, abstractNumId.Val
                 ))
@@ -401,20 +401,17 @@ Public Class Verifier7_11_01
 
         ' 段落のレベルを取得
         Dim numberingLevelReference As NumberingLevelReference =
-                numberingProperties_Work.NumberingLevelReference
+                numberingProperties.NumberingLevelReference
 
         If numberingLevelReference Is Nothing Then
             Return Nothing
         End If
         ' The level is read from the abstract definition only. Level overrides inside the w:num
         ' instance are not consulted.
-        Dim level As Level =
-                abstractNum.Elements(Of Level).FirstOrDefault(
+        Return abstractNum.Elements(Of Level).FirstOrDefault(
                 Function(l) IsSameVal_OpenXmlSimpleType(Of Int32Value)(
-                    l.LevelIndex, numberingProperties_Work.NumberingLevelReference.Val
+                    l.LevelIndex, numberingProperties.NumberingLevelReference.Val
                 ))
-
-        Return level
     End Function
 
 End Class

@@ -7,7 +7,7 @@ Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
 
 Imports Zalrovan.Mos.Core
 
-''' <summary scheme="4.模範解答Web.txt">
+''' <summary>
 '''  図の縦幅を指定に合った大きさにしている
 ''' </summary>
 Public Class Verifier7_12_01

@@ -73,8 +73,7 @@ Public Class Verifier7_20_01
     If settings Is Nothing Then
       Return Nothing
     End If
-    Dim footnotePr As FootnoteDocumentWideProperties = settings.Elements(Of FootnoteDocumentWideProperties).FirstOrDefault
-    Return footnotePr
+    Return settings.Elements(Of FootnoteDocumentWideProperties).FirstOrDefault
   End Function
 
   Protected Function GetNumFormat(ByVal properties As FootnoteDocumentWideProperties) As NumberingFormat

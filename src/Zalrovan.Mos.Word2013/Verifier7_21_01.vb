@@ -35,8 +35,8 @@ Public Class Verifier7_21_01
         ).Count <> 1 Then
             Return False
         End If
-        Dim worksheetGrid1 = sectionProps1.Descendants(Of DocGrid).FirstOrDefault
-        If worksheetGrid1 Is Nothing Then
+        Dim docGrid1 = sectionProps1.Descendants(Of DocGrid).FirstOrDefault
+        If docGrid1 Is Nothing Then
             Return False
         End If
         Dim sectionOrientation1 = sectionProps1.Elements(Of PageSize).FirstOrDefault
@@ -46,7 +46,7 @@ Public Class Verifier7_21_01
 
         '２ページ目のセクション情報の取得
         Dim sectionProps2 = AnswerDocument.Body.Descendants(Of SectionProperties).LastOrDefault
-        Dim worksheetGrid2 = sectionProps2.Descendants(Of DocGrid).FirstOrDefault
+        Dim docGrid2 = sectionProps2.Descendants(Of DocGrid).FirstOrDefault
         Dim sectionOrientation2 = sectionProps2.Elements(Of PageSize).FirstOrDefault
         Dim sectionMargins21 = sectionProps1.Elements(Of PageMargin).FirstOrDefault
         Dim sectionMargins22 = sectionProps2.Elements(Of PageMargin).FirstOrDefault
@@ -58,11 +58,11 @@ Public Class Verifier7_21_01
         End If
 
         '文字数と行数の設定方法が一致するか検証
-        If Not IsSameVal_OpenXmlSimpleType(worksheetGrid1.Type, worksheetGrid2.Type) Then
+        If Not IsSameVal_OpenXmlSimpleType(docGrid1.Type, docGrid2.Type) Then
             Return False
         End If
         '行数が一致しているか検証
-        If Not IsSameVal_OpenXmlSimpleType(worksheetGrid1.LinePitch, worksheetGrid2.LinePitch) Then
+        If Not IsSameVal_OpenXmlSimpleType(docGrid1.LinePitch, docGrid2.LinePitch) Then
             Return False
         End If
         '用紙の向きが一致しているか検証

@@ -146,7 +146,7 @@ Public Class Verifier7_22_01
         End If
         ' Only paragraphs placed directly in the body are scanned, so paragraphs inside tables
         ' are not.
-        Dim targetParagraphs = WorkDocument.Body.Elements(Of Paragraph)()
+        Dim bodyParagraphs = WorkDocument.Body.Elements(Of Paragraph)()
         ' 段落番号に関する情報を取得
         Dim numbering = CType(WorkDocument.NumberingDefinitionsPart.RootElement, Numbering)
 
@@ -154,19 +154,19 @@ Public Class Verifier7_22_01
         ' The first answer target must exist and carry numbering, because its level is used
         ' without a Nothing check.
         Dim par As Paragraph = answerTarget(0)
-        Dim targetLv = GetLevel(AnswerDocument, par) 'leveltext
+        Dim answerLevel = GetLevel(AnswerDocument, par) 'leveltext
         ' 対象外の段落ごとに検証
-        For Each p In targetParagraphs
+        For Each p In bodyParagraphs
             If target.Contains(p) Then
                 Continue For
             End If
-            Dim pIndex = GetLevel(WorkDocument, p)
+            Dim pLevel = GetLevel(WorkDocument, p)
             ' Paragraphs without resolvable numbering cannot repeat the answer's numbering, so
             ' they are skipped.
-            If pIndex Is Nothing Then
+            If pLevel Is Nothing Then
                 Continue For
             End If
-            If IsSameVal_OpenXmlLeafElement(pIndex.LevelText, targetLv.LevelText) Then
+            If IsSameVal_OpenXmlLeafElement(pLevel.LevelText, answerLevel.LevelText) Then
                 Return False
             End If
 
@@ -241,10 +241,8 @@ Public Class Verifier7_22_01
 
         ' Level overrides in the numbering instance are not consulted, so the level always
         ' comes from the abstract definition.
-        Dim level As Level = abstractNum.Elements(Of Level)() _
+        Return abstractNum.Elements(Of Level)() _
             .FirstOrDefault(Function(l) IsSameVal_OpenXmlSimpleType(l.LevelIndex, numberingProp.NumberingLevelReference.Val))
-
-        Return level
 
     End Function
 End Class

@@ -66,9 +66,9 @@ Public Class Verifier7_23_01
         If targetWrapSquare Is Nothing Then
             Return False
         End If
-        ' The wrap side is compared with the fixed enumeration value 0, not with the answer
+        ' The wrap side is compared with the fixed value BothSides, not with the answer
         ' document.
-        If CType(targetWrapSquare.WrapText.Value, Integer) <> 0 Then
+        If targetWrapSquare.WrapText.Value <> DdW.WrapTextValues.BothSides Then
             Return False
         End If
 

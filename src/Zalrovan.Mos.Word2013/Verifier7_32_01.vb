@@ -5,14 +5,14 @@ Public Class Verifier7_32_01
     Protected Overrides Function VerifyInner() As Boolean
 
 
-        Dim workTitleText As String = WorkDocument.Keywords
-        Dim ansTitleText As String = AnswerDocument.Keywords
+        Dim workKeywords As String = WorkDocument.Keywords
+        Dim ansKeywords As String = AnswerDocument.Keywords
 
         ' Missing keywords fail; otherwise the match is exact and case-sensitive, so extra spaces
         ' or another separator fail.
-        If workTitleText Is Nothing Then Return False
+        If workKeywords Is Nothing Then Return False
 
-        Return workTitleText.Equals(ansTitleText)
+        Return workKeywords.Equals(ansKeywords)
 
     End Function
 

@@ -286,11 +286,11 @@ Public Class Verifier1_09_01
                End If
            Next
            ' Case2:対象のスタイルに「見出し 1*」が設定されている場合、Runに対して見出し1以外のスタイルが設定されている場合
-           Dim styleNames = WorkDocument.Document.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of Style).Where(Function(s) s.StyleName.Val.Value Like TargetStyleNameJa)
-           For Each styleName In styleNames
+           Dim matchedStyles = WorkDocument.Document.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of Style).Where(Function(s) s.StyleName.Val.Value Like TargetStyleNameJa)
+           For Each matchedStyle In matchedStyles
                ' Any run carrying one of those matched styles fails the check, even if the
                ' paragraph itself uses the right heading.
-               Dim rStyles = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of RunProperties).Where(Function(r) r.RunStyle IsNot Nothing AndAlso r.RunStyle.Val IsNot Nothing AndAlso r.RunStyle.Val.Value = styleName.StyleId.Value)
+               Dim rStyles = WorkDocument.Document.MainDocumentPart.Document.Descendants(Of RunProperties).Where(Function(r) r.RunStyle IsNot Nothing AndAlso r.RunStyle.Val IsNot Nothing AndAlso r.RunStyle.Val.Value = matchedStyle.StyleId.Value)
                If 0 < rStyles.Count Then
                    Return False
                End If
@@ -458,8 +458,7 @@ Public Class Verifier1_12_01
            If effect Is Nothing Then
                Return Nothing
            End If
-           Dim ald As DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing = effect.Descendants(Of DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing).FirstOrDefault
-           Return ald
+           Return effect.Descendants(Of DocumentFormat.OpenXml.Office2010.Drawing.ArtisticLineDrawing).FirstOrDefault
        End Function
 End Class
 
