@@ -414,20 +414,20 @@ Public MustInherit Class AbstractOfficeManager
         Dim childWindowHandle As IntPtr = GetChildWindowHandle(className)
 
         If Not childWindowHandle = IntPtr.Zero Then
-            Dim ptr As Integer = User32APIUtility.GetWindowTextLength(childWindowHandle)
-            If (0 < ptr) Then
+            Dim textLength As Integer = User32APIUtility.GetWindowTextLength(childWindowHandle)
+            If (0 < textLength) Then
                 Dim str As New Text.StringBuilder
                 ' The buffer size is the length plus one for the terminating null character.
-                User32APIUtility.GetWindowText(childWindowHandle, str, ptr + 1)
+                User32APIUtility.GetWindowText(childWindowHandle, str, textLength + 1)
                 Debug.WriteLine(str.ToString())
 
-                Dim id As String = str.ToString()
+                Dim caption As String = str.ToString()
 
                 Dim ownerHandle As IntPtr = User32APIUtility.GetWindow(childWindowHandle, User32APIUtility.GetWindow_Cmd.GW_OWNER)
                 If Not ownerHandle = IntPtr.Zero Then
                     ' True when the dialog has disabled its owner, or when its caption is one
                     ' of stopCaptions, even if the owner is still enabled.
-                    If Not User32APIUtility.IsWindowEnabled(ownerHandle) OrElse stopCaptions.Contains(id) Then
+                    If Not User32APIUtility.IsWindowEnabled(ownerHandle) OrElse stopCaptions.Contains(caption) Then
                         Return True
                     End If
                 End If
@@ -442,10 +442,10 @@ Public MustInherit Class AbstractOfficeManager
     ''' </summary>
     Protected Function GetChildWindowHandle(ByVal className As String) As IntPtr
         Dim childWindowHandle As IntPtr = IntPtr.Zero
-        Dim pProcess As Integer = 0
-        ' pProcess receives the process id that owns the application's main window; the thread
-        ' id that is returned is not used.
-        User32APIUtility.GetWindowThreadProcessId(New IntPtr(HWnd), pProcess)
+        Dim applicationProcessId As Integer = 0
+        ' applicationProcessId receives the process id that owns the application's main window;
+        ' the thread id that is returned is not used.
+        User32APIUtility.GetWindowThreadProcessId(New IntPtr(HWnd), applicationProcessId)
 
         ' With IntPtr.Zero as parent, FindWindowEx searches the desktop's top-level windows;
         ' passing the last handle found continues the search after it.
@@ -456,7 +456,7 @@ Public MustInherit Class AbstractOfficeManager
         ' another running copy are not counted.
         While (Not childWindowHandle = IntPtr.Zero)
             User32APIUtility.GetWindowThreadProcessId(childWindowHandle, childWindowProcessId)
-            If (childWindowProcessId = pProcess) Then
+            If (childWindowProcessId = applicationProcessId) Then
                 Exit While
             End If
             childWindowHandle = User32APIUtility.FindWindowEx(IntPtr.Zero, childWindowHandle, className, Nothing)
@@ -497,20 +497,20 @@ Public MustInherit Class AbstractOfficeManager
         Return False
     End Function
 
-    Private cp As List(Of String)
+    Private oldOfficeVersions As List(Of String)
     Public Overridable Function HasOldOffice() As Boolean
         ' The list of version key names is built once and reused on later calls.
-        If cp Is Nothing Then
-            cp = New List(Of String)
-            cp.Add("7.0")
-            cp.Add("8.0")
-            cp.Add("9.0")
-            cp.Add("10.0")
-            cp.Add("11.0")
-            cp.Add("12.0")
-            cp.Add("14.0")
+        If oldOfficeVersions Is Nothing Then
+            oldOfficeVersions = New List(Of String)
+            oldOfficeVersions.Add("7.0")
+            oldOfficeVersions.Add("8.0")
+            oldOfficeVersions.Add("9.0")
+            oldOfficeVersions.Add("10.0")
+            oldOfficeVersions.Add("11.0")
+            oldOfficeVersions.Add("12.0")
+            oldOfficeVersions.Add("14.0")
         End If
-        For Each key As String In cp
+        For Each key As String In oldOfficeVersions
             ' Each version is checked in both the 32-bit and the native registry view, and the
             ' first existing install path returns True.
             Dim ReadKey As String = String.Format("SOFTWARE\Wow6432Node\Microsoft\Office\{0}\{1}\InstallRoot", key, ApplicationKeyName)
@@ -530,16 +530,16 @@ Public MustInherit Class AbstractOfficeManager
         ' Read-only access to HKEY_LOCAL_MACHINE. A missing key or value gives False.
         Using regMicrosoft As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey(key, False)
             If Not regMicrosoft Is Nothing Then
-                Dim version As Object = regMicrosoft.GetValue(name)
-                If Not version Is Nothing Then
+                Dim installPath As Object = regMicrosoft.GetValue(name)
+                If Not installPath Is Nothing Then
                     ' A value with an extension is checked as a file, any other value as a
                     ' folder. A registry entry whose path no longer exists on disk counts as
                     ' absent.
-                    If Path.HasExtension(version.ToString()) Then
-                        Dim file As New FileInfo(version.ToString())
+                    If Path.HasExtension(installPath.ToString()) Then
+                        Dim file As New FileInfo(installPath.ToString())
                         Return file.Exists
                     Else
-                        Dim folder As New DirectoryInfo(version.ToString())
+                        Dim folder As New DirectoryInfo(installPath.ToString())
                         Return folder.Exists
                     End If
                 End If

@@ -4,7 +4,7 @@ Public Class AttentionForm
         Me.AttentionWebBrowser.Navigate("about:blank")
 
         ' 取得したパスのデータは、すでに解決された状態になっているため、コピーする必要はない。
-        Dim answerFileFullName = FileUtility.GetAttensionFileInfo().FullName
-        Me.AttentionWebBrowser.Navigate(answerFileFullName)
+        Dim attentionFileFullName = FileUtility.GetAttensionFileInfo().FullName
+        Me.AttentionWebBrowser.Navigate(attentionFileFullName)
     End Sub
 End Class

@@ -81,8 +81,7 @@ Public Class COMCTL32APIUtility
         As TaskDialogResult
         ' owner must not be Nothing, because its Handle is read here and Nothing throws
         ' NullReferenceException. Use the overloads without an owner for a dialog with no parent.
-        Dim result As TaskDialogResult = ShowInternal(owner.Handle, text, instruction, caption, buttons, icon)
-        Return result
+        Return ShowInternal(owner.Handle, text, instruction, caption, buttons, icon)
     End Function
 
     Public Shared Function Show(ByVal text As String) As TaskDialogResult

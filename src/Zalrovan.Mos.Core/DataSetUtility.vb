@@ -112,15 +112,15 @@ Public Class DataSetUtility
         dataSet.TestResult.Clear()
 
         Dim removeQuestions As New List(Of MosDataSet.QuestionRow)
-        Dim removeTests As New List(Of MosDataSet.TestRow)
+        Dim keptTests As New List(Of MosDataSet.TestRow)
         '  add 手順行 and 図の手順行 into TestReport
         For Each question As MosDataSet.QuestionRow In questions
             Dim questionTest As MosDataSet.TestRow = question.QuestionGroupRow.TestRow
             For Each test As MosDataSet.TestRow In dataSet.Test
-                ' A test shared by several listed questions is converted only once. Despite its
-                ' name, removeTests holds the tests to keep. The others are gathered in
-                ' remainsTests and deleted at the end.
-                If test.TestId <> questionTest.TestId OrElse removeTests.Contains(test) Then Continue For
+                ' A test shared by several listed questions is converted only once. keptTests
+                ' holds the tests to keep. The others are gathered in otherTests and deleted at
+                ' the end.
+                If test.TestId <> questionTest.TestId OrElse keptTests.Contains(test) Then Continue For
                 'データセット内の改行等を span タグに置換
                 test.InstructionSubject = test.InstructionSubject.Replace(Space(1), "&nbsp;")
                 test.InstructionSubject = test.InstructionSubject.Replace("\", "&yen;")
@@ -129,45 +129,45 @@ Public Class DataSetUtility
                 test.InstructionContent = test.InstructionContent.Replace(Space(1), "&nbsp;")
                 test.InstructionContent = test.InstructionContent.Replace("\", "&yen;")
                 test.InstructionContent = test.InstructionContent.Replace(System.Environment.NewLine, "<br/>")
-                removeTests.Add(test)
+                keptTests.Add(test)
 
                 Exit For
             Next
         Next
 
-        Dim remainsTests As New List(Of MosDataSet.TestRow)
+        Dim otherTests As New List(Of MosDataSet.TestRow)
         For Each test As MosDataSet.TestRow In dataSet.Test
-            If removeTests.Contains(test) Then Continue For
-            remainsTests.Add(test)
+            If keptTests.Contains(test) Then Continue For
+            otherTests.Add(test)
         Next
 
         '  collect the questions that are out of scope
-        Dim removeTasks As New List(Of MosDataSet.QuestionTaskRow)
+        Dim convertedTasks As New List(Of MosDataSet.QuestionTaskRow)
         For Each question As MosDataSet.QuestionRow In dataSet.Question
-            Dim isRemove As Boolean = False
-            For Each removeQuestion As MosDataSet.QuestionRow In questions
-                If question.QuestionId <> removeQuestion.QuestionId Then Continue For
+            Dim isListed As Boolean = False
+            For Each listedQuestion As MosDataSet.QuestionRow In questions
+                If question.QuestionId <> listedQuestion.QuestionId Then Continue For
 
                 ' With more than one question, Number becomes the zero-based position in
                 ' questions. For example, [Q7, Q3] gives Q7 0 and Q3 1. A single question keeps
                 ' its stored Number.
                 If 1 < questions.Count Then
-                    question.Number = questions.IndexOf(removeQuestion)
+                    question.Number = questions.IndexOf(listedQuestion)
                 End If
 
                 '  collect the QuestionTask which are included
                 For Each task As MosDataSet.QuestionTaskRow In question.GetQuestionTaskRows()
-                    If removeTasks.Contains(task) Then Continue For
+                    If convertedTasks.Contains(task) Then Continue For
                     'データセット内の改行等を span タグに置換
                     task.Contents = task.Contents.Replace(Space(1), "&nbsp;")
                     task.Contents = task.Contents.Replace("\", "&yen;")
                     task.Contents = task.Contents.Replace(System.Environment.NewLine, "<br/>")
-                    removeTasks.Add(task)
+                    convertedTasks.Add(task)
                 Next
-                isRemove = True
+                isListed = True
                 Exit For
             Next
-            If isRemove Then Continue For
+            If isListed Then Continue For
             'collect the Question in out-off test
             removeQuestions.Add(question)
         Next
@@ -190,7 +190,7 @@ Public Class DataSetUtility
         Next
 
         '  remove tests
-        For Each test As MosDataSet.TestRow In remainsTests
+        For Each test As MosDataSet.TestRow In otherTests
             test.Delete()
         Next
         ' With an empty namespace, the XML produced from this set has unqualified element names.
@@ -204,14 +204,13 @@ Public Class DataSetUtility
         Dim removeQuestions As New List(Of MosDataSet.QuestionRow)
         Dim validAnswerMethods As New List(Of MosDataSet.AnswerMethodRow)
         Dim returnAnswerMethods As New List(Of MosDataSet.AnswerMethodRow)
-        Dim validAnswerMethods2 As New List(Of MosDataSet.AnswerMethodRow)
         Dim answerMethodNumber As Integer = 0
         '  add 解答行 and 図の解答行 into TestReport
         For Each question As MosDataSet.QuestionRow In dataSet.Question
-            Dim isRemove = False
-            For Each removeQuestion As MosDataSet.QuestionRow In questions
+            Dim isListed = False
+            For Each listedQuestion As MosDataSet.QuestionRow In questions
                 'データセット内から該当行を取得する
-                Dim targetQuestion As MosDataSet.QuestionRow = dataSet.Question.FindByQuestionId(removeQuestion.QuestionId)
+                Dim targetQuestion As MosDataSet.QuestionRow = dataSet.Question.FindByQuestionId(listedQuestion.QuestionId)
                 If question.QuestionId <> targetQuestion.QuestionId Then Continue For
 
                 '  exclude the QuestionRow match the QuestionTaskRow.
@@ -228,7 +227,7 @@ Public Class DataSetUtility
                 Dim lastValidAm As MosDataSet.AnswerMethodRow = Nothing
                 Dim first As Boolean = True
                 For Each answerMethod As MosDataSet.AnswerMethodRow In answerMethods
-                    If validAnswerMethods2.Contains(answerMethod) Then Continue For
+                    If validAnswerMethods.Contains(answerMethod) Then Continue For
                     '2018.09.07 解答行ItemStyle=2の解答方法対応 [w] 前の行に改行して繋げる
                     If answerMethod.ItemStyle = 2 Then
                         If lastValidAm Is Nothing Then
@@ -257,14 +256,13 @@ Public Class DataSetUtility
                         '/*** ------------------------------------------------------- ***/
                         returnAnswerMethods.Add(answerMethod)
                     End If
-                    validAnswerMethods2.Add(answerMethod)
                     validAnswerMethods.Add(answerMethod)
                 Next
 
-                isRemove = True
+                isListed = True
                 Exit For
             Next
-            If isRemove Then Continue For
+            If isListed Then Continue For
             removeQuestions.Add(question)
         Next
 

@@ -34,8 +34,7 @@ Public Class FileUtility
         Get
             ' This is resolved next to the executable on every access and is never created.
             Dim directoryPathName As String = Path.Combine(Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "Files")
-            Dim info As New DirectoryInfo(directoryPathName)
-            Return info
+            Return New DirectoryInfo(directoryPathName)
         End Get
     End Property
 
@@ -152,8 +151,8 @@ Public Class FileUtility
             ' checked.
             Dim pathName As String = Path.Combine(commonVideos, My.Resources.MovieDirectoryName, AssemblyUtility.GetCourseName(), "Player")
             Dim exeName As String = "mos_player2015.exe"
-            Dim imagesPath As String = Path.Combine(pathName, exeName)
-            Return New FileInfo(imagesPath)
+            Dim playerPath As String = Path.Combine(pathName, exeName)
+            Return New FileInfo(playerPath)
         End Get
     End Property
 
@@ -554,8 +553,8 @@ Public Class FileUtility
     ''' <returns>資料ファイル情報。</returns>
     ''' <remarks></remarks>
     Public Shared Function GetQuestionFileInfo(questionRow As MosDataSet.QuestionRow) As FileInfo
-        For Each extension As String In AssemblyUtility.GetResourceText(ResourceNames.QuestionFileNameFormat).Split(","c)
-            Dim fileName As String = GetFileName(questionRow, extension)
+        For Each fileNameFormat As String In AssemblyUtility.GetResourceText(ResourceNames.QuestionFileNameFormat).Split(","c)
+            Dim fileName As String = GetFileName(questionRow, fileNameFormat)
             Dim filePath As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), String.Format("Files\Workbook\Test{0}\", questionRow.TestRow.Sort), fileName)
             Dim file As New FileInfo(filePath)
             If file.Exists Then Return file
@@ -588,8 +587,8 @@ Public Class FileUtility
         Dim answerFileFormat As String = "Files\Answer\Test{0}\"
         ' Each comma-separated entry is a full file-name format; the first one that exists is
         ' returned, otherwise Nothing.
-        For Each ext As String In AssemblyUtility.GetResourceText(ResourceNames.AnswerFileNameFormat).Split(","c)
-            Dim fileName As String = GetFileName(questionRow, ext)
+        For Each fileNameFormat As String In AssemblyUtility.GetResourceText(ResourceNames.AnswerFileNameFormat).Split(","c)
+            Dim fileName As String = GetFileName(questionRow, fileNameFormat)
             Dim filePath As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), String.Format(answerFileFormat, questionRow.TestRow.Sort), fileName)
             Dim answerFile As New FileInfo(filePath)
             If answerFile.Exists Then Return answerFile
@@ -683,12 +682,11 @@ Public Class FileUtility
     ''' <remarks></remarks>
     Friend Shared Function GetRoamingBuildingBlocksPath() As DirectoryInfo
         ' The version folder is "15" when TestManager reports Has2013, otherwise "16".
-        Dim versionText As String = String.Format("Microsoft\Document Building Blocks\1041\{0}", IIf(TestManager.Instance.Has2013, "15", "16"))
+        Dim buildingBlocksSubPath As String = String.Format("Microsoft\Document Building Blocks\1041\{0}", IIf(TestManager.Instance.Has2013, Word15Manager.EXTENSION_15, Word15Manager.EXTENSION_16))
 
         Dim roamingInfo As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
-        Dim officeInfo As New DirectoryInfo(Path.Combine(roamingInfo.FullName, versionText))
 
-        Return officeInfo
+        Return New DirectoryInfo(Path.Combine(roamingInfo.FullName, buildingBlocksSubPath))
     End Function
 
     ''' <summary>
@@ -716,8 +714,7 @@ Public Class FileUtility
         Dim dispTestIndex As Integer = testRow.Sort
         ' {0} is Sort padded to two digits and {1} is always "01". For example, Sort 3 gives
         ' "03" and "01".
-        Dim fileName As String = String.Format(format, dispTestIndex.ToString("00"), "01")
-        Return fileName
+        Return String.Format(format, dispTestIndex.ToString("00"), "01")
     End Function
 
     ''' <summary>
@@ -825,11 +822,11 @@ Public Class FileUtility
         Next
     End Sub
 
-    Public Shared Sub DeleteBackupOfficeUiSettings()
+    Public Shared Sub DeleteOfficeUiSettings()
         ' The files deleted here are the live ones in the Office settings folder, not those in
         ' the backup folder.
-        For Each backup As FileInfo In GetOfficeUiSettingsDirectory.GetFiles("*" & OfficeUiExtension)
-            backup.Delete()
+        For Each settingsFile As FileInfo In GetOfficeUiSettingsDirectory.GetFiles("*" & OfficeUiExtension)
+            settingsFile.Delete()
         Next
     End Sub
 
@@ -837,7 +834,7 @@ Public Class FileUtility
         Dim local As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
         ' This deletes the live .officeUI files in the Office settings folder first, so after
         ' the restore only files that were backed up remain there.
-        DeleteBackupOfficeUiSettings()
+        DeleteOfficeUiSettings()
         For Each backup As FileInfo In GetOfficeUiSettingsBackupDirectory.GetFiles("*" & OfficeUiExtension)
             Dim copyTo As String = Path.Combine(GetOfficeUiSettingsDirectory.FullName, backup.Name)
             backup.CopyTo(copyTo, True)
@@ -855,10 +852,10 @@ Public Class FileUtility
     Public Shared Sub MoveResultData(from As DirectoryInfo, [to] As DirectoryInfo)
         ' This must build the same name as ResultDataFileName, or results are moved under a
         ' name that ResultDataPath never reads.
-        Dim resultDataPath As String = String.Format(TestResultDataSetFileNameFormat, AssemblyUtility.GetNamespace(Nothing))
+        Dim resultFileName As String = String.Format(TestResultDataSetFileNameFormat, AssemblyUtility.GetNamespace(Nothing))
 
-        Dim fromFileInfo As New FileInfo(Path.Combine(from.FullName, resultDataPath))
-        Dim toFileInfo As New FileInfo(Path.Combine([to].FullName, resultDataPath))
+        Dim fromFileInfo As New FileInfo(Path.Combine(from.FullName, resultFileName))
+        Dim toFileInfo As New FileInfo(Path.Combine([to].FullName, resultFileName))
 
         ' The move is skipped when there is no source file, or when both paths point to the
         ' same file, so that the delete does not remove the only copy.

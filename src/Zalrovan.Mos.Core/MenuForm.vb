@@ -54,10 +54,10 @@ Public Class MenuForm
         End If
 
         '利用上の注意点ボタンを制御する
-        Dim attensionFxlsx As System.IO.FileInfo = FileUtility.GetAttensionFileInfo()
+        Dim attentionFileInfo As System.IO.FileInfo = FileUtility.GetAttensionFileInfo()
         ' The attention button is visible only if the attention file exists when the form is
         ' built. It is not checked again later.
-        Dim showButton As Boolean = attensionFxlsx.Exists
+        Dim showButton As Boolean = attentionFileInfo.Exists
         AttentionButton.Visible = showButton
         AttentionButton.Enabled = showButton
 
@@ -420,14 +420,14 @@ Public Class MenuForm
                 Me.StartTest(New TestContent(TestMode.Practice, questionRow, _dataset, False))
 
             Case QuestionButtonClickType.ViewAnswer
-                Dim formResult As AnswerForm = AnswerForm.Instance
+                Dim answerDialog As AnswerForm = AnswerForm.Instance
 
                 ' The answer HTML is written before the answer form is shown.
                 TestManager.Instance.OutputAnswerMethodHtml(questionRow)
 
-                formResult.DataSource = questionRow
-                formResult.ShowDialog(Me)
-                formResult.BringToFront()
+                answerDialog.DataSource = questionRow
+                answerDialog.ShowDialog(Me)
+                answerDialog.BringToFront()
 
             Case QuestionButtonClickType.ViewMovie
                 If Main.IsTrial Then

@@ -181,10 +181,10 @@ Public Class ReportPanel
 
         Me._testManager = TestManager.Instance
 
-        Dim baseColor As Color = AssemblyUtility.GetBaseSubColor()
+        Dim baseSubColor As Color = AssemblyUtility.GetBaseSubColor()
 
         With Me.ResultDataGridView
-            .ColumnHeadersDefaultCellStyle.BackColor = baseColor
+            .ColumnHeadersDefaultCellStyle.BackColor = baseSubColor
             .RowsDefaultCellStyle.BackColor = Color.White
             .AlternatingRowsDefaultCellStyle.BackColor = AssemblyUtility.GetBaseSubColorForWhiteLight()
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -438,32 +438,32 @@ Public Class ReportPanel
                 Case ReportPanel.Columns.TargetNameColumn.ToString
                     Dim builder As New System.Text.StringBuilder
                     Dim dataRowView As DataRowView = DirectCast(dgv.Rows(e.RowIndex).DataBoundItem, DataRowView)
-                    Dim row1 As TestResultDetailPanelDataSet.TestResultDetailRow = DirectCast(dataRowView.Row, TestResultDetailPanelDataSet.TestResultDetailRow)
+                    Dim panelRow As TestResultDetailPanelDataSet.TestResultDetailRow = DirectCast(dataRowView.Row, TestResultDetailPanelDataSet.TestResultDetailRow)
 
-                    Dim trdRow As MosDataSet.TestResultDetailRow = Me._dataSource.TestResultDetail.FindByTestResultDetailId(row1.TestResultDetailId)
+                    Dim trdRow As MosDataSet.TestResultDetailRow = Me._dataSource.TestResultDetail.FindByTestResultDetailId(panelRow.TestResultDetailId)
                     Dim questionRow As MosDataSet.QuestionRow = trdRow.QuestionRow
                     ' タスク一覧リストを再設定
                     Dim list As New List(Of MosDataSet.QuestionTaskRow)
                     list.AddRange(questionRow.GetQuestionTaskRows())
                     list.Sort(New MosDataSet.QuestionTaskNumberCompare)
                     For Each questionTaskRow As MosDataSet.QuestionTaskRow In list '繰り返し
-                        Dim str1 As String = questionTaskRow.TargetName '区分名
-                        Dim str2 As String = questionTaskRow.Contents '設定または条件
+                        Dim targetName As String = questionTaskRow.TargetName '区分名
+                        Dim contents As String = questionTaskRow.Contents '設定または条件
                         ' Both counts divide by the one-line height from above, so each is the
                         ' number of wrapped lines the text takes at its column's width.
-                        Dim n41 As Integer = CInt(GetHeight(str1, e.CellStyle.Font, TargetNameColumn.Width) \ blank)
-                        Dim n42 As Integer = CInt(GetHeight(str2, e.CellStyle.Font, ContextColumn.Width) \ blank)
+                        Dim targetNameLines As Integer = CInt(GetHeight(targetName, e.CellStyle.Font, TargetNameColumn.Width) \ blank)
+                        Dim contentsLines As Integer = CInt(GetHeight(contents, e.CellStyle.Font, ContextColumn.Width) \ blank)
 
                         ' The ContextColumn lists every task's contents, so each target name is
                         ' padded to the same number of lines. For example, a one-line name beside
                         ' three-line contents gives the name plus two empty lines.
-                        If n41 = n42 Then '区分名と設定かテキストの高さが同じ場合
-                            builder.AppendLine(str1)
+                        If targetNameLines = contentsLines Then '区分名と設定かテキストの高さが同じ場合
+                            builder.AppendLine(targetName)
                         Else '両者が異なる場合
-                            If n41 <> 0 Then builder.AppendLine(str1) '区分名が1行以上の場合
-                            ' When n41 is greater than n42, this loop adds nothing, and the name
-                            ' then takes more lines than its contents.
-                            For i As Integer = n41 To n42 - 1 '行数が異なる分の空行を追加
+                            If targetNameLines <> 0 Then builder.AppendLine(targetName) '区分名が1行以上の場合
+                            ' When targetNameLines is greater than contentsLines, this loop adds
+                            ' nothing, and the name then takes more lines than its contents.
+                            For i As Integer = targetNameLines To contentsLines - 1 '行数が異なる分の空行を追加
                                 builder.AppendLine()
                             Next
                         End If
@@ -524,8 +524,7 @@ Public Class ReportPanel
 
 
     Private Function GetHeight(ByVal contents As String, ByVal font As Font, ByVal width As Integer) As Long
-        Dim h As Integer = TextRenderer.MeasureText(contents, font, New Size(width, 300), TextFormatFlags.WordBreak).Height
-        Return h
+        Return TextRenderer.MeasureText(contents, font, New Size(width, 300), TextFormatFlags.WordBreak).Height
     End Function
     ''エラーを隠蔽するようにのデフォルトの動作をキャンセル(20110426)
     Private Sub ResultDataGridView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles ResultDataGridView.DataError

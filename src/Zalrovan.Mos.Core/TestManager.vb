@@ -446,20 +446,20 @@ Public Class TestManager
         CloseQuestionFile()
         RollbackQuestion()
 
-        Dim testResultRows As New List(Of MosDataSet.TestResultDetailRow)
+        Dim detailRows As New List(Of MosDataSet.TestResultDetailRow)
         For Each result As KeyValuePair(Of MosDataSet.QuestionRow, Boolean) In results
-            Dim testResultRow As MosDataSet.TestResultDetailRow = DataSource.TestResultDetail.NewTestResultDetailRow()
-            testResultRow.Number = testContent.CurrentQuestionIndex + 1
-            testResultRow.QuestionId = result.Key.QuestionId
-            testResultRow.IsSuccess = result.Value
-            testResultRows.Add(testResultRow)
+            Dim detailRow As MosDataSet.TestResultDetailRow = DataSource.TestResultDetail.NewTestResultDetailRow()
+            detailRow.Number = testContent.CurrentQuestionIndex + 1
+            detailRow.QuestionId = result.Key.QuestionId
+            detailRow.IsSuccess = result.Value
+            detailRows.Add(detailRow)
         Next
 
         Dim navigateOption As NavigateOption
         Using markResultForm As New MarkResultForm()
             markResultForm.TestContent = testContent
             markResultForm.CurrentQuestionIndex = testContent.CurrentQuestionIndex
-            markResultForm.TestResultRows = testResultRows
+            markResultForm.TestResultRows = detailRows
             markResultForm.ShowDialog(_commandForm)
             navigateOption = markResultForm.NavigateOption
         End Using

@@ -64,9 +64,7 @@ Public Class TestResultPanel
             ' The cast assumes the grid is bound through a BindingSource over a DataTable, so each
             ' bound item is a DataRowView.
             Dim dataView As DataRowView = CType(selectedRow.DataBoundItem, DataRowView)
-            Dim testResultRow As MosDataSet.TestResultRow = CType(dataView.Row, MosDataSet.TestResultRow)
-
-            Return testResultRow
+            Return CType(dataView.Row, MosDataSet.TestResultRow)
 
         End Get
     End Property

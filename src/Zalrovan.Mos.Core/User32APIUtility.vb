@@ -278,7 +278,7 @@ ByVal lpWindowName As String) As IntPtr
     ''' <summary>
     ''' Removes Close from the window's system menu.
     ''' </summary>
-    Public Shared Sub UserForm_Initialize(ByVal hwnd As Long)
+    Public Shared Sub RemoveCloseFromSystemMenu(ByVal hwnd As Long)
         Dim lngSysMenu As IntPtr
         Dim lngReturn As Long
         Dim strClass As String
