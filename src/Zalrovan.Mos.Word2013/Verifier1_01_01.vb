@@ -30,17 +30,17 @@ Public Class Verifier1_01_01
 	''' <summary>操作手順文であっているか検証</summary>
 	''' <returns>操作手順文としてあっていると判断された場合「True」</returns>
 	Protected Overrides Function VerifyInner() As Boolean
-		Dim wd1_1_1Id As String = Me.GetInstructionText(WorkDocument)
-		Dim wd1_1_1Id1st As String = Me.GetInstructionText(AnswerDocument)
+		Dim workText As String = Me.GetInstructionText(WorkDocument)
+		Dim answerText As String = Me.GetInstructionText(AnswerDocument)
 
 		'末尾の改行を取り除く
-		wd1_1_1Id = StringUtility.TrimSpaceAndEndNewLine(wd1_1_1Id)
-		wd1_1_1Id1st = StringUtility.TrimSpaceAndEndNewLine(wd1_1_1Id1st)
+		workText = StringUtility.TrimSpaceAndEndNewLine(workText)
+		answerText = StringUtility.TrimSpaceAndEndNewLine(answerText)
 
 		' Contains allows extra text around the expected text. The first-character test also
 		' requires the work text to start like the answer. Substring(0, 1) throws if either
 		' trimmed text is empty.
-		Dim isSameSettingDesignation = wd1_1_1Id.Contains(wd1_1_1Id1st) AndAlso wd1_1_1Id.Substring(0, 1).Equals(wd1_1_1Id1st.Substring(0, 1))
+		Dim isSameSettingDesignation = workText.Contains(answerText) AndAlso workText.Substring(0, 1).Equals(answerText.Substring(0, 1))
 
 		If Not (isSameSettingDesignation) Then
 			Return False
@@ -55,13 +55,13 @@ Public Class Verifier1_01_01
 		Dim paragraph = WorkDocument.Body.Elements(Of Wordprocessing.Paragraph)()
 
 		'ページの末尾に段落があるか
-		Dim endParagraph = paragraph.First()
-		If endParagraph Is Nothing Then
+		Dim firstParagraph = paragraph.First()
+		If firstParagraph Is Nothing Then
 			Return False
 		End If
 		' The first body paragraph must hold some text.
-		Dim endText As String = endParagraph.InnerText
-		If String.IsNullOrEmpty(endText) Then
+		Dim firstText As String = firstParagraph.InnerText
+		If String.IsNullOrEmpty(firstText) Then
 			Return False
 		End If
 
@@ -87,11 +87,11 @@ Public Class Verifier1_01_01
 	End Function
 
 	Protected Overrides Function VerifyRealInner() As Boolean
-		Dim wd1_1_1Id = Me.GetInstructionText(WorkDocument)
+		Dim workText = Me.GetInstructionText(WorkDocument)
 
 		'指定したテキストが含まれているか
 		For Each taget In MeanTexts
-			If Not (wd1_1_1Id.Contains(taget)) Then
+			If Not (workText.Contains(taget)) Then
 				Return False
 			End If
 		Next
@@ -104,8 +104,8 @@ Public Class Verifier1_01_01
 
 		' If the first paragraph has no paragraph properties, a second paragraph must exist
 		' and must hold no drawing shape.
-		Dim lastParagFirst = headingP.Elements(Of Wordprocessing.ParagraphProperties).FirstOrDefault
-		If lastParagFirst Is Nothing Then
+		Dim headingPPr = headingP.Elements(Of Wordprocessing.ParagraphProperties).FirstOrDefault
+		If headingPPr Is Nothing Then
 
 
 			If (WorkDocument.Body.Descendants(Of Wordprocessing.Paragraph).Count < 2) Then

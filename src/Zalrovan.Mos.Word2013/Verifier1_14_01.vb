@@ -26,9 +26,9 @@ Public Class Verifier1_14_01
         Dim endnotePartRun = runs(index + 1)
 
         Dim noteReference = endnotePartRun.Elements(Of EndnoteReference).FirstOrDefault
-        Dim footnoteId = noteReference.Id.Value
+        Dim endnoteId = noteReference.Id.Value
 
-        Dim note = GetEndNote(WorkDocument, footnoteId)
+        Dim note = GetEndNote(WorkDocument, endnoteId)
 
         If note Is Nothing Then Return False
         If note.Descendants(Of RunStyle).Count <> 1 Then Return False

@@ -16,23 +16,23 @@ Public Class Verifier1_21_01
 		If WorkDocument.Document.MainDocumentPart.DiagramPersistLayoutParts.Count <> 1 Then Return False
 		' The count check above leaves exactly one work part; the answer document is expected to
 		' hold one as well.
-		Dim expPart = WorkDocument.Document.MainDocumentPart.DiagramPersistLayoutParts.FirstOrDefault()
+		Dim wkPart = WorkDocument.Document.MainDocumentPart.DiagramPersistLayoutParts.FirstOrDefault()
 		Dim ansPart = AnswerDocument.Document.MainDocumentPart.DiagramPersistLayoutParts.FirstOrDefault()
 		' ダイアグラム以外の図形は獲得しない
-		Dim expRoot = expPart.RootElement.Elements(Of DocumentFormat.OpenXml.Office.Drawing.ShapeTree)().FirstOrDefault()
-		If expRoot Is Nothing Then Return False
+		Dim wkRoot = wkPart.RootElement.Elements(Of DocumentFormat.OpenXml.Office.Drawing.ShapeTree)().FirstOrDefault()
+		If wkRoot Is Nothing Then Return False
 		Dim ansRoot = ansPart.RootElement.Elements(Of DocumentFormat.OpenXml.Office.Drawing.ShapeTree)().FirstOrDefault()
-		Dim expNodes = expRoot.Elements(Of DocumentFormat.OpenXml.Office.Drawing.Shape)()
+		Dim wkNodes = wkRoot.Elements(Of DocumentFormat.OpenXml.Office.Drawing.Shape)()
 		Dim ansNodes = ansRoot.Elements(Of DocumentFormat.OpenXml.Office.Drawing.Shape)()
 		' Shapes are paired by position, so the counts must match before both lists are indexed
 		' with the same i.
-		If expNodes.Count() <> ansNodes.Count() Then Return False
+		If wkNodes.Count() <> ansNodes.Count() Then Return False
 		For i = 0 To ansNodes.Count() - 1
-			Dim expNodeOffset = expNodes(i).Descendants(Of DocumentFormat.OpenXml.Drawing.Transform2D)().FirstOrDefault()
+			Dim wkNodeOffset = wkNodes(i).Descendants(Of DocumentFormat.OpenXml.Drawing.Transform2D)().FirstOrDefault()
 			Dim ansNodeOffset = ansNodes(i).Descendants(Of DocumentFormat.OpenXml.Drawing.Transform2D)().FirstOrDefault()
 			' Only the height (Extents.Cy) is compared; width and position may differ and still
 			' pass.
-			If Not IsSameVal_OpenXmlSimpleType(expNodeOffset.Extents.Cy, ansNodeOffset.Extents.Cy) Then Return False
+			If Not IsSameVal_OpenXmlSimpleType(wkNodeOffset.Extents.Cy, ansNodeOffset.Extents.Cy) Then Return False
 		Next
 		Return True
 	End Function

@@ -37,13 +37,13 @@ Public Class Verifier1_25_01
 		End If
 		' 固有の図があればその親のパラグラフを取得できるはず
 		Dim parParent = data.Ancestors(Of Paragraph).FirstOrDefault()
-		' idxCap holds the diagram paragraph's index and idxParent the caption's. Both are counted
+		' idxParent holds the diagram paragraph's index and idxCap the caption's. Both are counted
 		' among body-level paragraphs only.
-		Dim idxCap = WorkDocument.Body.Elements(Of Paragraph).IndexOf(parParent)
-		Dim idxParent = WorkDocument.Body.Elements(Of Paragraph).IndexOf(parTarget)
+		Dim idxParent = WorkDocument.Body.Elements(Of Paragraph).IndexOf(parParent)
+		Dim idxCap = WorkDocument.Body.Elements(Of Paragraph).IndexOf(parTarget)
 		' True only when the caption directly follows the diagram paragraph, e.g. diagram at 4 and
 		' caption at 5.
-		Return (idxParent - idxCap) = 1
+		Return (idxCap - idxParent) = 1
 	End Function
 
 End Class

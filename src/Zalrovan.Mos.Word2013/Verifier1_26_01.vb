@@ -33,18 +33,15 @@ Public Class Verifier1_26_01
 		Else
 			For Each rn In runs
 				If Not TargetText.Equals(rn.InnerText) Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				Dim prop = rn.RunProperties
 				If prop Is Nothing Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				' テキストが[TargetText]の場合、斜体になっている
 				If prop.Italic Is Nothing Then
-					ret = False
-					Return ret
+					Return False
 				End If
 			Next
 			ret = True
@@ -76,30 +73,25 @@ Public Class Verifier1_26_01
 		Else
 			For Each rn In runs
 				If Not TargetText.Equals(rn.InnerText) Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				Dim prop = rn.RunProperties
 				If prop Is Nothing Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				' テキストが[TargetText]の場合、太字になっている
 				If prop.Bold IsNot Nothing Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				' テキストが[TargetText]の場合、着色されている
 				If prop.Color IsNot Nothing Then
-					ret = False
-					Return ret
+					Return False
 				End If
 				' テキストが[TargetText]の場合、フォントサイズが変更されている
 				If prop.FontSize IsNot Nothing AndAlso prop.FontSize.Val IsNot Nothing AndAlso prop.FontSize.Val.HasValue Then
 					' FontSize.Val is in half-points, so 11 pt is stored as 22.
 					If prop.FontSize.Val.Value <> 11 * 2 Then	' 既定フォントサイズは11
-						ret = False
-						Return ret
+						Return False
 					End If
 				End If
 			Next

@@ -35,14 +35,14 @@ Public Class Verifier1_27_01
 	''' </summary>
 	Protected Overrides Function VerifyInnerMistake() As Boolean
 		' 指定の Run で太字、下線が設定されていないかをチェック
-		Dim run As RunProperties = GetRunProperties(TargetText)
-		If run Is Nothing Then
+		Dim runProps As RunProperties = GetRunProperties(TargetText)
+		If runProps Is Nothing Then
 			Return False
 		End If
-		If run.Bold IsNot Nothing Then
+		If runProps.Bold IsNot Nothing Then
 			Return False
 		End If
-		If run.Underline IsNot Nothing Then
+		If runProps.Underline IsNot Nothing Then
 			Return False
 		End If
 

@@ -11,28 +11,28 @@ Public Class Verifier1_28_01
 
 	Protected Overrides Function VerifyInner() As Boolean
 		' 回答の id を取得
-		Dim idAnswer As SdtId = Nothing
+		Dim workId As SdtId = Nothing
 		' Takes the first content-control id found across the header parts, so header order
 		' decides which id is used when several headers hold one.
 		For Each headerPart As HeaderPart In Me.WorkDocument.Document.MainDocumentPart.HeaderParts
-			idAnswer = headerPart.RootElement.Descendants(Of SdtId).FirstOrDefault()
-			If idAnswer IsNot Nothing Then
+			workId = headerPart.RootElement.Descendants(Of SdtId).FirstOrDefault()
+			If workId IsNot Nothing Then
 				Exit For
 			End If
 		Next
 
 		' 同じ内容を取得
-		Dim idReal As SdtId = Nothing
+		Dim answerId As SdtId = Nothing
 		For Each headerPart As HeaderPart In Me.AnswerDocument.Document.MainDocumentPart.HeaderParts
-			idReal = headerPart.RootElement.Descendants(Of SdtId).FirstOrDefault()
-			If idReal IsNot Nothing Then
+			answerId = headerPart.RootElement.Descendants(Of SdtId).FirstOrDefault()
+			If answerId IsNot Nothing Then
 				Exit For
 			End If
 		Next
 
 		' The header content control must carry the same id as the one in the model answer's
 		' headers.
-		If Not IsSameVal_OpenXmlLeafElement(idAnswer, idReal) Then
+		If Not IsSameVal_OpenXmlLeafElement(workId, answerId) Then
 			Return False
 		End If
 

@@ -22,7 +22,7 @@ Public Class Verifier2_19_01
         Dim workHeaderIndex As Integer = Me.WorkDocument.Body.Elements(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph).IndexOf(workHeader)
         ' In the body, a section break is stored in the properties of the last paragraph of its
         ' section, so it sits on the paragraph right before the heading.
-        Dim sectionBreakPara As Paragraph = CType(Me.WorkDocument.Body.Elements(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)(workHeaderIndex - 1), Paragraph)
+        Dim sectionBreakPara As Paragraph = Me.WorkDocument.Body.Elements(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)(workHeaderIndex - 1)
 
         Dim workSectionPro As SectionProperties = sectionBreakPara.Descendants(Of SectionProperties).FirstOrDefault
         If workSectionPro Is Nothing Then
@@ -31,21 +31,20 @@ Public Class Verifier2_19_01
 
         ' Looks for the last other section properties in the work body that share an rsid with the
         ' break.
-        Dim answerSectionPro As SectionProperties = Me.WorkDocument.Body.Descendants(Of SectionProperties)() _
+        Dim workRelatedSectionPro As SectionProperties = Me.WorkDocument.Body.Descendants(Of SectionProperties)() _
                 .Where(Function(s) s.RsidSect IsNot Nothing AndAlso ((workSectionPro.RsidR IsNot Nothing AndAlso s.RsidSect.Value = workSectionPro.RsidR.Value) OrElse (workSectionPro.RsidSect IsNot Nothing AndAlso s.RsidSect.Value = workSectionPro.RsidSect.Value)) AndAlso
                                                Not s.Equals(workSectionPro)).LastOrDefault
         'not find workSectionPro, pick up last one.
-        If answerSectionPro Is Nothing Then
+        If workRelatedSectionPro Is Nothing Then
             ' Falls back to the last section properties in document order.
-            answerSectionPro = Me.WorkDocument.Body.Descendants(Of SectionProperties)().LastOrDefault
+            workRelatedSectionPro = Me.WorkDocument.Body.Descendants(Of SectionProperties)().LastOrDefault
         End If
 
-        Dim SectionTypes As SectionType = answerSectionPro.Elements(Of SectionType).FirstOrDefault
+        Dim workSectionType As SectionType = workRelatedSectionPro.Elements(Of SectionType).FirstOrDefault
         ' A missing type element passes because next page is the default section type.
-        If Not SectionTypes Is Nothing Then
-            Dim sectionType As SectionType = SectionTypes
+        If Not workSectionType Is Nothing Then
             'find from settings, section options must be next page(default value).
-            If sectionType.Val.Value <> SectionMarkValues.NextPage Then
+            If workSectionType.Val.Value <> SectionMarkValues.NextPage Then
                 Return False
             End If
         End If

@@ -187,11 +187,9 @@ Public Class Verifier2_22_01
 			Return Nothing
 		End If
 
-		Dim level As Level = abstractNumbering.Elements(Of Level)().FirstOrDefault(
+		Return abstractNumbering.Elements(Of Level)().FirstOrDefault(
 			 Function(l)
 				 Return IsSameVal_OpenXmlSimpleType(l.LevelIndex, numberingProperties.NumberingLevelReference.Val)
 			 End Function)
-
-		Return level
 	End Function
 End Class

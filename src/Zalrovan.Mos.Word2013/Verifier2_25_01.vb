@@ -27,15 +27,15 @@ Public Class Verifier2_25_01
 		Dim aShapeTree As ShapeTree = answerPart.RootElement.Elements(Of ShapeTree)().FirstOrDefault()
 		Dim addShapes As IEnumerable(Of Shape) = wShapeTree.Elements(Of Shape)()
 		Dim ansShapes As IEnumerable(Of Shape) = aShapeTree.Elements(Of Shape)()
-		Dim wShapes As Integer = addShapes.Count()
-		Dim aShapes As Integer = ansShapes.Count()
-		If wShapes <> aShapes Then
+		Dim wShapeCount As Integer = addShapes.Count()
+		Dim aShapeCount As Integer = ansShapes.Count()
+		If wShapeCount <> aShapeCount Then
 			Return False
 		End If
 		' Shapes are paired by position in the shape tree, so their order must match the
 		' answer's. Heights are Cy values in EMUs, with 300 passed to the comparison as its
 		' third argument.
-		For i As Integer = 0 To aShapes - 1
+		For i As Integer = 0 To aShapeCount - 1
 			Dim addTransform As A.Transform2D = addShapes(i).Descendants(Of A.Transform2D)().FirstOrDefault()
 			Dim ansTransform As A.Transform2D = ansShapes(i).Descendants(Of A.Transform2D)().FirstOrDefault()
 			If Not MyBase.IsSameVal_OpenXmlSimpleType(addTransform.Extents.Cy, ansTransform.Extents.Cy, 300) Then
@@ -48,15 +48,15 @@ Public Class Verifier2_25_01
 		If linkObj Is Nothing Then
 			Return False
 		End If
-		Dim aParagraph As Paragraph = WorkDocument.GetParagraph("『渓谷散歩』お申込み手順", True, False, True)
-		If aParagraph Is Nothing Then
+		Dim headingParagraph As Paragraph = WorkDocument.GetParagraph("『渓谷散歩』お申込み手順", True, False, True)
+		If headingParagraph Is Nothing Then
 			Return False
 		End If
 		' The diagram must be the body element right after the heading. A heading at index 10
 		' needs the diagram paragraph at 11. Indices count every body child, so a table or
 		' empty paragraph between them fails.
 		Dim wParagraph As Paragraph = linkObj.Ancestors(Of Paragraph)().FirstOrDefault()
-		Dim index1 As Integer = WorkDocument.Body.ChildElements.IndexOf(aParagraph)
+		Dim index1 As Integer = WorkDocument.Body.ChildElements.IndexOf(headingParagraph)
 		Dim index2 As Integer = WorkDocument.Body.ChildElements.IndexOf(wParagraph)
 		Return index1 + 1 = index2
 

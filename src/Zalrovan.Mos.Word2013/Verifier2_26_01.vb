@@ -34,15 +34,15 @@ Public Class Verifier2_26_01
 		Dim aShapeTree As ShapeTree = answerPart.RootElement.Elements(Of ShapeTree)().FirstOrDefault()
 		Dim addShapes As IEnumerable(Of Shape) = wShapeTree.Elements(Of Shape)()
 		Dim ansShapes As IEnumerable(Of Shape) = aShapeTree.Elements(Of Shape)()
-		Dim wShapes As Integer = addShapes.Count()
-		Dim aShapes As Integer = ansShapes.Count()
-		If wShapes <> aShapes Then
+		Dim wShapeCount As Integer = addShapes.Count()
+		Dim aShapeCount As Integer = ansShapes.Count()
+		If wShapeCount <> aShapeCount Then
 			Return False
 		End If
 		' Texts are paired by position, so the same words in another order fail. InnerText
 		' joins all text without separators, so line breaks within a shape are not told apart.
 		' The match is exact and case-sensitive.
-		For i As Integer = 0 To aShapes - 1
+		For i As Integer = 0 To aShapeCount - 1
 			Dim selectedText As String = addShapes(i).InnerText
 			Dim ansText As String = ansShapes(i).InnerText
 			If Not selectedText.Equals(ansText) Then

@@ -46,11 +46,11 @@ Public Class Verifier2_29_01
 
         ' The anchor is searched from the enclosing markup-compatibility AlternateContent, so a
         ' text box without one fails.
-        Dim tTextBoxInfo = tTextBoxInfoGraphicData.Ancestors(Of DocumentFormat.OpenXml.AlternateContent)
-        If tTextBoxInfo.Count = 0 Then
+        Dim tAlternateContents = tTextBoxInfoGraphicData.Ancestors(Of DocumentFormat.OpenXml.AlternateContent)
+        If tAlternateContents.Count = 0 Then
             Return False
         End If
-        Dim tAlternateContent = tTextBoxInfo.ElementAtOrDefault(0)
+        Dim tAlternateContent = tAlternateContents.ElementAtOrDefault(0)
 
         'テーマの背景1の色が適用されている
         Dim tColor = tTextBoxInfo2.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Color)()

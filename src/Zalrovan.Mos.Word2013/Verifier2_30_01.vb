@@ -57,11 +57,11 @@ Public Class Verifier2_30_01
 
         ' Without an enclosing AlternateContent, the text box is rejected before any of its
         ' properties is read.
-        Dim tTextBoxInfo = tTextBoxInfoGraphicData.Ancestors(Of DocumentFormat.OpenXml.AlternateContent)
-        If tTextBoxInfo.Count = 0 Then
+        Dim tAlternateContents = tTextBoxInfoGraphicData.Ancestors(Of DocumentFormat.OpenXml.AlternateContent)
+        If tAlternateContents.Count = 0 Then
             Return False
         End If
-        Dim tAlternateContent = tTextBoxInfo.ElementAtOrDefault(0)
+        Dim tAlternateContent = tAlternateContents.ElementAtOrDefault(0)
 
         'テーマの背景1の色が適用されている
         Dim tColor = tTextBoxInfo2.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Color)()

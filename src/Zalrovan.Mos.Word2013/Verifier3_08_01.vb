@@ -75,11 +75,11 @@ Public Class Verifier3_08_01
         ' an AlternateContent, and that must be the first AlternateContent found in the
         ' anchor.
         Dim workAlternate = workVertical.Ancestors(Of AlternateContent).FirstOrDefault()
-        Dim ansAlternate = workAnchor.Descendants(Of AlternateContent).FirstOrDefault()
-        If workAlternate Is Nothing OrElse ansAlternate Is Nothing Then
+        Dim anchorAlternate = workAnchor.Descendants(Of AlternateContent).FirstOrDefault()
+        If workAlternate Is Nothing OrElse anchorAlternate Is Nothing Then
             Return False
         End If
-        If Not workAlternate.Equals(ansAlternate) Then
+        If Not workAlternate.Equals(anchorAlternate) Then
             Return False
         End If
 

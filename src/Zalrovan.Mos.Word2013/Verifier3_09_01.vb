@@ -127,8 +127,8 @@ Public Class Verifier3_09_01
         '1.不要文字列の確認
         For Each p In WorkDocument.Paragraphs
             If TargetTexts.Contains(p.Text) Then
-                Dim texts = p.Source.Ancestors(Of TextBoxContent)()
-                If texts.Count = 0 Then
+                Dim textBoxes = p.Source.Ancestors(Of TextBoxContent)()
+                If textBoxes.Count = 0 Then
                     Return False
                 End If
             End If

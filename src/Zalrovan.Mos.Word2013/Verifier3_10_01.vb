@@ -54,7 +54,7 @@ Public Class Verifier3_10_01
                 Return False
             End If
             Dim targetBlockCategory As Category =
-                CType(docPartProperties.Category, Category)
+                docPartProperties.Category
             'カテゴリは全般
             If targetBlockCategory Is Nothing Then
                 Return False
@@ -94,22 +94,22 @@ Public Class Verifier3_10_01
             If buildingTextBox Is Nothing Then
                 Return False
             End If
-            Dim mahineTextBox As TextBoxContent = toCompareDrawing.Descendants(Of TextBoxContent).FirstOrDefault()
+            Dim answerTextBox As TextBoxContent = toCompareDrawing.Descendants(Of TextBoxContent).FirstOrDefault()
 
             Dim buildingParagraphs As IEnumerable(Of Paragraph) = buildingTextBox.Elements(Of Paragraph)()
-            Dim mahineParagraphs As IEnumerable(Of Paragraph) = mahineTextBox.Elements(Of Paragraph)()
+            Dim answerParagraphs As IEnumerable(Of Paragraph) = answerTextBox.Elements(Of Paragraph)()
 
             'テキスト段落の数
-            If Not buildingParagraphs.Count() = mahineParagraphs.Count() Then
+            If Not buildingParagraphs.Count() = answerParagraphs.Count() Then
                 Return False
             End If
 
             'テキスト内容とフォント
             For pCounter = 0 To buildingParagraphs.Count - 1
                 Dim buildingPara = buildingParagraphs.ElementAtOrDefault(pCounter)
-                Dim mahinePara = mahineParagraphs.ElementAtOrDefault(pCounter)
+                Dim answerPara = answerParagraphs.ElementAtOrDefault(pCounter)
                 'テキスト内容
-                If Not mahinePara.InnerText.Equals(buildingPara.InnerText) Then
+                If Not answerPara.InnerText.Equals(buildingPara.InnerText) Then
                     Return False
                 End If
 
@@ -121,7 +121,7 @@ Public Class Verifier3_10_01
                     Return False
                 End If
 
-                Dim toCompareProp As ParagraphProperties = mahinePara.ParagraphProperties
+                Dim toCompareProp As ParagraphProperties = answerPara.ParagraphProperties
                 Dim markProp As ParagraphMarkRunProperties = prop.ParagraphMarkRunProperties
                 If markProp Is Nothing Then
                     Return False

@@ -60,25 +60,25 @@ Public Class Verifier3_13_01
 
         'Runノードの序列が最初なのかをチェック
         Dim runIndex As Integer = -1
-        Dim parentIndex As Integer = -1
+        Dim bookmarkIndex As Integer = -1
 
         ' Only direct children count. Runs nested in other elements are not seen.
         For Each c As OpenXmlElement In paraGraph.ChildElements
             If TypeOf (c) Is Run Then
                 runIndex = paraGraph.ChildElements.IndexOf(c)
             ElseIf TypeOf (c) Is BookmarkStart Then
-                parentIndex = paraGraph.ChildElements.IndexOf(c)
+                bookmarkIndex = paraGraph.ChildElements.IndexOf(c)
             End If
         Next
 
-        If parentIndex = -1 Then
+        If bookmarkIndex = -1 Then
             'BookamrkStartがそもそも抽出できない場合
             Return False
         End If
 
         ' For example, [Run, BookmarkStart] gives 0 < 1, True. [BookmarkStart, Run] gives 1 < 0,
         ' False. No runs gives -1, True.
-        Return runIndex < parentIndex
+        Return runIndex < bookmarkIndex
     End Function
 
     Private Function GetBookmarkStart(document As WordprocessingDocument, name As String) As BookmarkStart

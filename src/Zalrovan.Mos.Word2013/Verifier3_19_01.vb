@@ -101,13 +101,13 @@ Public Class Verifier3_19_01
                 Continue For
             End If
 
-            Dim workParagraphParaPropsRunPropsOfLevelPreviousParagraphProperties As Level = WorkDocument.GetLevel(paragraph)
+            Dim workParagraphLevel As Level = WorkDocument.GetLevel(paragraph)
             ' Paragraphs that resolve to no list level are not list items and are ignored.
-            If workParagraphParaPropsRunPropsOfLevelPreviousParagraphProperties Is Nothing Then
+            If workParagraphLevel Is Nothing Then
                 Continue For
             End If
 
-            If IsSameVal_OpenXmlLeafElement(workParagraphParaPropsRunPropsOfLevelPreviousParagraphProperties.LevelText, answerTargetParagraphLevel.LevelText) Then
+            If IsSameVal_OpenXmlLeafElement(workParagraphLevel.LevelText, answerTargetParagraphLevel.LevelText) Then
                 Return False
             End If
         Next

@@ -73,8 +73,8 @@ Public Class Verifier3_20_01
         If sectionPropertiesBehindSectionFirst Is Nothing Then
             Return False
         End If
-        Dim sectionPropertiesBehindSectionLast As SectionProperties = paragraphPropertiesBeforeSectionLast.SectionProperties
-        If sectionPropertiesBehindSectionLast Is Nothing Then
+        Dim sectionPropertiesBeforeSectionLast As SectionProperties = paragraphPropertiesBeforeSectionLast.SectionProperties
+        If sectionPropertiesBeforeSectionLast Is Nothing Then
             Return False
         End If
         '段組

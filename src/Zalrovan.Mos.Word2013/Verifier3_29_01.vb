@@ -65,12 +65,12 @@ Public Class Verifier3_29_01
 
         Next
 
-        Dim aText As String = GetTextAfterBookmark(wRuns)
-        Dim wText As String = GetTextAfterBookmark(aRuns)
+        Dim wText As String = GetTextAfterBookmark(wRuns)
+        Dim aText As String = GetTextAfterBookmark(aRuns)
 
         ' The joined text after the bookmark must match exactly, so a changed amount fails
         ' even when the formatting matches.
-        If Not wText.Equals(aText) Then
+        If Not aText.Equals(wText) Then
             Return False
         End If
 
