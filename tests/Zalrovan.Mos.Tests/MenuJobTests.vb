@@ -65,7 +65,7 @@ Public Class MenuJobTests
         For Each shipped As String In {"ResultImages.xslt", "ReportDocument.xslt", "AnswerMethod.xslt", Path.Combine("Attention", "Attention.html")}
             Dim target As String = Path.Combine(FilesFolder, shipped)
             Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.Copy(RepositoryPath("003_ZalrovanMosExcel2013", "src", "Files", shipped), target, True)
+            File.Copy(RepositoryPath("src", "Zalrovan.Mos.Excel2013", "Files", shipped), target, True)
         Next
         Dim workbookFolder As String = Path.Combine(FilesFolder, "Workbook", "Test" & Sort)
         Dim imageFolder As String = Path.Combine(FilesFolder, "ResultImages", "Test" & Sort)
@@ -164,11 +164,6 @@ Public Class MenuJobTests
             Application.DoEvents()
             Thread.Sleep(20)
         End While
-    End Sub
-
-    Private Shared Sub Pump(seconds As Double)
-        Dim watch As Stopwatch = Stopwatch.StartNew()
-        Pump(Function() watch.Elapsed.TotalSeconds >= seconds)
     End Sub
 
     ''' <summary>
@@ -291,7 +286,7 @@ Public Class MenuJobTests
 
                     Assert.Equal(FileUtility.GetResultImagesFileInfo().FullName, imagesPage)
                     Assert.Contains("ResultImages/Test1/01.png", File.ReadAllText(imagesPage))
-                    Assert.True(File.Exists(Path.Combine(FileUtility.WorkPath.FullName, "ResultImages", "Test1", "01.png")))
+                    Assert.True(File.Exists(Path.Combine(FileUtility.WorkPath.FullName, "ResultImages", "Test" & Sort, "01.png")))
                     Assert.True(officeVisible)
                     Assert.Equal(FileUtility.WorkPath.FullName, Path.GetDirectoryName(opened))
                     Assert.StartsWith("Result_20260111_", Path.GetFileName(opened))
