@@ -342,7 +342,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 
                 ' For a changed cell, only inline strings have their text compared. For other data
                 ' types, only the cell reference and data type are compared.
-                Select Case If(workRevisionCellChange.OldCell.DataType IsNot Nothing, workRevisionCellChange.OldCell.DataType.Value, CellValues.Number)
+                Select Case If(workRevisionCellChange.OldCell.DataType?.Value, CellValues.Number)
                     '** DataType="inlineStr"の場合 **
                     Case CellValues.InlineString
                         ' String.Equals compares ordinally, so text that differs only in letter
@@ -359,7 +359,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
                 If Not IsSameVal_OpenXmlSimpleType(Of DocumentFormat.OpenXml.StringValue)(workRevisionCellChange.NewCell.CellReference, answerRevisionCellChange.NewCell.CellReference) Then Return False
                 If Not IsSameVal_OpenXmlSimpleType(Of DocumentFormat.OpenXml.EnumValue(Of DocumentFormat.OpenXml.Spreadsheet.CellValues))(workRevisionCellChange.NewCell.DataType, answerRevisionCellChange.NewCell.DataType) Then Return False
 
-                Select Case If(workRevisionCellChange.NewCell.DataType IsNot Nothing, workRevisionCellChange.NewCell.DataType.Value, CellValues.Number)
+                Select Case If(workRevisionCellChange.NewCell.DataType?.Value, CellValues.Number)
                     '** DataType="inlineStr"の場合 **
                     Case CellValues.InlineString
                         If Not workRevisionCellChange.NewCell.InlineString.Text.Text.Equals(answerRevisionCellChange.NewCell.InlineString.Text.Text) Then Return False

@@ -490,25 +490,16 @@ Public Class ReportPanel
         Dim dataGridView As DataGridView = DirectCast(sender, DataGridView)
 
         Dim isEnabled As Boolean = False
-        ' With no selected row, the three question buttons are disabled.
-        If dataGridView.SelectedRows.Count = 0 Then
-            Me.ViewMovieButton.Enabled = False
-            Me.RetryButton.Enabled = False
-            Me.ViewAnswerButton.Enabled = False
-
-            Return
-
-        End If
         ''存在を確認する必要あり
-        Dim obj As Object = dataGridView.SelectedRows(0).DataBoundItem
+        ' With no selected row there is no item, and the three question buttons are disabled.
+        Dim obj As Object = If(dataGridView.SelectedRows.Count = 0, Nothing, dataGridView.SelectedRows(0).DataBoundItem)
 
         If Not obj Is Nothing Then
 
             Dim dataRowView As DataRowView = DirectCast(obj, DataRowView)
 
-            ' Rows whose column 5 holds DBNull leave the three question buttons disabled.
-            ' Reordering the columns of TestResultDetailPanelDataSet moves this index.
-            If Not dataRowView.Row.Item(5) Is DBNull.Value Then
+            ' Rows with no TestResultDetailId leave the three question buttons disabled.
+            If Not dataRowView.Row.Item("TestResultDetailId") Is DBNull.Value Then
 
                 isEnabled = True
 

@@ -10,11 +10,9 @@ Public Class Verifier1_19_01
     Private Const SheetIndex As Integer = 1
 
     Protected Overrides Function VerifyInner() As Boolean
-        Dim answerSheetIndex As Integer = SheetIndex
-        Dim workSheetIndex As Integer = SheetIndex
         For row As Integer = 1 To 3
             For column As Integer = SpreadsheetDocument.GetColumnNumberFromLetter("A") To SpreadsheetDocument.GetColumnNumberFromLetter("D")
-                If Not IsSameString(workSheetIndex, answerSheetIndex, row, column, SheetIndexType.OfficeDocument) Then
+                If Not IsSameString(SheetIndex, SheetIndex, row, column, SheetIndexType.OfficeDocument) Then
                     Return False
                 End If
             Next
