@@ -88,14 +88,13 @@ Public Class Verifier7_02_01
 
         ' 表の数を確認する 
         Dim tablesWork As IEnumerable(Of OxW.Table) = WorkDocument.GetTables()
-        ' Practice mode fails on any table, and other modes fail on more than one. The count is
-        ' never below zero, so zero tables passes this step and the paragraph scan decides.
+        ' Practice mode fails on any table, and other modes fail unless there is exactly one.
         If Mode = TestMode.Practice Then
             ' 表が存在してはいけない 
             If tablesWork IsNot Nothing AndAlso 0 < tablesWork.Count Then Return False
         Else
             ' メインレイヤーの表は1個。
-            If tablesWork IsNot Nothing AndAlso (0 > tablesWork.Count OrElse tablesWork.Count > 1) Then Return False
+            If tablesWork IsNot Nothing AndAlso (0 = tablesWork.Count OrElse tablesWork.Count > 1) Then Return False
         End If
 
         Dim paragraphsWork As IEnumerable(Of OxW.Paragraph) = WorkDocument.GetParagraphs()

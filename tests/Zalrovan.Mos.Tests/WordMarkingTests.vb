@@ -89,10 +89,11 @@ Public Class WordMarkingTests
 
     ''' <summary>
     ''' Marks work with the program's verifier Verifier{sort}_{number}_01, the model answer built by
-    ''' answer and the Word view changed by view before the save.
+    ''' answer and the Word view changed by view before the save, in practice mode unless mode is given.
     ''' </summary>
     Private Shared Function Mark(program As Assembly, sort As Integer, number As Integer, answer As Action(Of Body), work As Action(Of Body),
-                                 Optional answerSettings As Settings = Nothing, Optional workSettings As Settings = Nothing, Optional view As Action(Of Word15Manager) = Nothing) As Boolean
+                                 Optional answerSettings As Settings = Nothing, Optional workSettings As Settings = Nothing, Optional view As Action(Of Word15Manager) = Nothing,
+                                 Optional mode As TestMode = TestMode.Practice) As Boolean
         Dim result As Boolean
         ProgramThread.Run(
             Sub()
@@ -115,7 +116,7 @@ Public Class WordMarkingTests
                 manager.Save(workFile)
 
                 Dim verifier As AbstractVerifier = VerifierFactory.GetVerifiers(question).Values.Single()
-                result = verifier.isSuccess(question, New FileInfo(workFile), TestMode.Practice)
+                result = verifier.isSuccess(question, New FileInfo(workFile), mode)
                 OfficeManagerFactory.Quit()
             End Sub)
         Return result
@@ -160,6 +161,17 @@ Public Class WordMarkingTests
         Dim untouched As Action(Of Body) = Sub(b) b.Append(NewParagraph("商品一覧"), NewParagraph("商品名" & vbTab & "価格"), NewParagraph("トマト" & vbTab & "200"))
         Assert.True(Mark(Word2013Program, 3, 22, table, table))
         Assert.False(Mark(Word2013Program, 3, 22, table, untouched))
+    End Sub
+
+    <Fact>
+    Public Sub Word2013RealParagraphsConvertedIntoOneTable()
+        ' 7-02 in real mode: the six paragraphs stand in one table of two columns; left as
+        ' paragraphs, with no table, they fail.
+        Dim texts As String() = {"1.準備", "同じゲージになるように調整する", "2.パーツを編む", "前身ごろ、後ろ身ごろ、両そでをそれぞれ編む", "3.パーツを綴じる", "肩、脇、そでをつなげて、仕上げをする"}
+        Dim table As Action(Of Body) = Sub(b) b.Append(New Table(Enumerable.Range(0, 3).Select(Function(i) New TableRow(New TableCell(NewParagraph(texts(2 * i))), New TableCell(NewParagraph(texts(2 * i + 1))))).ToArray()))
+        Dim untouched As Action(Of Body) = Sub(b) b.Append(texts.Select(Function(text) NewParagraph(text)).ToArray())
+        Assert.True(Mark(Word2013Program, 7, 2, table, table, mode:=TestMode.Real))
+        Assert.False(Mark(Word2013Program, 7, 2, table, untouched, mode:=TestMode.Real))
     End Sub
 
     <Fact>
