@@ -562,6 +562,10 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         For Each workFilterColumn As FilterColumn In workFilterColumnsEnumerable
             ' 条件が設定されている指定列インデックスのFilterColumnを取得
             Dim answerFilterColumn As FilterColumn = answerFilterColumnsEnumerable.Where(Function(column) column.ColumnId.Value = workFilterColumn.ColumnId.Value).FirstOrDefault()
+            ' 模範解答の同じ列にFilterColumnがない場合は、誤っていると判定。
+            If answerFilterColumn Is Nothing Then
+                Return False
+            End If
 
             ' Filtersを取得
             Dim workFilters As Filters = workFilterColumn.Filters
@@ -645,6 +649,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         ' so I treat "right" always.
         If workTableStyle Is Nothing AndAlso answerTableStyle Is Nothing Then
             Return True
+        ElseIf workTableStyle Is Nothing OrElse answerTableStyle Is Nothing Then
+            Return False
         End If
 
         ' Compare StyleInfo value
@@ -684,9 +690,9 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             End If
 
             ' Post-Compare values if null or empty
-            If Not IsSameVal_OpenXmlSimpleType(answerColumn.TotalsRowLabel, workColumn.TotalsRowLabel) Then
+            If Not IsSameVal_OpenXmlSimpleType(answerColumn.TotalsRowLabel, workColumn?.TotalsRowLabel) Then
                 Return False
-            ElseIf Not IsSameVal_OpenXmlSimpleType(answerColumn.TotalsRowFunction, workColumn.TotalsRowFunction) Then
+            ElseIf Not IsSameVal_OpenXmlSimpleType(answerColumn.TotalsRowFunction, workColumn?.TotalsRowFunction) Then
                 Return False
             End If
         Next

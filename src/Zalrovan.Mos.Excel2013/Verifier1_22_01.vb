@@ -55,6 +55,7 @@ Public Class Verifier1_22_01
             End If
 
             Dim workTableInfo As TableStyleInfo = workTable.TableStyleInfo
+            If workTableInfo Is Nothing Then Return False
 
             ' The first and last column and the row and column stripe options must all match
             ' the answer.

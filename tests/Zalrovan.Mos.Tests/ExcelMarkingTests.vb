@@ -144,6 +144,17 @@ Public Class ExcelMarkingTests
     Public Sub TableStyleTaskPassesWithTheAnswersTableStyle()
         ' 3-07: the table 商品一覧 has the answer's table style.
         AssertDonePassesAndUntouchedFails(3, 7, TableWorkbook("商品一覧"))
+        ' A column deleted and added again in Excel gets a new id; with no totals on either side
+        ' the work table still has the answer's style.
+        Assert.True(Mark(3, 7, TestMode.Practice,
+            Sub(isAnswer, file)
+                TableWorkbook("商品一覧")(True, file)
+                If Not isAnswer Then
+                    Using document As SpreadsheetDocument = SpreadsheetDocument.Open(file, True)
+                        document.WorkbookPart.WorksheetParts.Single().TableDefinitionParts.Single().Table.TableColumns.Elements(Of Spreadsheet.TableColumn)().Last().Id = 3UI
+                    End Using
+                End If
+            End Sub, False))
     End Sub
 
     <Fact>
